@@ -1,0 +1,66 @@
+Imports System.IO
+
+''' <summary>
+''' Ini reads the one *.nam file of the application folder and the matching .ini beside it.
+''' The application folder is the one File.GetAppPath reports to the running code.
+''' </summary>
+<Collection("AppFolder")>
+Public Class IniTests
+    Implements IDisposable
+
+    Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
+    Private ReadOnly written As New List(Of String)
+
+    Private Sub Write(name As String, text As String)
+        Dim path As String = System.IO.Path.Combine(appFolder, name)
+        System.IO.File.WriteAllText(path, text)
+        written.Add(path)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each path As String In written
+            System.IO.File.Delete(path)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub JetSiteBuildsConnectionStringsFromDbsFolder()
+        Write("Site.nam", "")
+        Write("Site.ini", "; comment" & vbCrLf & "DbsFolder = C:\Data\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf & "MultiSite=0" & vbCrLf)
+        Dim ini As New DotNetTools.Ini()
+        Assert.Equal("Site", ini.appName)
+        Assert.Equal("C:\Data", ini.DbsFolder)
+        Assert.Equal("FR", ini.Language)
+        Assert.EndsWith(";Data Source=C:\Data\Site.mdb", ini.ConnectionString)
+        Assert.StartsWith("Provider=Microsoft.Jet.OLEDB.4.0;", ini.ConnectionString)
+        Assert.Equal("Provider=Microsoft.Jet.OLEDB.4.0;Mode=ReadWrite;Persist Security Info=False;Data Source=" & appFolder & "\Param.mdb", ini.ParamConnectionString)
+        Assert.Equal("op1", ini.SpreadServerName)
+    End Sub
+
+    <Fact>
+    Public Sub SqlServerSiteTakesSqlConnect()
+        Write("Site.nam", "")
+        Write("Site.ini", "DBType=2" & vbCrLf & "SQL_Connect=Provider=SQLOLEDB;Data Source=srv" & vbCrLf & "MultiSite=1" & vbCrLf & "isWS=1" & vbCrLf & "myServerName=srv1" & vbCrLf)
+        Dim ini As New DotNetTools.Ini()
+        Assert.Equal("Provider=SQLOLEDB;Data Source=srv", ini.ConnectionString)
+        Assert.Equal(ini.ConnectionString, ini.JournalConnectionString)
+        Assert.Equal(appFolder, ini.DbsFolder)
+        Assert.Equal("srv1", ini.SpreadServerName)
+    End Sub
+
+    <Fact>
+    Public Sub FolderWithoutNamLeavesConnectionStringsEmpty()
+        Write("Site.ini", "DBType=1" & vbCrLf)
+        Dim ini As New DotNetTools.Ini()
+        Assert.Equal("", ini.appName)
+        Assert.Equal("", ini.ConnectionString)
+        Assert.Equal("", ini.ParamConnectionString)
+    End Sub
+
+    <Fact>
+    Public Sub ParseFilenameReplacesAppToken()
+        Dim file As New DotNetTools.File()
+        Assert.Equal(appFolder & "\Help.chm", file.ParseFilename("{app}\Help.chm"))
+        Assert.Equal("plain.txt", file.ParseFilename("plain.txt"))
+    End Sub
+End Class
