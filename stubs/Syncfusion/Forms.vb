@@ -1,0 +1,26 @@
+' Stand-in for the Syncfusion WinForms libraries (not the vendor's code): types and members written from this project's callers.
+Namespace Syncfusion.Windows.Forms
+    Public Enum VisualStyle
+        [Default]
+        Office2003
+        Office2007
+        Office2007Black
+        Office2010
+    End Enum
+    Public Enum ButtonAppearance
+        [Default]
+        Office2007
+    End Enum
+    Public Enum AccelerateScrollingBehavior
+        None
+        [New]
+    End Enum
+    Public Class ButtonAdv
+        Inherits System.Windows.Forms.Button
+        Public Property Appearance As ButtonAppearance
+        Public Property UseVisualStyle As Boolean
+    End Class
+    Public Class CancelMouseEventArgs
+        Inherits System.ComponentModel.CancelEventArgs
+    End Class
+End Namespace
