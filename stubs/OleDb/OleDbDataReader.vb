@@ -1,0 +1,22 @@
+' Stands in for System.Data.OleDb.OleDbDataReader: walks the rows that ExecuteReader read.
+Namespace System.Data.OleDb
+    Public Class OleDbDataReader
+        Private ReadOnly table As DataTable
+        Private row As Integer = -1
+
+        Friend Sub New(table As DataTable)
+            Me.table = table
+        End Sub
+
+        Public Function Read() As Boolean
+            row += 1
+            Return row < table.Rows.Count
+        End Function
+
+        Default Public ReadOnly Property Item(name As String) As Object
+            Get
+                Return table.Rows(row)(name)
+            End Get
+        End Property
+    End Class
+End Namespace
