@@ -18,7 +18,7 @@ Public Class WELDAVIKCustomFont
 
         Try
 
-            WELDAVIKPalette.messageWELDAVIKErrContext = My.Application.Info.AssemblyName + _
+            messageWELDAVIKErrContext = My.Application.Info.AssemblyName + _
                        "_Version_" + My.Application.Info.Version.ToString() + _
                        "_" & Me.ToString & "_"
 

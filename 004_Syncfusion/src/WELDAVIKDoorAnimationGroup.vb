@@ -22,6 +22,7 @@ Public Class WELDAVIKDoorAnimationGroup
     End Enum
     Friend messageWELDAVIKErrContext As String
     Friend weldavikErrContext As String
+    Friend ddsErrContext, messageDDSErrContext As String
     Friend objComOper As WELDAVIKComOper
     Friend isSymbolOpen As Boolean
     Friend objTranslation As WELDAVIKTranslation

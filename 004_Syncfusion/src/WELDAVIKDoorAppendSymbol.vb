@@ -29,6 +29,7 @@ Public Class WELDAVIKDoorAppendSymbol
     Friend weldavikErrContext As String
     'Class Error  Info
     Friend messageWELDAVIKErrContext As String
+    Friend ddsErrContext, messageDDSErrContext As String
 
 #End Region
 

@@ -60,7 +60,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         ''' A multi-name declaration gives every name the same modifiers and type, so all five are
         ''' WithEvents BarItem fields.
         ''' </summary>
-        Friend WithEvents biRoundRect, biBoldText, biAlignTextLeft, biCenterText, biAlignTextRight As BarItem
+        Friend WithEvents biRoundRect As BarItem
         ''' <summary>
         ''' Unlike cbiMagnification, these combo boxes lack WithEvents, so their events can only be
         ''' handled through AddHandler, and the handlers stay on the old instance if the field is
@@ -68,15 +68,15 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         ''' </summary>
         Public cbiFontFamily, cbiFontSize As ComboBoxBarItem
         Public xpBarTextFormatting As Bar
-        Friend WithEvents biItalicText, biUnderlineText, biTextColor As BarItem
-        Friend WithEvents barItemLoadScript, barItemRunScript, barItemEditScript, barItemStopScript As BarItem
-        Friend WithEvents biSuperscript, biSubscript As BarItem
-        Friend WithEvents biUpper, biLower As BarItem
+        Friend WithEvents biItalicText As BarItem
+        Friend WithEvents barItemLoadScript As BarItem
+        Friend WithEvents biSuperscript As BarItem
+        Friend WithEvents biUpper As BarItem
         Public fileName_Renamed As String
         Public scriptingMgr As ScriptingManager
         Public barLayout, barAlign As Bar
-        Friend WithEvents biSpaceAcross, biSpaceDown, biSameWidth, biSameHeight, biSameSize As BarItem
-        Friend WithEvents biAlignLeft, biAlignCenter, biAlignRight, biAlignTop, biAlignMiddle, biAlignBottom As BarItem
+        Friend WithEvents biSpaceAcross As BarItem
+        Friend WithEvents biAlignLeft As BarItem
         ''' <summary>
         ''' The menu fields below that are declared without WithEvents, such as mnuAlgn and mnuFlip,
         ''' cannot appear in a Handles clause.
