@@ -1,0 +1,73 @@
+Imports System.Data.OleDb
+Imports System.IO
+
+''' <summary>
+''' The connection strings that Ini builds open databases made from the schemas with sqlite3
+''' (the setup step), and Translation reads and writes captions of Param.mdb through them.
+''' </summary>
+<Collection("AppFolder")>
+Public Class TranslationTests
+    Implements IDisposable
+
+    Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
+    Private ReadOnly dbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "TranslationTests")).FullName
+    Private ReadOnly written As New List(Of String)
+
+    Private Sub Write(name As String, text As String)
+        Dim file As String = Path.Combine(appFolder, name)
+        System.IO.File.WriteAllText(file, text)
+        written.Add(file)
+    End Sub
+
+    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
+    Private Sub CreateDatabase(file As String, schema As String, rows As String)
+        Dim schemaFolder As String = Path.Combine(Path.GetDirectoryName(GetType(TranslationTests).Assembly.Location), "Database")
+        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using sqlite As Process = Process.Start(start)
+            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & rows)
+            sqlite.StandardInput.Close()
+            sqlite.WaitForExit()
+        End Using
+        written.Add(file)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each file As String In written
+            System.IO.File.Delete(file)
+        Next
+        Directory.Delete(dbsFolder, True)
+    End Sub
+
+    <Fact>
+    Public Sub TranslationReadsAndWritesCaptionsOfParamMdb()
+        Write("Site.nam", "")
+        Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf)
+        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", "INSERT INTO COMPONENT_ANIMATION_STATES VALUES (1, 'FR', 3, 'Open', 1, 'Ouverte');")
+        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", "INSERT INTO Multilang VALUES ('lblUser', 'FR', 'frmLOG', 'Utilisateur de <AppName>');")
+        Dim ini As New DotNetTools.Ini()
+        Dim site As New OleDbConnection(ini.ConnectionString)
+        Dim param As New OleDbConnection(ini.ParamConnectionString)
+        site.Open()
+        param.Open()
+        Try
+            Assert.Equal("Ouverte", New DotNetTools.Translation(site, ini.Language, "").GetAllTableRecords("COMPONENT_ANIMATION_STATES").Rows(0)("Caption"))
+            Dim translation As New DotNetTools.Translation(param, ini.Language, "Monitor")
+            ' Jet compares text without case: the screen is written FrmLOG here.
+            Assert.Equal("Utilisateur de Monitor", translation.GetString("lblUser", "Field", "", "FrmLOG"))
+            Assert.Equal(1, translation.SetString("Opérateur", "Caption", "", "Field='lblUser' and Lang='FR'"))
+            Assert.Equal("Opérateur", translation.GetString("lblUser", "Field"))
+        Finally
+            site.Close()
+            param.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MissingSiteDatabaseGivesOleDbException()
+        Write("Site.nam", "")
+        Write("Site.ini", "DbsFolder=" & dbsFolder & vbCrLf)
+        Dim ini As New DotNetTools.Ini()
+        Dim ex As OleDbException = Assert.Throws(Of OleDbException)(Sub() Call New OleDbConnection(ini.ConnectionString).Open())
+        Assert.Equal(&H80004005, ex.ErrorCode)
+    End Sub
+End Class
