@@ -12,6 +12,7 @@ Namespace System.Data.OleDb
             sql = InDoubleParentheses(sql)
             ' datepart(dd, x): the part becomes text for the datepart function.
             sql = Regex.Replace(sql, "\bdatepart\s*\(\s*(\w+)\s*,", "datepart('$1',", RegexOptions.IgnoreCase)
+            sql = TextFunctionsWithoutCase(sql)
             Dim statements As New List(Of String)
             Dim alter As Match = Regex.Match(sql, "^\s*ALTER\s+TABLE\s+(\S+)\s+ALTER\s+COLUMN\s+(\S+)", RegexOptions.IgnoreCase)
             If alter.Success Then
@@ -66,6 +67,22 @@ Namespace System.Data.OleDb
                 If close < 0 Then Exit While
                 sql = sql.Substring(0, open) & " " & sql.Substring(open + 1, close - open - 1) & " " & sql.Substring(close + 1)
                 found = Regex.Match(sql, "\bin\s*\(\s*(\()\s*select\b", RegexOptions.IgnoreCase)
+            End While
+            Return sql
+        End Function
+
+        ''' <summary>
+        ''' Jet compares text without case; SQLite compares a function's text with case, so str, Mid,
+        ''' SUBSTRING and format calls get COLLATE NOCASE.
+        ''' </summary>
+        Private Function TextFunctionsWithoutCase(sql As String) As String
+            Dim textFunction As New Regex("\b(str|Mid|SUBSTRING|format)\s*(\()", RegexOptions.IgnoreCase)
+            Dim found As Match = textFunction.Match(sql)
+            While found.Success
+                Dim close As Integer = Closing(sql, found.Groups(2).Index)
+                If close < 0 Then Exit While
+                sql = sql.Insert(close + 1, " COLLATE NOCASE")
+                found = textFunction.Match(sql, close)
             End While
             Return sql
         End Function
