@@ -29,7 +29,11 @@ Namespace System.Data.OleDb
             Dim file As String = DataSource(ConnectionString)
             If Not Global.System.IO.File.Exists(file) Then Throw New OleDbException("Could not find file '" & file & "'.")
             Sqlite = New SqliteConnection("Data Source=" & file)
-            Sqlite.Open()
+            Try
+                Sqlite.Open()
+            Catch ex As SqliteException
+                Throw New OleDbException(ex.Message, ex)
+            End Try
         End Sub
 
         Public Sub Close()
