@@ -64,7 +64,7 @@ static char *read_file(const char *path)
     return buf;
 }
 
-/* Multicasts; a text longer than the programs take in one piece goes as @@key@@n/m$$part. */
+/* Multicasts; a text longer than the programs take in one piece goes in parts, @@key@@n/m$$part. */
 static void send_msg(const char *group, const char *text)
 {
     static int key;
@@ -80,7 +80,7 @@ static void send_msg(const char *group, const char *text)
     key++;
     for (size_t i = 0; i < parts; i++) {
         char *part = malloc(PART_LENGTH + 64);
-        int h = sprintf(part, "@@%d@@%zu/%zu$$", key, i + 1, parts);
+        int h = sprintf(part, "@@%d_%d@@%zu/%zu$$", (int)getpid(), key, i + 1, parts);
         size_t n = len - i * PART_LENGTH < PART_LENGTH ? len - i * PART_LENGTH : PART_LENGTH;
         memcpy(part + h, text + i * PART_LENGTH, n);
         part[h + n] = 0;
