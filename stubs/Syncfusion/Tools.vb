@@ -183,20 +183,113 @@ Namespace Syncfusion.Windows.Forms.Tools
     Public Class XPTaskBarItemClickArgs
         Inherits EventArgs
     End Class
+    ''' <summary>Stack of items: a header button per item, the selected item's client control fills the rest.</summary>
     Public Class GroupBar
         Inherits System.Windows.Forms.Control
-        Public ReadOnly Property GroupBarItems As New GroupBarItemCollection
+        Private ReadOnly _items As GroupBarItemCollection
+        Private _selected As GroupBarItem
+        Public Sub New()
+            _items = New GroupBarItemCollection(Me)
+        End Sub
+        Public ReadOnly Property GroupBarItems As GroupBarItemCollection
+            Get
+                Return _items
+            End Get
+        End Property
+        Public Property SelectedItem As Integer
+            Get
+                Return _items.IndexOf(_selected)
+            End Get
+            Set(value As Integer)
+                If value >= 0 AndAlso value < _items.Count Then _selected = _items(value) : LayoutItems()
+            End Set
+        End Property
+        Friend Sub LayoutItems()
+            If _selected Is Nothing AndAlso _items.Count > 0 Then _selected = _items(0)
+            SuspendLayout()
+            Controls.Clear()
+            ' docked controls are laid out from the last added: add bottom headers, the client, then top headers
+            Dim index = _items.IndexOf(_selected)
+            For i = _items.Count - 1 To index + 1 Step -1
+                Controls.Add(_items(i).Header)
+                _items(i).Header.Dock = DockStyle.Bottom
+            Next
+            If _selected IsNot Nothing AndAlso _selected.Client IsNot Nothing Then
+                _selected.Client.Dock = DockStyle.Fill
+                Controls.Add(_selected.Client)
+                _selected.Client.BringToFront()
+            End If
+            For i = index To 0 Step -1
+                If i < 0 Then Exit For
+                Controls.Add(_items(i).Header)
+                _items(i).Header.Dock = DockStyle.Top
+                _items(i).Header.SendToBack()
+            Next
+            ResumeLayout()
+        End Sub
+        Friend Sub Select_(item As GroupBarItem)
+            _selected = item
+            LayoutItems()
+        End Sub
         Public Class GroupBarItemCollection
             Inherits CollectionBase
+            Private ReadOnly _bar As GroupBar
+            Public Sub New()
+            End Sub
+            Friend Sub New(bar As GroupBar)
+                _bar = bar
+            End Sub
             Public Function IndexOf(item As GroupBarItem) As Integer
                 Return List.IndexOf(item)
             End Function
+            Public Function Add(item As GroupBarItem) As Integer
+                Return List.Add(item)
+            End Function
+            Public Sub AddRange(items As GroupBarItem())
+                For Each i In items : List.Add(i) : Next
+            End Sub
+            Default Public ReadOnly Property Item(index As Integer) As GroupBarItem
+                Get
+                    Return CType(List(index), GroupBarItem)
+                End Get
+            End Property
+            Protected Overrides Sub OnInsertComplete(index As Integer, value As Object)
+                Dim item = CType(value, GroupBarItem)
+                item._bar = _bar
+                If _bar IsNot Nothing Then _bar.LayoutItems()
+            End Sub
+            Protected Overrides Sub OnRemoveComplete(index As Integer, value As Object)
+                If _bar IsNot Nothing Then _bar.LayoutItems()
+            End Sub
         End Class
     End Class
     Public Class GroupBarItem
         Inherits Component
+        Friend _bar As GroupBar
+        Private _client As Control
+        Friend ReadOnly Header As New Button With {.Height = 24, .FlatStyle = FlatStyle.Flat, .TextAlign = ContentAlignment.MiddleLeft}
+        Public Sub New()
+            AddHandler Header.Click, Sub(s, e)
+                                         If _bar IsNot Nothing Then _bar.Select_(Me)
+                                     End Sub
+        End Sub
         Public Property Text As String
+            Get
+                Return Header.Text
+            End Get
+            Set(value As String)
+                Header.Text = value
+            End Set
+        End Property
         Public Property Client As Control
+            Get
+                Return _client
+            End Get
+            Set(value As Control)
+                _client = value
+                If _bar IsNot Nothing Then _bar.LayoutItems()
+            End Set
+        End Property
         Public Property BackColor As Color
         Public Property ForeColor As Color
         Public Property Font As Font
