@@ -2,7 +2,7 @@ Public Class DDSCommandLineAndAuthorization
 
     Private ddsErrContext As String
     Private messageDDSErrContext As String
-    Private objComOper As DDSComOper
+    Private objComOper As DDSComOper = Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool.frmMain.objComOper
 
     Public Enum UserAuthorizationTypes
         NotAuthorized

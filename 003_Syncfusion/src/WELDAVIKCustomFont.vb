@@ -17,7 +17,7 @@ Public Class WELDAVIKCustomFont
 
     Sub New(ByVal objComOper As WELDAVIKComOper)
         Try
-            WELDAVIKPalette.messageWELDAVIKErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
+            messageWELDAVIKErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
             Me.objComOper = objComOper
             ' The font name and character set come from the ini file. The size is in pixels, so it
             ' does not follow the system DPI. If this fails, customFont stays Nothing and every

@@ -503,7 +503,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 		''' This field is set by UpdateUITextFormatting to the button that matches the editor's
 		''' horizontal alignment.
 		''' </summary>
-		Private WithEvents CurrentAlignment As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
+		'Private WithEvents CurrentAlignment As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
 
 		''' <summary>
 		''' Sets the alignment first, then checks exactly one of the three text-alignment buttons so

@@ -14,7 +14,7 @@ Partial Public Class SymbolForm
 
     Private weldavikErrContext As String
     Private messageWELDAVIKErrContext As String
-    Public Const TEST_SCRIPT_PATH As String = "C:\Documents and Settings\user\My Documents\Syncfusion\EssentialStudio\5.1.0.51\WELDAVIK\Development\PositionFromSymbolBuilder\_TESTSCRIPT\testscript.cs"
+    'Public Const TEST_SCRIPT_PATH As String = "C:\Documents and Settings\user\My Documents\Syncfusion\EssentialStudio\5.1.0.51\WELDAVIK\Development\PositionFromSymbolBuilder\_TESTSCRIPT\testscript.cs"
 
     Private Sub barItemUngroup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles barItemUngroup.Click, biUnGroup.Click
         Try

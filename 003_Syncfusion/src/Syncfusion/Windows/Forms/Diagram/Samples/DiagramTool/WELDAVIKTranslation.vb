@@ -19,7 +19,7 @@ Public Class WELDAVIKTranslation
     ''' <summary>
     ''' Where errors are reported; taken from frmMain when the object is built.
     ''' </summary>
-    Dim objComOper As Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool.WELDAVIKComOper
+    Dim objComOper As WELDAVIKComOper
 
 #Region "Popup Items Strings"
 
