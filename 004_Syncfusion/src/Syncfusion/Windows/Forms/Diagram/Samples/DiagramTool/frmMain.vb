@@ -1,0 +1,368 @@
+Imports System.IO
+Imports Syncfusion.Windows.Forms.Diagram
+Imports Syncfusion.Windows.Forms.Diagram.Controls
+Imports Syncfusion.Windows.Forms.Tools
+Imports Syncfusion.Windows.Forms.Tools.XPMenus
+
+Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
+
+    ''' <summary>
+    ''' The symbol builder's main window: an MDI container with the palettes of Media\Palettes on
+    ''' the left, the animation groups of the open symbol and the property editor on the right, and
+    ''' one SymbolForm child per symbol opened from a palette.
+    ''' </summary>
+    Public Class frmMain
+        Inherits System.Windows.Forms.Form
+
+#Region " Shared members the other classes read"
+        Public Shared objComOper As DDSComOper
+        Public Shared UserID As Long
+        Public Shared UserName As String
+        Public Shared DBConnection As OleDb.OleDbConnection
+        Public Shared uniqueConnectionParam As OleDb.OleDbConnection
+#End Region
+
+        Private ddsErrContext As String
+        Private messageDDSErrContext As String
+        Private objIni As DotNetTools.Ini
+        Private objTranslation As DDSTranslation
+        Private objParamTranslation As DotNetTools.Translation
+        Private objPalette As DDSPalette
+        Private objSymbol As DDSSymbol
+        Private objAnimationGroup As DDSDoorAnimationGroup
+        Private activeSymbolForm As SymbolForm
+
+        Friend WithEvents mainFrameBarManager1 As MainFrameBarManager
+        Friend WithEvents barSymbols As Bar
+        Friend WithEvents biOpenSymbol, biNewSymbol, biRenameSymbol, biSavePalette, biRemoveSymbol As BarItem
+        Friend WithEvents PaletteGroupBar1 As PaletteGroupBar
+        Friend WithEvents trvaAnimations As TreeViewAdv
+        Private pnlRight As Panel
+        Private prvPropertyEditor As PropertyEditor
+
+        Public Sub New()
+            InitializeComponent()
+        End Sub
+
+        Private Sub InitializeComponent()
+            Me.mainFrameBarManager1 = New MainFrameBarManager(Me)
+            Me.barSymbols = New Bar(Me.mainFrameBarManager1, "Symbols")
+            Me.biOpenSymbol = New BarItem With {.Text = "Open", .ID = "Open"}
+            Me.biNewSymbol = New BarItem With {.Text = "New", .ID = "New"}
+            Me.biRenameSymbol = New BarItem With {.Text = "Rename", .ID = "Rename"}
+            Me.biSavePalette = New BarItem With {.Text = "Save", .ID = "Save"}
+            Me.biRemoveSymbol = New BarItem With {.Text = "Remove", .ID = "Remove"}
+            Me.barSymbols.BarName = "Symbols"
+            Me.barSymbols.Caption = "Symbols"
+            Me.barSymbols.BarStyle = BarStyle.Visible Or BarStyle.DrawDragBorder
+            Me.barSymbols.Items.AddRange(New BarItem() {Me.biOpenSymbol, Me.biNewSymbol, Me.biRenameSymbol, Me.biSavePalette, Me.biRemoveSymbol})
+            Me.barSymbols.Manager = Me.mainFrameBarManager1
+            Me.mainFrameBarManager1.Bars.Add(Me.barSymbols)
+            Me.mainFrameBarManager1.Items.AddRange(Me.barSymbols.Items)
+            Me.mainFrameBarManager1.Form = Me
+
+            Me.PaletteGroupBar1 = New PaletteGroupBar With {.Dock = DockStyle.Left, .Width = 220}
+            Me.trvaAnimations = New TreeViewAdv With {.Dock = DockStyle.Top, .Height = 320}
+            Me.prvPropertyEditor = New PropertyEditor With {.Dock = DockStyle.Fill}
+            Me.pnlRight = New Panel With {.Dock = DockStyle.Right, .Width = 240}
+            Me.pnlRight.Controls.Add(Me.prvPropertyEditor)
+            Me.pnlRight.Controls.Add(Me.trvaAnimations)
+
+            Me.IsMdiContainer = True
+            Me.ClientSize = New Size(1024, 700)
+            Me.Controls.Add(Me.pnlRight)
+            Me.Controls.Add(Me.PaletteGroupBar1)
+            Me.Text = "Symbol Builder"
+        End Sub
+
+        ''' <summary>
+        ''' The property grid of the active SymbolForm (SymbolForm reads it through MdiParent).
+        ''' </summary>
+        Public ReadOnly Property PropertyEditor() As PropertyEditor
+            Get
+                Return prvPropertyEditor
+            End Get
+        End Property
+
+#Region " Start"
+
+        Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+            ' A rejected command line ends the program before anything is shown.
+            If Not StartBuilder(Command()) Then
+                End
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Error reporter, command line, ini, the two connections, translation, palettes. False when
+        ''' the command line is rejected.
+        ''' </summary>
+        Public Function StartBuilder(ByVal CommandLineText As String) As Boolean
+            Try
+                messageDDSErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                objComOper = New DDSComOper()
+
+                If Not ParseCommandLine(CommandLineText) Then
+                    Return False
+                End If
+
+                objIni = New DotNetTools.Ini
+                Dim objDB As New DDSDB
+                DBConnection = objDB.OpenConnection(objIni.ConnectionString)
+                uniqueConnectionParam = objDB.OpenConnection(objIni.ParamConnectionString)
+
+                objTranslation = New DDSTranslation
+                objParamTranslation = New DotNetTools.Translation(uniqueConnectionParam, objIni.Language, objIni.appName)
+
+                Dim objCustomFont As New DDSCustomFont(objComOper)
+                objCustomFont.SetCustomFontForAllFormControls(Me)
+                objCustomFont.SetCustomFontToSyncfusionMainFrameBarManager(mainFrameBarManager1)
+
+                LoadPalettes()
+                Return True
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+                Return True
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' "&lt;application&gt;,&lt;language&gt;,&lt;user ID&gt;,&lt;user name&gt;", as the other programs of
+        ''' the site take it; for example "1,EN,5,operator1" gives UserID 5 and UserName
+        ''' "operator1". An empty line or a line without the four fields is reported and rejected.
+        ''' </summary>
+        Private Function ParseCommandLine(ByVal CommandLineText As String) As Boolean
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If CommandLineText = "" Then
+                    objComOper.SendErrorToAm5("0", "No arguments accepted!", ddsErrContext)
+                    Return False
+                End If
+                Dim Fields() As String = CommandLineText.Split(New Char() {","c}, 4)
+                UserID = CLng(Fields(2).Trim)
+                UserName = Fields(3).Trim
+                Return True
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+                Return False
+            End Try
+        End Function
+
+        Private Sub LoadPalettes()
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                Dim PaletteFolderPath As String = New DDSPublicConstants(objComOper).PaletteFolderPath
+                For Each PaletteFile As String In Directory.GetFiles(PaletteFolderPath, "*." & DDSPalette.EDP)
+                    Dim PaletteView As PaletteGroupView = PaletteGroupBar1.LoadPalette(PaletteFile)
+                    If PaletteView IsNot Nothing Then
+                        AddHandler PaletteView.DoubleClick, AddressOf biOpenSymbol_Click
+                    End If
+                Next
+                DDSPalette.SetSymbolPropertyOnPalette(PaletteGroupBar1.GroupBarItems, Nothing)
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+#End Region
+
+#Region " Symbol commands"
+
+        ''' <summary>
+        ''' The palette shown in the PaletteGroupBar, and the symbol selected in it (Nothing if none).
+        ''' </summary>
+        Private Function GetSelectedPaletteNode(ByRef outPalette As SymbolPalette) As Node
+            outPalette = PaletteGroupBar1.GetPalette(PaletteGroupBar1.SelectedItem)
+            If outPalette Is Nothing Then Return Nothing
+            Return CType(PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Client, PaletteGroupView).SelectedNode
+        End Function
+
+        ''' <summary>
+        ''' Opens the palette symbol selected in the PaletteGroupBar in a SymbolForm.
+        ''' </summary>
+        Private Sub biOpenSymbol_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biOpenSymbol.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                Dim Palette As SymbolPalette = Nothing
+                Dim SymbolNode As Node = GetSelectedPaletteNode(Palette)
+                If SymbolNode Is Nothing Then Exit Sub
+                objPalette = New DDSPalette(Palette)
+                objSymbol = New DDSSymbol(SymbolNode, objPalette, Palette.Nodes.IndexOf(SymbolNode), False)
+                If objSymbol.Tag <> 0 Then objSymbol.LoadFromDB()
+                OpenSymbolForm(CType(SymbolNode.Clone(), Node))
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' A new, empty symbol of the palette shown in the PaletteGroupBar.
+        ''' </summary>
+        Private Sub biNewSymbol_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biNewSymbol.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                Dim Palette As SymbolPalette = Nothing
+                GetSelectedPaletteNode(Palette)
+                If Palette Is Nothing Then Exit Sub
+                objPalette = New DDSPalette(Palette)
+                objSymbol = New DDSSymbol(Nothing, objPalette, Palette.Nodes.Count, True)
+                objSymbol.Name = DDSSymbol.SYMBOL_DEFAULT_NAME
+                OpenSymbolForm(Nothing)
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        Private Sub OpenSymbolForm(ByVal SymbolNode As Node)
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                ' One symbol is edited at a time.
+                If activeSymbolForm IsNot Nothing Then activeSymbolForm.Close()
+                activeSymbolForm = New SymbolForm(objTranslation, objSymbol)
+                activeSymbolForm.MdiParent = Me
+                If SymbolNode IsNot Nothing Then activeSymbolForm.Diagram.Model.AppendChild(SymbolNode)
+                activeSymbolForm.FileName = objSymbol.Name
+                activeSymbolForm.Show()
+
+                ' The animation groups of the door, input or output palette; other palettes have none.
+                Dim IsSymbolOpen As Boolean = (objSymbol.OpenCloseType = DDSSymbol.OpenCloseSymbolTypes.Open)
+                Select Case objPalette.Name
+                    Case DDSPalette.DOORS
+                        objAnimationGroup = New DDSDoorAnimationGroup(trvaAnimations, objPalette, objTranslation, IsSymbolOpen, objParamTranslation)
+                    Case DDSPalette.INPUTS
+                        objAnimationGroup = New DDSInputAnimationGroup(trvaAnimations, objPalette, objTranslation, IsSymbolOpen, objParamTranslation)
+                    Case DDSPalette.OUTPUTS
+                        objAnimationGroup = New DDSOutputAnimationGroup(trvaAnimations, objPalette, objTranslation, IsSymbolOpen, objParamTranslation)
+                    Case Else
+                        objAnimationGroup = Nothing
+                        trvaAnimations.Nodes.Clear()
+                End Select
+                If objAnimationGroup IsNot Nothing AndAlso objSymbol.AnimationGroupID <> 0 Then
+                    objAnimationGroup.SetOptionSelectedByGroupID(objSymbol.AnimationGroupID)
+                End If
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Renames the open symbol (RenameDialog); a stored symbol's rows follow (UpdateSymbolInDB).
+        ''' </summary>
+        Private Sub biRenameSymbol_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biRenameSymbol.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If objSymbol Is Nothing Then Exit Sub
+                Dim dlgRename As New DialogUtility.RenameDialog(objSymbol.Name, objTranslation.RENAME_SYMBOL_TITLE)
+                If dlgRename.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK OrElse dlgRename.NewName = "" Then Exit Sub
+                If Not objSymbol.IsSymbolNameUnique(dlgRename.NewName) Then
+                    MsgBox(objTranslation.INSERT_ANOTHER_NAME, MsgBoxStyle.Exclamation, objTranslation.RENAME_SYMBOL_TITLE)
+                    Exit Sub
+                End If
+                objSymbol.OldName = objSymbol.Name
+                objSymbol.Name = dlgRename.NewName
+                Dim UpdatedSymbolID As Long
+                If objSymbol.Tag <> 0 Then objSymbol.UpdateSymbolInDB(UpdatedSymbolID)
+                ' The palette nodes of the symbol (both variants of an open/close pair) take the name.
+                For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
+                    If objSymbol.OldName IsNot Nothing AndAlso PaletteNode.Name.StartsWith(objSymbol.OldName) Then
+                        PaletteNode.Name = objSymbol.Name & PaletteNode.Name.Substring(objSymbol.OldName.Length)
+                    End If
+                Next
+                If activeSymbolForm IsNot Nothing Then activeSymbolForm.FileName = objSymbol.Name
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Puts the drawing of the open symbol into its palette, stores its database rows
+        ''' (InsertNewSymbolInDB for a new symbol, UpdateSymbolInDB otherwise) and saves the palette
+        ''' through SavePaletteDialog.
+        ''' </summary>
+        Private Sub biSavePalette_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biSavePalette.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If objSymbol Is Nothing OrElse activeSymbolForm Is Nothing Then Exit Sub
+                If objAnimationGroup IsNot Nothing Then
+                    objAnimationGroup.SetTagBySelectedGruoupID()
+                    objSymbol.AnimationGroupID = objAnimationGroup.Tag
+                End If
+                Dim FirstSymbolID, SecondSymbolID As Long
+                Dim IsNewSymbol As Boolean = (objSymbol.Tag = 0)
+                If IsNewSymbol Then
+                    If Not objSymbol.InsertNewSymbolInDB(FirstSymbolID, SecondSymbolID) Then Exit Sub
+                Else
+                    objSymbol.UpdateSymbolInDB(FirstSymbolID)
+                End If
+
+                ' The drawing becomes one palette node: the single node, or a group of them all.
+                Dim SymbolNode As Node
+                Dim DrawnNodes As NodeCollection = activeSymbolForm.Diagram.Model.Nodes
+                If DrawnNodes.Count = 1 Then
+                    SymbolNode = CType(DrawnNodes(0).Clone(), Node)
+                Else
+                    Dim SymbolGroup As New Group
+                    For Each DrawnNode As Node In DrawnNodes
+                        SymbolGroup.AppendChild(CType(DrawnNode.Clone(), Node))
+                    Next
+                    SymbolNode = SymbolGroup
+                End If
+                SymbolNode.Name = objSymbol.GetFullName()
+                SymbolNode.Tag = objSymbol.Tag
+                Dim Palette As SymbolPalette = objPalette.SelectedPalette
+                If Not IsNewSymbol AndAlso objSymbol.SelectedNode IsNot Nothing Then
+                    Palette.RemoveChild(objSymbol.SelectedNode)
+                End If
+                Palette.AppendChild(SymbolNode)
+                If IsNewSymbol AndAlso objPalette.HasOpenCloseNodes Then
+                    ' The second row is the close variant; it starts as a copy of the open one.
+                    Dim CloseNode As Node = CType(SymbolNode.Clone(), Node)
+                    CloseNode.Name = objSymbol.Name & DDSSymbol.CLOSE_SUFFIX
+                    CloseNode.Tag = SecondSymbolID
+                    Palette.AppendChild(CloseNode)
+                End If
+                objSymbol.SetSelectedNode(SymbolNode, Palette.Nodes.IndexOf(SymbolNode), objPalette)
+                objPalette.SaveSelectedPalette()
+                PaletteGroupBar1.Invalidate(True)
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Removes the open user symbol: its rows (RemoveFromDB), its palette nodes and its form;
+        ''' the palette file is written again.
+        ''' </summary>
+        Private Sub biRemoveSymbol_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biRemoveSymbol.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If objSymbol Is Nothing OrElse objSymbol.IsSystemSymbol Then Exit Sub
+                If objSymbol.Tag <> 0 AndAlso Not objSymbol.RemoveFromDB() Then Exit Sub
+                Dim Palette As SymbolPalette = objPalette.SelectedPalette
+                For Each PaletteNode As Node In Palette.Nodes.ToArray()
+                    If PaletteNode Is objSymbol.SelectedNode OrElse (objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(objSymbol.Name & "_")) Then
+                        Palette.RemoveChild(PaletteNode)
+                    End If
+                Next
+                objPalette.WriteSelectedPaletteToDisk()
+                If activeSymbolForm IsNot Nothing Then activeSymbolForm.Close()
+                activeSymbolForm = Nothing
+                objSymbol = Nothing
+                PaletteGroupBar1.Invalidate(True)
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        Private Sub frmMain_MdiChildActivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.MdiChildActivate
+            If TypeOf Me.ActiveMdiChild Is SymbolForm Then
+                activeSymbolForm = CType(Me.ActiveMdiChild, SymbolForm)
+                prvPropertyEditor.Diagram = activeSymbolForm.Diagram
+            End If
+        End Sub
+
+#End Region
+
+    End Class
+End Namespace
