@@ -125,13 +125,13 @@ Namespace MSXML2
         End Property
 
         ''' <summary>Replaces the content with the parsed text; on bad XML the document is left
-        ''' empty and False is returned (no exception).</summary>
+        ''' empty and False is returned (no exception), also for Nothing.</summary>
         Public Function loadXML(ByVal bstrXML As String) As Boolean
             Dim check As New XmlDocument()
             check.XmlResolver = Nothing
             Try
                 check.LoadXml(bstrXML)
-            Catch ex As XmlException
+            Catch ex As Exception
                 Doc.RemoveAll()
                 Return False
             End Try
