@@ -43,14 +43,19 @@ Namespace System.Data.OleDb
             End If
             SyncLock Connection
                 Try
-                    For Each statement As String In JetSql.Translate(CommandText)
-                        Using command As New SqliteCommand(statement, Connection.Sqlite)
-                            For Each parameter As OleDbParameter In Parameters
-                                command.Parameters.Add(New SqliteParameter With {.Value = parameter.Value})
-                            Next
-                            work(command)
-                        End Using
-                    Next
+                    ' One transaction, so that the statements of one translated command (a Jet
+                    ' ALTER TABLE adding several columns) succeed or fail together.
+                    Using transaction As SqliteTransaction = Connection.Sqlite.BeginTransaction()
+                        For Each statement As String In JetSql.Translate(CommandText)
+                            Using command As New SqliteCommand(statement, Connection.Sqlite, transaction)
+                                For Each parameter As OleDbParameter In Parameters
+                                    command.Parameters.Add(New SqliteParameter With {.Value = parameter.Value})
+                                Next
+                                work(command)
+                            End Using
+                        Next
+                        transaction.Commit()
+                    End Using
                 Catch ex As SqliteException
                     Throw New OleDbException(ex.Message, ex)
                 End Try
