@@ -240,6 +240,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         ' ---- painting ----
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim g = e.Graphics
+            g.ResetClip() ' a clip set before a scale transform is mis-scaled by some GDI+ implementations
             g.Clear(BackColor)
             If _model Is Nothing Then Return
             g.SmoothingMode = SmoothingMode.AntiAlias
@@ -649,6 +650,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         End Property
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim g = e.Graphics
+            g.ResetClip()
             g.Clear(If(BackColor.IsEmpty, Color.White, BackColor))
             Dim off As PointF
             Dim s = Fit(off)
@@ -787,6 +789,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         End Function
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim g = e.Graphics
+            g.ResetClip()
             g.Clear(BackColor)
             If _palette Is Nothing Then Return
             g.SmoothingMode = SmoothingMode.AntiAlias
@@ -814,7 +817,6 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             If b.Width <= 0 OrElse b.Height <= 0 Then Return
             Dim s = CSng(Math.Min(box.Width / b.Width, box.Height / b.Height))
             Dim state = g.Save()
-            g.SetClip(box)
             g.TranslateTransform(box.X + (box.Width - b.Width * s) / 2, box.Y + (box.Height - b.Height * s) / 2)
             g.ScaleTransform(s, s)
             g.TranslateTransform(-b.X, -b.Y)

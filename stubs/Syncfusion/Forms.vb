@@ -22,5 +22,11 @@ Namespace Syncfusion.Windows.Forms
     End Class
     Public Class CancelMouseEventArgs
         Inherits System.ComponentModel.CancelEventArgs
+        Public Sub New()
+        End Sub
+        Public Sub New(e As MouseEventArgs)
+            MouseEventArgs = e
+        End Sub
+        Public ReadOnly Property MouseEventArgs As MouseEventArgs
     End Class
 End Namespace
