@@ -62,17 +62,6 @@ Partial Public Class frmMain
         End Get
     End Property
 
-    ''' <summary>The map windows open in this window.</summary>
-    Public ReadOnly Property MapForms() As SymbolForm()
-        Get
-            Dim forms As New ArrayList
-            For Each child As Form In Me.MdiChildren
-                If TypeOf child Is SymbolForm Then forms.Add(child)
-            Next
-            Return CType(forms.ToArray(GetType(SymbolForm)), SymbolForm())
-        End Get
-    End Property
-
 #Region "Start"
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
@@ -153,11 +142,14 @@ Partial Public Class frmMain
             MapForm.MdiParent = Me
             MapForm.MapName = MapName
             MapForm.Tag = MapDiagram
+            ' Shown first: its Load builds the DDSModel that the tag check below reports through.
+            MapForm.Show()
 
             If IO.File.Exists(MapDiagram.MapFolderPath & MapDiagram.DiagramName) Then
                 MapForm.Diagram.LoadBinary(MapDiagram.MapFolderPath & MapDiagram.DiagramName)
             End If
-            Dim MapImage As Image = Image.FromFile(MapDiagram.MapFileName)
+            ' Read through a stream: the file name is in the program's own (Windows) form.
+            Dim MapImage As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(MapDiagram.MapFileName)))
             MapForm.Diagram.Model.BackgroundStyle.Type = FillStyleType.Texture
             MapForm.Diagram.Model.BackgroundStyle.TextureWrapMode = Drawing2D.WrapMode.Clamp
             MapForm.Diagram.Model.BackgroundStyle.Texture = MapImage
@@ -170,7 +162,6 @@ Partial Public Class frmMain
                 Next
                 MapForm.Diagram.AllowDrop = False
             End If
-            MapForm.Show()
             ActiveMap = MapForm
             Return MapForm
         Catch ex As Exception

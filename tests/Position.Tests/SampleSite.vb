@@ -1,0 +1,95 @@
+Imports System.Drawing.Imaging
+Imports Syncfusion.Windows.Forms.Diagram
+
+''' <summary>
+''' A small site for the designer, made once for all tests: Site.nam, Site.ini and Param.mdb in
+''' the program folder, and in a temporary DbsFolder the site database (schema + rows below), two
+''' map images, the default palettes and the diagram of map 42. The messaging daemon runs beside it.
+''' Sites 1 and 2; user 5 works on site 1 (read-write), user 6 on no site.
+''' Maps: 42 "Ground floor" (site 1, default), 3 "Lobby" (site 0 = every site), 7 "Cellar" (site 1,
+''' image missing), 9 "Other site" (site 2).
+''' On map 42: "Door3" placed (position 100 of symbol 3) and "Door9" whose position 555 is gone.
+''' </summary>
+Public Class SampleSite
+    Implements IDisposable
+
+    Public ReadOnly AppFolder As String = New DotNetTools.File().GetAppPath()
+    Public ReadOnly DbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "PositionTests")).FullName
+    Public ReadOnly MapImageSize As New Size(640, 480)
+    Private ReadOnly written As New List(Of String)
+    Private daemon As Process
+
+    Private Const ROWS As String = "
+INSERT INTO SOC VALUES (1, 'Site1', 0), (2, 'Site2', 0);
+INSERT INTO ""USER"" VALUES (5, 1), (6, 1);
+INSERT INTO AUTLVL VALUES (1, 'Operators', 1);
+INSERT INTO USERSOC VALUES (5, 1, 1);
+INSERT INTO Map (ID, Name, File, SOC, ""Default"") VALUES (42, 'Ground floor', 'ground.bmp', 1, 1),
+  (3, 'Lobby', 'lobby.bmp', 0, 0), (7, 'Cellar', 'cellar.bmp', 1, 0), (9, 'Other site', 'ground.bmp', 2, 0);
+INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES (3, 'Door3', 'C', 'Doors', 1, 3);
+INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always, Execute_Type, Map_ID, SOC, Symbol_Positioned_Name)
+  VALUES (100, 3, 17, 1, 'NOTHING_CHECKED', 42, 1, 'Door3');
+"
+
+    Public Sub New()
+        Dim repo As String = Path.GetFullPath(Path.Combine(AppFolder, "..", "..", "..", ".."))
+        daemon = Process.Start(New ProcessStartInfo(Path.Combine(repo, "stubs", "bin", "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Threading.Thread.Sleep(300)
+
+        Write("Site.nam", "")
+        Write("Site.ini", "DbsFolder=" & DbsFolder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
+        CreateDatabase(Path.Combine(AppFolder, "Param.mdb"), "Param.sql", "")
+        CreateDatabase(Path.Combine(DbsFolder, "Site.mdb"), "Site.sql", ROWS)
+
+        Dim maps As String = Directory.CreateDirectory(Path.Combine(DbsFolder, "Media", "Maps")).FullName
+        For Each image As String In {"ground.bmp", "lobby.bmp"}
+            Using bmp As New Bitmap(MapImageSize.Width, MapImageSize.Height)
+                bmp.Save(Path.Combine(maps, image), ImageFormat.Bmp)
+            End Using
+        Next
+
+        For Each name As String In DDSPalette.arrDefaultDisplayedPalettes
+            Dim palette As New SymbolPalette With {.Name = name}
+            palette.AppendChild(New RectangleShape With {.Name = name & "1", .Size = New SizeF(40, 30)})
+            Assert.True(New DDSPalette(palette).WriteSelectedPaletteToDisk())
+        Next
+
+        Using diagram As New Syncfusion.Windows.Forms.Diagram.Controls.Diagram
+            diagram.Model = New Model
+            diagram.Model.AppendChild(New RectangleShape With {.Name = "Door3", .Tag = 100L, .Size = New SizeF(40, 30), .PinPoint = New PointF(100, 100)})
+            diagram.Model.AppendChild(New RectangleShape With {.Name = "Door9", .Tag = 555L, .Size = New SizeF(40, 30), .PinPoint = New PointF(200, 100)})
+            diagram.SaveBinary(Path.Combine(maps, "42.edd"))
+        End Using
+    End Sub
+
+    Private Sub Write(name As String, text As String)
+        Dim file As String = Path.Combine(AppFolder, name)
+        System.IO.File.WriteAllText(file, text)
+        written.Add(file)
+    End Sub
+
+    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
+    Private Sub CreateDatabase(file As String, schema As String, rows As String)
+        System.IO.File.Delete(file)
+        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using sqlite As Process = Process.Start(start)
+            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(AppFolder, "Database", schema)) & rows)
+            sqlite.StandardInput.Close()
+            sqlite.WaitForExit()
+        End Using
+        written.Add(file)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each file As String In written
+            System.IO.File.Delete(file)
+        Next
+        Directory.Delete(DbsFolder, True)
+        If Not daemon.HasExited Then daemon.Kill()
+    End Sub
+End Class
+
+<CollectionDefinition("SampleSite")>
+Public Class SampleSiteCollection
+    Implements ICollectionFixture(Of SampleSite)
+End Class
