@@ -17,6 +17,7 @@ Public Class DDSAnimation
     Friend objDiagram As DDSDiagram
 
     Friend ddsErrContext As String
+    Friend weldavikErrContext, messageWELDAVIKErrContext As String
 
 
     ''' <summary>

@@ -34,12 +34,14 @@ Public Class DDSAttachments
         RelayAlwaysClosed
         NotRelavent
         NotYetKnown = 9
+        OpenClose = RelayOn : AlwaysOpen = RelayAlwaysOpen : AlwaysClosed = RelayAlwaysClosed
     End Enum
     Public Enum CommunicationAnimationStates
         CommError = -1
         OK = 1
         NotActive
         NotRelavent
+        [Error] = CommError
     End Enum
     Public Enum AlarmAnimationStates
         aaErrorValue = -1
@@ -49,12 +51,15 @@ Public Class DDSAttachments
         Confirmed
         NotRelavent
         NotYetKnown = 9
+        CantAcknowledge = Forced : CanAcknowledge = LeftOpenTooLong : DontConflict = Acknowledged : Normal = Confirmed
+        LeftOpen = LeftOpenTooLong : LeftOpenForced = Forced
     End Enum
     Public Enum GalaxyArmStates
         ArmUnset = 0
         ArmSet
         ArmPartSet
         NotYetKnown = 9
+        AllUnset = ArmUnset : AllSet = ArmSet : PartSet = ArmPartSet
     End Enum
 
     Public Enum GalaxyGroupArmAnimationStates
@@ -106,6 +111,7 @@ Public Class DDSAttachments
         Normal = RelayAnimationStates.RelayOn
         RelayAlwaysOpen = RelayAnimationStates.NotRelavent + 1
         RelayAlwaysClosed = RelayAnimationStates.NotRelavent + 2
+        Off = Normal : OnAlwaysOpen = RelayAlwaysOpen : OnAlwaysClosed = RelayAlwaysClosed
     End Enum
     ''' <summary>
     ''' NotAttachment is 0, the default value, so an unassigned or failed lookup reads as "not an

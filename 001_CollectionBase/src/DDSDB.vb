@@ -166,7 +166,7 @@ Public Class DDSDB
                 ' In SQL Server, day and month must always match, and the year must match unless
                 ' Each_year is set.
                 strCommand = "SELECT * FROM Holiday WHERE " & _
-                " datepart(dd,[date]) = " & Day(MyDate) & _
+                " datepart(dd,[date]) = " & DateAndTime.Day(MyDate) & _
                 " AND " & _
                 "datepart(MM,[date]) =" & Month(MyDate) & _
                 " AND " & _

@@ -212,6 +212,7 @@ Public Class DDSLayer
     ''' </summary>
     Public Shared ddsErrContext As String
     Public Shared messageDDSErrContext As String
+    Public Shared weldavikErrContext, messageWELDAVIKErrContext As String
 #End Region
 
 #Region "Public Properties"
@@ -229,7 +230,7 @@ Public Class DDSLayer
     End Property
 
     'sets the symbols in the layer visibility property according to the SHOULD_PAINT property 
-    Public Shadows Property DDSVisible(ByVal ShouldSuspendPainting As Boolean, ByVal LayerDDSNodes As DDSNodeCollection) As Boolean
+    Public Shadows Property NodeVisibility(ByVal ShouldSuspendPainting As Boolean, ByVal LayerDDSNodes As DDSNodeCollection) As Boolean
         Get
             Try
                 Return MyBase.Visible
@@ -322,6 +323,11 @@ Public Class DDSLayer
 
 #End Region
     Public ddsNodes As DDSNodeCollection
+    Public ReadOnly Property weldavikNodes() As DDSNodeCollection
+        Get
+            Return ddsNodes
+        End Get
+    End Property
 
     ''' <summary>
     ''' This counts the symbols in ddsNodes, not the items held by the base layer.

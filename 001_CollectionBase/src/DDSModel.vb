@@ -96,6 +96,11 @@ End Class
 Public Class DDSModel : Inherits Syncfusion.Windows.Forms.Diagram.Model
     '*** member variables ***
     Public ddsNodes As DDSNodeCollection
+    Public ReadOnly Property weldavikNodes() As DDSNodeCollection
+        Get
+            Return ddsNodes
+        End Get
+    End Property
     Public IsDoorsLayerEmpty, IsInputsLayerEmpty, IsOutputsLayerEmpty, IsInputsGroupLayerEmpty, IsMapLayerEmpty, IsControllerLayerEmpty As Boolean
 
     Public objGalaxy As DDSGalaxy

@@ -29,6 +29,15 @@ Public MustInherit Class DDSPositionSymbol
         InputsGroup
         Map
         Attachments
+        ' Other names the callers give the members above
+        Doors = Door : Inputs = Input : Outputs = Output : Controllers = Controller : Cameras = Camera : Networks = Network : Maps = Map
+        Reader_Input = Input : Analog = Input : Digital = Door : Relay = Output : Elevator_Controller = Controller
+        Camara = Camera : NetworkAmNet = Network : MESH_Network = Network : InputGroup = InputsGroup : Input_Group = InputsGroup
+        MapIcon = Map : Map_Node = Map : LinkingAction = Map
+        Action = FreeEstablished : Actions = FreeEstablished : NotASymbol = FreeEstablished : Annotation = FreeEstablished
+        Procedure = FreeOnTheFly : Processes = FreeOnTheFly : ActionCall = FreeOnTheFly : Free = FreeOnTheFly : FreeShape = FreeOnTheFly : FreeSymbol = FreeOnTheFly
+        ' Kinds no symbol of this program has
+        Shutter = 101 : KeyPad : TriCam : TextArea : ActiveAlarms
     End Enum
 
     Public Enum ExecuteTypes
@@ -39,6 +48,7 @@ Public MustInherit Class DDSPositionSymbol
         ActivateProcess
         ActivateCamera
         SelectMap
+        [Nothing] = NothingChecked : Action = ActivateAction : Process = ActivateProcess : Camera = ActivateCamera : MapNode = SelectMap
     End Enum
 
     Public Const OPEN_PROPERTY As String = "OpenProperty"
@@ -57,6 +67,7 @@ Public MustInherit Class DDSPositionSymbol
     ''' </summary>
     Public Shared ddsErrContext As String
     Public Shared messageDDSErrContext As String
+    Public Shared weldavikErrContext, messageWELDAVIKErrContext As String
     Public Shared objComOper As DDSComOper
 
     Public ObjSymbol As DDSSymbol

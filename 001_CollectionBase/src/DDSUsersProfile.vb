@@ -77,7 +77,7 @@ Public Class DDSUsersProfile
 
             ' The key is passed as text, with the column type given separately as "Long".
             objDataTable = objDDSDB.GetByKey("USERS_PROFILE", "User_ID", "Long",
-                                             prvUserID.ToString)
+                                             prvUserID.ToString, 1)
 
             ' A missing profile is not treated as a failure. True is returned with the defaults
             ' already in place.
@@ -200,7 +200,7 @@ Public Class DDSUsersProfile
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
 
             Dim objDDSDB As New DDSDB
-            dtb = objDDSDB.GetByKey("Map", "ID", "Long", MapID.ToString)
+            dtb = objDDSDB.GetByKey("Map", "ID", "Long", MapID.ToString, 1)
 
             If Not dtb Is Nothing Then
                 ' The presence of Overview_Top alone is taken to mean that all overview columns

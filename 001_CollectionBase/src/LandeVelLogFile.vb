@@ -48,7 +48,7 @@ Public Class LandeVelLogFile
                 ' CreateText replaces an existing file, so two instances started in the same
                 ' minute share one file name. The AME subfolder must already exist, since
                 ' CreateText does not create folders.
-                oWrite = File.CreateText(FilePath & "\AME\Landevel-" & tickDateTimeString & ".log")
+                oWrite = System.IO.File.CreateText(FilePath & "\AME\Landevel-" & tickDateTimeString & ".log")
                 WriteLineToTextFile("Start time:" & Now)
 
             End If

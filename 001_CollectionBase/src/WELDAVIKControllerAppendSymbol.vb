@@ -7,7 +7,7 @@ Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Tools
 Imports DotNetTools
 Imports DotNetTools.SharedFunctions
-Imports WELDAVIKAttachments
+Imports DDSAttachments
 
 Public Class WELDAVIKControllerAppendSymbol
     Inherits WELDAVIKAppendSymbol

@@ -5,7 +5,7 @@ Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Tools
 Imports DotNetTools
 Imports DotNetTools.SharedFunctions
-Imports WELDAVIKAttachments
+Imports DDSAttachments
 
 ''' <summary>
 ''' Loads controller rows once per instance; state queries read this cached table, so polling

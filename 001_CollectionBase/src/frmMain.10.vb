@@ -220,15 +220,15 @@ Partial Public Class frmMain
                 End Select
 
                 Select Case .ExecuteType
-                    Case WELDAVIKPositionSymbol.ExecuteTypes.ActivateCamera
+                    Case WELDAVIKPositionSymbol.ExecuteTypes.ActivateAction
                         ' Camera, preview, process and map actions use ExecuteObjID; the
                         ' properties screens below use ComponentID.
                         prvObjComOper.ExecuteAction(.ExecuteObjID)
-                    Case WELDAVIKPositionSymbol.ExecuteTypes.PreviewVideo
+                    Case WELDAVIKPositionSymbol.ExecuteTypes.ActivateCamera
                         prvObjComOper.PreviewVideo(.ExecuteObjID)
-                    Case WELDAVIKPositionSymbol.ExecuteTypes.SelectMap
+                    Case WELDAVIKPositionSymbol.ExecuteTypes.ActivateProcess
                         prvObjComOper.ExecuteProcess(.ExecuteObjID)
-                    Case WELDAVIKPositionSymbol.ExecuteTypes.Enter_Map
+                    Case WELDAVIKPositionSymbol.ExecuteTypes.SelectMap
                         'jmp to anoter map
                         Dim success As Boolean
                         ' The map is swapped between BeginUpdate and EndUpdate to batch redrawing.
@@ -275,7 +275,7 @@ Partial Public Class frmMain
     ''' and False when nothing usable is hit or an exception is reported. After an exception the
     ''' outputs keep whatever was set before it.
     ''' </summary>
-    Private Function GetWELDAVIKNodeAtPoint(ByVal MouseLocation As Point, ByRef SelectedWELDAVIKNode As WELDAVIKNode, ByRef SelectedNode As Node) As Boolean
+    Private Function GetDDSNodeAtPoint(ByVal MouseLocation As Point, ByRef SelectedWELDAVIKNode As WELDAVIKNode, ByRef SelectedNode As Node) As Boolean
         Dim FoundVisibleNode As Integer
         Dim AttachID As Long
         Dim NodeName As String = Nothing

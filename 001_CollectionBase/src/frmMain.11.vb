@@ -21,7 +21,11 @@ Partial Public Class frmMain
 
 #Region "frmMain Variables"
 
-    Private ddsModel As DDSModel
+    Private ReadOnly Property ddsModel() As DDSModel
+        Get
+            Return weldavikModel
+        End Get
+    End Property
 
 #End Region
 

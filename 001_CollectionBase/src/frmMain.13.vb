@@ -11,11 +11,11 @@ Imports System.Net.Sockets
 Partial Public Class frmMain
 
     Inherits System.Windows.Forms.Form
-    Private objTranslation As WELDAVIKTranslation
+    'Private objTranslation As WELDAVIKTranslation
 
 
-    Private weldavikErrContext As String
-    Private messageWELDAVIKErrContext As String
+    'Private weldavikErrContext As String
+    'Private messageWELDAVIKErrContext As String
 
 #Region "C.R 13-20  DIB_LostConnection"
     ''' <summary>
@@ -40,14 +40,14 @@ Partial Public Class frmMain
 #End Region
 
 #Region "Alarm Blinking - Business layer variables"
-    Private Delegate Sub ChangeSymbolSize2Delegate(ByRef Symbol As Node, ByVal NewSize As Size)
+    'Private Delegate Sub ChangeSymbolSize2Delegate(ByRef Symbol As Node, ByVal NewSize As Size)
     Private Delegate Sub BlinkNewAlarmLayerThreadDelegate()
 #End Region
 #Region "Communication must be public"
     ''' <summary>
     ''' Shared, so one flag serves every form instance and other classes.
     ''' </summary>
-    Public Shared LostConnection As Boolean
+    'Public Shared LostConnection As Boolean
 #End Region
 End Class
 #End If

@@ -27,7 +27,14 @@ Partial Public Class frmMain
 #Region "Declarations"
 
     Private ddsErrContext, messageDDSErrContext As String
-    Private selectedDDSNode As DDSNode
+    Private Property selectedDDSNode() As DDSNode
+        Get
+            Return selectedWELDAVIKNode
+        End Get
+        Set(ByVal Value As DDSNode)
+            selectedWELDAVIKNode = Value
+        End Set
+    End Property
 
 #End Region
 

@@ -11,7 +11,7 @@ Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 
-Imports Interop
+'Imports Interop
 Imports DotNetTools
 
 Imports System.Data.OleDb

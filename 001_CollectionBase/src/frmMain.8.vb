@@ -17,7 +17,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Used both as the active value of a row and to build the grid column name "dc1".
     ''' </summary>
-    Const ACTIVE_ALARM_VALUE As String = "1"
+    Const ACTIVE_ALARM_ON_VALUE As String = "1"
 
 #End Region
 
@@ -125,7 +125,7 @@ Partial Public Class frmMain
             If gridAlarms.Table.Records.Count = 1 OrElse Not IsRecordClickedByUser AndAlso AutoSelectLastAlarm Then
                 MoveToFirstGridRecord()
 
-            ElseIf Not IsRecordClickedByUser AndAlso Not AutoSelectLastAlarm AndAlso userSelectedInputID > 0 AndAlso selectedRowAlarmValue <> ACTIVE_ALARM_VALUE Then
+            ElseIf Not IsRecordClickedByUser AndAlso Not AutoSelectLastAlarm AndAlso userSelectedInputID > 0 AndAlso selectedRowAlarmValue <> ACTIVE_ALARM_ON_VALUE Then
                 FindCellTextByColumn(userSelectedInputID.ToString(), True, AlarmAnimationState)
             End If
 
@@ -397,12 +397,12 @@ Partial Public Class frmMain
 #End Region
 
 #Region "Properties"
-    Public ReadOnly Property objComOper() As WELDAVIKComOper
-        Get
-            Return prvObjComOper
-        End Get
-
-    End Property
+'    Public ReadOnly Property objComOper() As WELDAVIKComOper
+'        Get
+'            Return prvObjComOper
+'        End Get
+'
+'    End Property
     Public ReadOnly Property UserID() As Long
         Get
             Return AppUserID

@@ -141,17 +141,17 @@ Partial Public Class frmMain
                     ' Each item's Tag must be a ConstLayerTypes value. Any other Tag abandons the
                     ' whole save, so no partial profile is written.
                     Select Case CType(lstvLayers.Items(i).Tag, Long)
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Doors
+                        Case WELDAVIKLayer.LayerTypes.Doors
                             arrListFieldsNameToBeUpdated.Add("Is_Doors_Layer_Visible")
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Inputs
+                        Case WELDAVIKLayer.LayerTypes.Inputs
                             arrListFieldsNameToBeUpdated.Add("Is_Inputs_Layer_Visible")
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Outputs
+                        Case WELDAVIKLayer.LayerTypes.Outputs
                             arrListFieldsNameToBeUpdated.Add("Is_Outputs_Layer_Visible")
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Controllers
+                        Case WELDAVIKLayer.LayerTypes.Controllers
                             arrListFieldsNameToBeUpdated.Add("Is_Controllers_Layer_Visible")
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Cameras
+                        Case WELDAVIKLayer.LayerTypes.Cameras
                             arrListFieldsNameToBeUpdated.Add("Is_Cameras_Layer_Visible")
-                        Case WELDAVIKLayerDiagram.ConstLayerTypes.Networks
+                        Case WELDAVIKLayer.LayerTypes.Networks
                             arrListFieldsNameToBeUpdated.Add("Is_Networks_Layer_Visible")
                         Case Else
                             objComOper.SendErrorToAm5("0", "Layer Type Failure!", weldavikErrContext)
@@ -396,7 +396,7 @@ Partial Public Class frmMain
             diagram1.BeginUpdate()
 
             ''Do ReAssign Symbol Positions Using stored names collection
-            Dim weldavikCollection As New weldavikLibrary.WELDAVIKCollection
+            Dim weldavikCollection As New WELDAVIKCollection
             ' Symbol names are rebuilt from the database before the map reloads, so positions are
             ' reassigned from current names.
             dbSymbolNamesCollection = Nothing
@@ -453,7 +453,7 @@ Partial Public Class frmMain
                     ' Alarm attachments are built only for doors and inputs; outputs never get
                     ' them.
                     If .SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Door OrElse .SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Input Then
-                        weldavikModel.CreateWELDAVIKNodeAlarmAttachments(ddsnode1, objAttachments)
+                        weldavikModel.CreateDDSNodeAlarmAttachments(ddsnode1, objAttachments)
                         If isAlarmCurrentlyAnimated Then
                             InsertAlarmedAttachmentsIntoArrList(ddsnode1)
 

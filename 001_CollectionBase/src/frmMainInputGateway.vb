@@ -35,7 +35,7 @@ Partial Public Class frmMain
             ' The layer diagram may not be loaded yet. The map refresh and animation request still
             ' run without it.
             If Not objLayerDiagram Is Nothing Then
-                objLayerDiagram.CleanDDSLayers()
+                objLayerDiagram.CleanWELDAVIKLayers()
             End If
             AskXMLSAndAnimateSymbols()
 
