@@ -1,0 +1,181 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Diagram
+Imports Syncfusion.Windows.Forms.Diagram.Controls
+Imports Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
+Imports Syncfusion.Windows.Forms.Tools
+
+''' <summary>
+''' The symbol builder's start (frmMain.StartBuilder) on a small site made here: Site.nam/Site.ini
+''' and Param.mdb in the application folder, the site database and three palettes under
+''' Media\Palettes in the ini's DbsFolder. The error reports go through the messaging stand-in
+''' (stubs/bin): a daemon on the default port, and a host that prints what group op1 receives.
+''' </summary>
+<Collection("AppFolder")>
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
+    Private ReadOnly dbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "SymbolBuilderTests")).FullName
+    Private ReadOnly stubBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "..", "..", "..", "..", "stubs", "bin"))
+    Private ReadOnly written As New List(Of String)
+    Private daemon As Process
+
+    Public Sub New()
+        ' A daemon is started only when none answers on the port the code names.
+        If Not IsDaemonListening() Then
+            daemon = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim waited As Integer = 0
+            Do Until IsDaemonListening() OrElse waited > 5000
+                Threading.Thread.Sleep(100) : waited += 100
+            Loop
+        End If
+        Write("Site.nam", "")
+        Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
+        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql",
+            "INSERT INTO ANIMATION_GROUPS VALUES (1,'Door default',3,1,1,1,1,1,1,1,1,1,1,1,1,1);" &
+            "INSERT INTO SYMBOL_PROPERTY VALUES (1,'Door1','',1,'O','01/01/2024','Doors',1,3,1),(2,'Door1','',1,'C','01/01/2024','Doors',1,3,1);")
+        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql",
+            "INSERT INTO Multilang VALUES ('DOORS_ANIMATION','EN','frmSymbolBuilder','Door animation');" &
+            "INSERT INTO COMPONENT_ANIMATION_STATES VALUES (1,'EN',3,'Physical',1,'Open'),(2,'EN',3,'Physical',1,'Close'),(5,'EN',3,'Relay',3,'Relay on'),(6,'EN',3,'Relay',3,'Relay off');")
+        Dim palettes As String = Directory.CreateDirectory(Path.Combine(dbsFolder, "Media", "Palettes")).FullName
+        WritePalette(palettes, "Doors", "Door1_OPEN", 1L, "Door1_CLOSE", 2L)
+        WritePalette(palettes, "Attachments", "Armed", 0L)
+        WritePalette(palettes, "Miscellaneous", "Pump", 0L)
+    End Sub
+
+    Private Shared Function IsDaemonListening() As Boolean
+        Try
+            Using client As New TcpClient("127.0.0.1", 4803)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Private Sub Write(name As String, text As String)
+        Dim file As String = Path.Combine(appFolder, name)
+        System.IO.File.WriteAllText(file, text)
+        written.Add(file)
+    End Sub
+
+    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
+    Private Sub CreateDatabase(file As String, schema As String, rows As String)
+        System.IO.File.Delete(file)
+        Dim schemaFolder As String = Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "Database")
+        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using sqlite As Process = Process.Start(start)
+            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & rows)
+            sqlite.StandardInput.Close()
+            sqlite.WaitForExit()
+        End Using
+        written.Add(file)
+    End Sub
+
+    ''' <summary>A palette file as the builder saves it: a SymbolPalette through BinaryFormatter.</summary>
+    Private Shared Sub WritePalette(folder As String, name As String, ParamArray symbols As Object())
+        Dim palette As New SymbolPalette With {.Name = name}
+        For i As Integer = 0 To symbols.Length - 1 Step 2
+            palette.AppendChild(New RectangleShape With {.Name = CStr(symbols(i)), .Tag = symbols(i + 1), .Size = New SizeF(40, 60), .PinPoint = New PointF(50, 50)})
+        Next
+        Using stream As New FileStream(Path.Combine(folder, name & ".edp"), FileMode.Create)
+            Call New BinaryFormatter().Serialize(stream, palette)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each file As String In written
+            System.IO.File.Delete(file)
+        Next
+        Directory.Delete(dbsFolder, True)
+        If daemon IsNot Nothing Then
+            daemon.Kill()
+            daemon.WaitForExit()
+        End If
+    End Sub
+
+    Private Shared Function Field(Of T)(main As frmMain, name As String) As T
+        ' WithEvents fields are properties over a hidden field.
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim plain As FieldInfo = GetType(frmMain).GetField(name, flags)
+        If plain IsNot Nothing Then Return CType(plain.GetValue(main), T)
+        Return CType(GetType(frmMain).GetProperty(name, flags).GetValue(main), T)
+    End Function
+
+    <Fact>
+    Public Sub StartsWithThePalettesAndOpensAPaletteSymbolInASymbolForm()
+        Dim main As New frmMain()
+        Assert.True(main.StartBuilder("1,EN,5,operator1"))
+        Assert.Equal(5L, frmMain.UserID)
+        Assert.Equal("operator1", frmMain.UserName)
+        Assert.Equal(ConnectionState.Open, frmMain.DBConnection.State)
+        Assert.Equal(ConnectionState.Open, frmMain.uniqueConnectionParam.State)
+
+        Dim bar As PaletteGroupBar = Field(Of PaletteGroupBar)(main, "PaletteGroupBar1")
+        Dim names As New List(Of String)
+        For i As Integer = 0 To bar.PaletteCount - 1
+            names.Add(bar.GetPalette(i).Name)
+        Next
+        names.Sort()
+        Assert.Equal({"Attachments", "Doors", "Miscellaneous"}, names.ToArray())
+
+        ' The operator picks Door1_OPEN in the Doors palette and double-clicks it.
+        For i As Integer = 0 To bar.PaletteCount - 1
+            If bar.GetPalette(i).Name = "Doors" Then bar.SelectedItem = i
+        Next
+        Dim view As PaletteGroupView = CType(bar.GroupBarItems(bar.SelectedItem).Client, PaletteGroupView)
+        Dim onMouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+        onMouseDown.Invoke(view, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+        Assert.Equal("Door1_OPEN", view.SelectedNode.Name)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, New Object() {EventArgs.Empty})
+
+        Dim form As SymbolForm = Field(Of SymbolForm)(main, "activeSymbolForm")
+        Assert.NotNull(form)
+        Assert.Same(main, form.MdiParent)
+        Assert.Equal("Door1", form.FileName)
+        Assert.Equal("Door1_OPEN", form.Diagram.Model.Nodes(0).Name)
+        ' The door palette's animation groups fill the tree: one group, the default one.
+        Dim tree As TreeViewAdv = Field(Of TreeViewAdv)(main, "trvaAnimations")
+        Assert.Equal(1, tree.Nodes.Count)
+        Dim group As TreeNodeAdv = CType(tree.Nodes(0), TreeNodeAdv)
+        Assert.Equal("Door animation", group.Text)
+        Assert.True(group.Optioned)
+        form.Close()
+    End Sub
+
+    Private Shared Function TextOf(text As System.Text.StringBuilder) As String
+        SyncLock text
+            Return text.ToString()
+        End SyncLock
+    End Function
+
+    <Fact>
+    Public Sub EmptyCommandLineIsReportedToTheHostAndRejected()
+        Dim host As Process = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
+        Dim received As New System.Text.StringBuilder
+        AddHandler host.OutputDataReceived, Sub(s, e)
+                                                SyncLock received
+                                                    received.AppendLine(e.Data)
+                                                End SyncLock
+                                            End Sub
+        host.BeginOutputReadLine()
+        Try
+            Threading.Thread.Sleep(500)
+            Assert.False(New frmMain().StartBuilder(""))
+            Dim waited As Integer = 0
+            Do Until TextOf(received).Contains("No arguments accepted!") OrElse waited > 5000
+                Threading.Thread.Sleep(100) : waited += 100
+            Loop
+            Assert.Contains("<cmd>AddError</cmd>", TextOf(received))
+            Assert.Contains("No arguments accepted!", TextOf(received))
+        Finally
+            host.Kill()
+            host.WaitForExit()
+        End Try
+    End Sub
+End Class
