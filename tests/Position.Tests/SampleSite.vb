@@ -5,7 +5,7 @@ Imports Syncfusion.Windows.Forms.Diagram
 ''' A small site for the designer, made once for all tests: Site.nam, Site.ini and Param.mdb in
 ''' the program folder, and in a temporary DbsFolder the site database (schema + rows below), two
 ''' map images, the default palettes and the diagram of map 42. The messaging daemon runs beside it.
-''' Sites 1 and 2; user 5 works on site 1 (read-write), user 6 on no site.
+''' Sites 1 and 2; user 5 works on site 1 (read-write), user 8 only looks at it (read-only), user 6 has no site.
 ''' Maps: 42 "Ground floor" (site 1, default), 3 "Lobby" (site 0 = every site), 7 "Cellar" (site 1,
 ''' image missing), 9 "Other site" (site 2).
 ''' On map 42: "Door3" placed (position 100 of symbol 3) and "Door9" whose position 555 is gone.
@@ -21,9 +21,9 @@ Public Class SampleSite
 
     Private Const ROWS As String = "
 INSERT INTO SOC VALUES (1, 'Site1', 0), (2, 'Site2', 0);
-INSERT INTO ""USER"" VALUES (5, 1), (6, 1);
+INSERT INTO ""USER"" VALUES (5, 1), (6, 1), (8, 1);
 INSERT INTO AUTLVL VALUES (1, 'Operators', 1);
-INSERT INTO USERSOC VALUES (5, 1, 1);
+INSERT INTO USERSOC VALUES (5, 1, 1), (8, 1, 2);
 INSERT INTO Map (ID, Name, File, SOC, ""Default"") VALUES (42, 'Ground floor', 'ground.bmp', 1, 1),
   (3, 'Lobby', 'lobby.bmp', 0, 0), (7, 'Cellar', 'cellar.bmp', 1, 0), (9, 'Other site', 'ground.bmp', 2, 0);
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES (3, 'Door3', 'C', 'Doors', 1, 3);

@@ -28,6 +28,16 @@ Public Class StartTests
             ' Door9's position is not in the database any more, so its tag is cleared.
             Assert.Equal(100L, CLng(nodes(0).Tag))
             Assert.Null(nodes(1).Tag)
+            Assert.True(nodes(0).EditStyle.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MapOfAReadOnlySiteCannotBeEdited()
+        Using main As New frmMain("1,EN,8,guard")
+            main.Show()
+            Dim map As SymbolForm = Assert.IsType(Of SymbolForm)(Assert.Single(main.MdiChildren))
+            Assert.All(map.Diagram.Model.Nodes.Cast(Of Node)(), Sub(n) Assert.False(n.EditStyle.Enabled))
         End Using
     End Sub
 

@@ -157,6 +157,7 @@ Partial Public Class frmMain
             DDSModel.ResetTagOfNotFoundMapSymbols(MapForm.Diagram.Model)
 
             If Not IsMapWritable(MapDiagram) Then
+                MapDiagram.MapMode = DDSMapDiagram.ModeTypes.ReadOnlyMode
                 For Each MapNode As Node In MapForm.Diagram.Model.Nodes
                     MapNode.EditStyle.Enabled = False
                 Next
@@ -175,7 +176,14 @@ Partial Public Class frmMain
             objCommandLine.IsExistReadWriteScreenModeInAuthLevel(POSITION_SCREEN_ID, MapDiagram.MapMode)
     End Function
 
+    ''' <summary>A map already open is brought to the front rather than opened twice.</summary>
     Private Sub biMap_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        For Each MapForm As Form In Me.MdiChildren
+            If TypeOf MapForm Is SymbolForm AndAlso CType(MapForm, SymbolForm).MapName = CType(sender, BarItem).Text Then
+                MapForm.Activate()
+                Exit Sub
+            End If
+        Next
         OpenMap(CType(sender, BarItem).Text)
     End Sub
 
@@ -212,7 +220,7 @@ Partial Public Class frmMain
     ''' <summary>The map commands are offered only for a map the user may change.</summary>
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As System.EventArgs)
         If IsApplicationIdleSuspend Then Exit Sub
-        Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso IsMapWritable(CType(ActiveMap.Tag, DDSMapDiagram))
+        Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso CType(ActiveMap.Tag, DDSMapDiagram).MapMode = DDSMapDiagram.ModeTypes.ReadWriteMode
         pbiMapMaintenance.Enabled = IsWritable
         If Not IsWritable Then biSaveMap.Enabled = False
         If IsWritable Then biInitializeNetworksDiagram.Enabled = ActiveMap.MapName.StartsWith(DDSMapDiagram.NETWORK_DIAGRAM)
