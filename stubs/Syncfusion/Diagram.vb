@@ -848,6 +848,8 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Inherits CollectionBase
         <NonSerialized> Private _owner As Object
         Private _ownerRef As Object
+        ''' <summary>Called after each change (the diagram uses it to report selection changes).</summary>
+        <NonSerialized> Friend Notify As Action(Of CollectionExChangeType, Node)
         Public Sub New()
         End Sub
         ''' <summary>owner: the Model, Group or SymbolPalette whose children these are, or a Layer.</summary>
@@ -929,6 +931,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             End If
             ChangeStamp.Bump()
             If TypeOf o Is Model Then CType(o, Model).OnNodesChanged(CollectionExChangeType.Insert, n)
+            If Notify IsNot Nothing Then Notify(CollectionExChangeType.Insert, n)
         End Sub
         Protected Overrides Sub OnRemoveComplete(index As Integer, value As Object)
             Dim n = TryCast(value, Node)
@@ -940,6 +943,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             End If
             ChangeStamp.Bump()
             If TypeOf o Is Model Then CType(o, Model).OnNodesChanged(CollectionExChangeType.Remove, n)
+            If Notify IsNot Nothing Then Notify(CollectionExChangeType.Remove, n)
         End Sub
         Protected Overrides Sub OnClear()
             Dim o = Owner
@@ -954,6 +958,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Protected Overrides Sub OnClearComplete()
             ChangeStamp.Bump()
             If TypeOf Owner Is Model Then CType(Owner, Model).OnNodesChanged(CollectionExChangeType.Clear, Nothing)
+            If Notify IsNot Nothing Then Notify(CollectionExChangeType.Clear, Nothing)
         End Sub
     End Class
 

@@ -40,6 +40,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             AddHandler _hbar.Scroll, Sub(s, e) OnBarScroll()
             AddHandler _vbar.Scroll, Sub(s, e) OnBarScroll()
             AddHandler _timer.Tick, AddressOf OnTimerTick
+            _view.SelectionList.Notify = AddressOf OnSelectionChanged
             Model = New Model()
         End Sub
         Public Sub New(container As IContainer)
@@ -96,6 +97,17 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             If t = CollectionExChangeType.Remove AndAlso n IsNot Nothing Then _view.SelectionList.Remove(n)
             If t = CollectionExChangeType.Clear Then _view.SelectionList.Clear()
             _sink.RaiseNodeCollectionChanged(New CollectionExEventArgs With {.ChangeType = t, .Element = n})
+        End Sub
+        Private _selectionEventDepth As Integer
+        ''' <summary>Selection changes are reported through NodeCollectionChanged too.</summary>
+        Private Sub OnSelectionChanged(t As CollectionExChangeType, n As Node)
+            If _selectionEventDepth > 4 Then Return
+            _selectionEventDepth += 1
+            Try
+                _sink.RaiseNodeCollectionChanged(New CollectionExEventArgs With {.ChangeType = t, .Element = n})
+            Finally
+                _selectionEventDepth -= 1
+            End Try
         End Sub
         Friend Sub RaiseToolActivated(t As Tool)
             _sink.RaiseToolActivated(New ToolEventArgs(t))
@@ -322,6 +334,12 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         End Sub
 
         ' ---- mouse ----
+        ''' <summary>The active tool; the select tool when none is active.</summary>
+        Private ReadOnly Property CurrentTool As Tool
+            Get
+                Return If(_controller.ActiveTool, _controller.GetTool("SelectTool"))
+            End Get
+        End Property
         Private Sub TrackMouse(location As Point)
             _controller.MouseLocation = location
             _controller.NodesHit.Clear()
@@ -332,21 +350,21 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             If Not IsEditingText Then Focus() Else EndTextEdit()
             TrackMouse(e.Location)
-            If _controller.ActiveTool IsNot Nothing Then _controller.ActiveTool.OnMouseDown(ClientToModel(e.Location), e)
+            If CurrentTool IsNot Nothing Then CurrentTool.OnMouseDown(ClientToModel(e.Location), e)
             MyBase.OnMouseDown(e)
         End Sub
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             TrackMouse(e.Location)
-            If _controller.ActiveTool IsNot Nothing Then _controller.ActiveTool.OnMouseMove(ClientToModel(e.Location), e)
+            If CurrentTool IsNot Nothing Then CurrentTool.OnMouseMove(ClientToModel(e.Location), e)
             MyBase.OnMouseMove(e)
         End Sub
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
             TrackMouse(e.Location)
-            If _controller.ActiveTool IsNot Nothing Then _controller.ActiveTool.OnMouseUp(ClientToModel(e.Location), e)
+            If CurrentTool IsNot Nothing Then CurrentTool.OnMouseUp(ClientToModel(e.Location), e)
             MyBase.OnMouseUp(e)
         End Sub
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
-            If _controller.ActiveTool IsNot Nothing Then _controller.ActiveTool.OnDoubleClick(ClientToModel(_controller.MouseLocation))
+            If CurrentTool IsNot Nothing Then CurrentTool.OnDoubleClick(ClientToModel(_controller.MouseLocation))
             MyBase.OnDoubleClick(e)
         End Sub
         Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
@@ -549,11 +567,21 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         End Sub
 
         ' ---- drag and drop of palette symbols ----
+        ''' <summary>The name, or the name followed by the first number that no top-level node uses.</summary>
+        Private Function UniqueName(name As String) As String
+            If String.IsNullOrEmpty(name) OrElse _model.Nodes(name) Is Nothing Then Return name
+            Dim i = 1
+            While _model.Nodes(name & i.ToString()) IsNot Nothing
+                i += 1
+            End While
+            Return name & i.ToString()
+        End Function
         Protected Overrides Sub OnDragEnter(e As DragEventArgs)
             If e.Data IsNot Nothing AndAlso e.Data.GetDataPresent(GetType(PaletteSymbolData)) Then e.Effect = DragDropEffects.Copy
             MyBase.OnDragEnter(e)
         End Sub
         Protected Overrides Sub OnDragOver(e As DragEventArgs)
+            TrackMouse(PointToClient(New Point(e.X, e.Y)))
             If e.Data IsNot Nothing AndAlso e.Data.GetDataPresent(GetType(PaletteSymbolData)) Then e.Effect = DragDropEffects.Copy
             MyBase.OnDragOver(e)
         End Sub
@@ -565,6 +593,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
                 Dim p = ClientToModel(PointToClient(New Point(e.X, e.Y)))
                 n.PinPoint = New PointF(p.X - n.PinPointOffset.Width + n.Size.Width / 2, p.Y - n.PinPointOffset.Height + n.Size.Height / 2)
                 n.Visible = True
+                n.Name = UniqueName(n.Name)
                 _model.HistoryManager.Record()
                 _model.AppendChild(n)
                 _view.SelectionList.Clear()
