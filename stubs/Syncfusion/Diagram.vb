@@ -586,7 +586,8 @@ Namespace Syncfusion.Windows.Forms.Diagram
     ''' <summary>Lines, polylines, polygons and curves: points kept in a natural box and scaled to Size.</summary>
     <Serializable>
     Public Class PathShape
-        Inherits FilledShape
+        Inherits Node
+        Protected FillStyleValue As FillStyle
         Private _points As PointF()
         Private _natural As SizeF
         Public Property Kind As PathKind
@@ -631,8 +632,8 @@ Namespace Syncfusion.Windows.Forms.Diagram
         End Function
         Protected Friend Overrides Sub PaintLocal(g As Graphics, ls As LineStyle)
             Using path = MakePath(), p = ls.CreatePen(1)
-                If IsClosed Then
-                    Using b = FillStyle.CreateBrush()
+                If IsClosed AndAlso FillStyleValue IsNot Nothing Then
+                    Using b = FillStyleValue.CreateBrush()
                         g.FillPath(b, path)
                     End Using
                 End If
@@ -648,7 +649,31 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Protected Overrides Sub CloneParts(source As Node)
             MyBase.CloneParts(source)
             _points = CType(_points.Clone(), PointF())
+            If FillStyleValue IsNot Nothing Then FillStyleValue = FillStyleValue.Copy()
         End Sub
+        ''' <summary>Makes a polygon or closed curve (which has a fill) or an open line.</summary>
+        Public Shared Function Create(kind As PathKind, points As PointF()) As PathShape
+            If kind = PathKind.Polygon OrElse kind = PathKind.ClosedCurve Then Return New ClosedPathShape(kind, points)
+            Return New PathShape(kind, points)
+        End Function
+    End Class
+
+    ''' <summary>A polygon or closed curve: a path shape with a fill.</summary>
+    <Serializable>
+    Public Class ClosedPathShape
+        Inherits PathShape
+        Public Sub New()
+            FillStyleValue = New FillStyle
+        End Sub
+        Public Sub New(kind As PathKind, points As PointF())
+            MyBase.New(kind, points)
+            FillStyleValue = New FillStyle
+        End Sub
+        Public ReadOnly Property FillStyle As FillStyle
+            Get
+                Return FillStyleValue
+            End Get
+        End Property
     End Class
 
     ''' <summary>A picture; a missing picture draws as a blank placeholder.</summary>

@@ -655,7 +655,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             _points.Clear()
             Diagram.Invalidate()
             If pts.Length < 2 Then Return
-            InsertNode(New PathShape(_kind, pts))
+            InsertNode(PathShape.Create(_kind, pts))
         End Sub
         Protected Friend Overrides Sub DrawFeedback(g As Graphics)
             If _points.Count = 0 Then Return
