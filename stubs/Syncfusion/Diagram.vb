@@ -758,13 +758,51 @@ Namespace Syncfusion.Windows.Forms.Diagram
                 Return _nodes
             End Get
         End Property
-        ''' <summary>Adds a node given in the group's own coordinates.</summary>
+        ''' <summary>Adds a node placed in the group's parent coordinates (as on the diagram); the group grows to hold it.</summary>
         Public Function AppendChild(n As Node) As Integer
-            If n Is Nothing Then Return -1
+            If n Is Nothing OrElse _nodes.Contains(n) Then Return -1
+            If n._parent IsNot Nothing Then CType(n._parent, Group).Nodes.Remove(n)
+            If _nodes.Count = 0 Then
+                Dim r = BoundsInParent(n)
+                Dim first = _nodes.Add(n)
+                n.Offset(-r.X, -r.Y)
+                _natural = r.Size
+                SetFrame(r)
+                Return first
+            End If
+            Dim sx = ScaleX(), sy = ScaleY()
+            Using m = GetChildTransform()
+                If m.IsInvertible Then
+                    m.Invert()
+                    Dim pts = {n.PinPoint}
+                    m.TransformPoints(pts)
+                    n.PinPoint = pts(0)
+                End If
+            End Using
+            If sx <> 0 AndAlso sy <> 0 Then n.Size = New SizeF(n.Size.Width / Math.Abs(sx), n.Size.Height / Math.Abs(sy))
+            n.RotationAngle -= RotationAngle
             Dim i = _nodes.Add(n)
-            FitToChildren()
+            Grow()
             Return i
         End Function
+        Private Function ScaleX() As Single
+            Return If(_natural.Width = 0, 1.0F, Size.Width / _natural.Width)
+        End Function
+        Private Function ScaleY() As Single
+            Return If(_natural.Height = 0, 1.0F, Size.Height / _natural.Height)
+        End Function
+        ''' <summary>Widens the group's box when children reach outside it, keeping the children where they are.</summary>
+        Private Sub Grow()
+            Dim r = BoundsInParent(_nodes(0))
+            For Each c As Node In _nodes : r = RectangleF.Union(r, BoundsInParent(c)) : Next
+            If r.X >= 0 AndAlso r.Y >= 0 AndAlso r.Right <= _natural.Width AndAlso r.Bottom <= _natural.Height Then Return
+            Dim nr = RectangleF.Union(r, New RectangleF(0, 0, _natural.Width, _natural.Height))
+            Dim sx = ScaleX(), sy = ScaleY()
+            Dim f = Frame
+            For Each c As Node In _nodes : c.Offset(-nr.X, -nr.Y) : Next
+            _natural = nr.Size
+            SetFrame(New RectangleF(f.X + nr.X * sx, f.Y + nr.Y * sy, nr.Width * sx, nr.Height * sy))
+        End Sub
         ''' <summary>Builds the group from nodes given in parent coordinates.</summary>
         Friend Sub Build(children As IEnumerable(Of Node))
             Dim list = children.ToList()
@@ -788,21 +826,6 @@ Namespace Syncfusion.Windows.Forms.Diagram
                 Return BoundsOf(pts)
             End Using
         End Function
-        ''' <summary>Recomputes the natural box after children were added in group coordinates.</summary>
-        Friend Sub FitToChildren()
-            If _nodes.Count = 0 Then Return
-            Dim r = BoundsInParent(_nodes(0))
-            For Each c As Node In _nodes : r = RectangleF.Union(r, BoundsInParent(c)) : Next
-            If r.X <> 0 OrElse r.Y <> 0 Then
-                For Each c As Node In _nodes : c.Offset(-r.X, -r.Y) : Next
-            End If
-            Dim wasEmpty = Size.IsEmpty
-            _natural = r.Size
-            If wasEmpty Then
-                Size = r.Size
-                PinPoint = New PointF(r.X + r.Width / 2, r.Y + r.Height / 2)
-            End If
-        End Sub
         ''' <summary>Transform from the children's coordinates to the group's parent coordinates.</summary>
         Friend Function GetChildTransform() As Matrix
             Dim m = GetLocalTransform()
