@@ -24,6 +24,8 @@ Public Class StartTests
     Private ReadOnly stubBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "..", "..", "..", "..", "stubs", "bin"))
     Private ReadOnly written As New List(Of String)
     Private daemon As Process
+    Private ReadOnly host As Process
+    Private ReadOnly received As New System.Text.StringBuilder
 
     Public Sub New()
         ' A daemon is started only when none answers on the port the code names.
@@ -34,6 +36,14 @@ Public Class StartTests
                 Threading.Thread.Sleep(100) : waited += 100
             Loop
         End If
+        host = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
+        AddHandler host.OutputDataReceived, Sub(s, e)
+                                                SyncLock received
+                                                    received.AppendLine(e.Data)
+                                                End SyncLock
+                                            End Sub
+        host.BeginOutputReadLine()
+        Threading.Thread.Sleep(300)
         Write("Site.nam", "")
         Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
         CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql",
@@ -93,6 +103,8 @@ Public Class StartTests
             System.IO.File.Delete(file)
         Next
         Directory.Delete(dbsFolder, True)
+        host.Kill()
+        host.WaitForExit()
         If daemon IsNot Nothing Then
             daemon.Kill()
             daemon.WaitForExit()
@@ -145,37 +157,25 @@ Public Class StartTests
         Dim group As TreeNodeAdv = CType(tree.Nodes(0), TreeNodeAdv)
         Assert.Equal("Door animation", group.Text)
         Assert.True(group.Optioned)
+        Assert.DoesNotContain("Fatal Error", Reports())
         form.Close()
     End Sub
 
-    Private Shared Function TextOf(text As System.Text.StringBuilder) As String
-        SyncLock text
-            Return text.ToString()
+    ''' <summary>What the host received so far, after a moment for the last report to arrive.</summary>
+    Private Function Reports() As String
+        Threading.Thread.Sleep(500)
+        SyncLock received
+            Return received.ToString()
         End SyncLock
     End Function
 
     <Fact>
     Public Sub EmptyCommandLineIsReportedToTheHostAndRejected()
-        Dim host As Process = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
-        Dim received As New System.Text.StringBuilder
-        AddHandler host.OutputDataReceived, Sub(s, e)
-                                                SyncLock received
-                                                    received.AppendLine(e.Data)
-                                                End SyncLock
-                                            End Sub
-        host.BeginOutputReadLine()
-        Try
-            Threading.Thread.Sleep(500)
-            Assert.False(New frmMain().StartBuilder(""))
-            Dim waited As Integer = 0
-            Do Until TextOf(received).Contains("No arguments accepted!") OrElse waited > 5000
-                Threading.Thread.Sleep(100) : waited += 100
-            Loop
-            Assert.Contains("<cmd>AddError</cmd>", TextOf(received))
-            Assert.Contains("No arguments accepted!", TextOf(received))
-        Finally
-            host.Kill()
-            host.WaitForExit()
-        End Try
+        Assert.False(New frmMain().StartBuilder(""))
+        Dim waited As Integer = 0
+        Do Until Reports().Contains("No arguments accepted!") OrElse waited > 5000
+            waited += 500
+        Loop
+        Assert.Contains("<cmd>AddError</cmd><param><query><ErrNum>0</ErrNum><ErrDescription>No arguments accepted!</ErrDescription>", Reports())
     End Sub
 End Class
