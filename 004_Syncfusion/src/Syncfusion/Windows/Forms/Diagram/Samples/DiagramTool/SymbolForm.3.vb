@@ -36,6 +36,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 			Try
 				' Each handler appends its method name to this prefix to form the error context.
 				messageWELDAVIKErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
+				messageDDSErrContext = messageWELDAVIKErrContext
 				' The reporting service is taken before InitializeComponent so that a failure in
 				' the designer code can still be reported.
 				objComOper = frmMain.objComOper
