@@ -598,8 +598,29 @@ Namespace Syncfusion.Windows.Forms.Tools
             End Set
         End Property
         Public Property BackColor As Color
+            Get
+                Return Header.BackColor
+            End Get
+            Set(value As Color)
+                Header.BackColor = value
+            End Set
+        End Property
         Public Property ForeColor As Color
+            Get
+                Return Header.ForeColor
+            End Get
+            Set(value As Color)
+                Header.ForeColor = value
+            End Set
+        End Property
         Public Property Font As Font
+            Get
+                Return Header.Font
+            End Get
+            Set(value As Font)
+                If value IsNot Nothing Then Header.Font = value
+            End Set
+        End Property
         Public Property Icon As Icon
     End Class
     Public Class ColorGroup

@@ -211,11 +211,19 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             End Get
             Set(value As String)
                 _value = value
-                For Each v In Views
-                    If TypeOf v Is ToolStripControlHost AndAlso CType(v, ToolStripControlHost).Text <> value Then CType(v, ToolStripControlHost).Text = value
-                Next
+                ShowValue()
             End Set
         End Property
+        ' Takes the value the user gave in a box, without writing it back to the boxes.
+        Friend Sub SetValueFromView(value As String)
+            _value = value
+        End Sub
+        ' Puts the value into the boxes made for this item.
+        Friend Overridable Sub ShowValue()
+            For Each v In Views
+                If TypeOf v Is ToolStripControlHost AndAlso CType(v, ToolStripControlHost).Text <> _value Then CType(v, ToolStripControlHost).Text = _value
+            Next
+        End Sub
         Public Property Value As String
             Get
                 Return TextBoxValue
@@ -267,30 +275,39 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             If _listBox IsNot Nothing Then Return _listBox.Items.Cast(Of Object)().ToArray()
             Return ChoiceList.Cast(Of Object)().ToArray()
         End Function
+        Private _filling As Boolean
+        ' Lists the choices in a box and shows the value (selecting it when it is one of them).
+        Private Sub Fill(c As ToolStripComboBox)
+            _filling = True
+            Try
+                c.Items.Clear()
+                c.Items.AddRange(Choices())
+                If c.DropDownStyle = ComboBoxStyle.DropDownList Then
+                    c.SelectedIndex = c.Items.IndexOf(If(TextBoxValue, ""))
+                Else
+                    c.Text = TextBoxValue
+                End If
+            Finally
+                _filling = False
+            End Try
+        End Sub
+        Friend Overrides Sub ShowValue()
+            For Each v In Views
+                If TypeOf v Is ToolStripComboBox Then Fill(CType(v, ToolStripComboBox))
+            Next
+        End Sub
         Friend Overrides Function CreateView(inMenu As Boolean) As ToolStripItem
             Dim c As New ToolStripComboBox()
             c.DropDownStyle = If(Editable, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList)
             If MinWidth > 0 Then c.Width = MinWidth
             If MaxDropDownItems > 0 Then c.MaxDropDownItems = MaxDropDownItems
-            Dim filling = False
-            Dim fill = Sub()
-                           filling = True
-                           c.Items.Clear()
-                           c.Items.AddRange(Choices())
-                           If c.DropDownStyle = ComboBoxStyle.DropDownList Then
-                               c.SelectedIndex = c.Items.IndexOf(TextBoxValue)
-                           Else
-                               c.Text = TextBoxValue
-                           End If
-                           filling = False
-                       End Sub
-            fill()
+            Fill(c)
             AddHandler c.DropDown, Sub(s, e)
                                        RaiseBeforePopupItemPaint()
-                                       fill()
+                                       Fill(c)
                                    End Sub
             AddHandler c.SelectedIndexChanged, Sub(s, e)
-                                                   If filling OrElse c.SelectedIndex < 0 Then Return
+                                                   If _filling OrElse c.SelectedIndex < 0 Then Return
                                                    Choose(c.SelectedIndex, CStr(c.SelectedItem.ToString()))
                                                End Sub
             AddHandler c.KeyDown, Sub(s, e)
@@ -305,7 +322,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         End Function
         ''' <summary>The user picked or typed a value.</summary>
         Private Sub Choose(index As Integer, value As String)
-            TextBoxValue = value
+            SetValueFromView(value)
             RaiseEvent TextBoxValueChange(Me, New TextBoxValueChangeEventArgs(value))
             If _listBox IsNot Nothing AndAlso index >= 0 AndAlso index < _listBox.Items.Count Then
                 If Not _listBox.IsHandleCreated Then _listBox.CreateControl()
