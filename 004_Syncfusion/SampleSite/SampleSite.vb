@@ -6,7 +6,7 @@ Imports Syncfusion.Windows.Forms.Diagram
 ''' saves them) of the sample site into the folder given on the command line. The Tag of a symbol
 ''' is its SYMBOL_PROPERTY row (site.sql); 0 for a symbol with no row.
 ''' </summary>
-Module SampleSite
+Public Module SampleSite
 
     Sub Main(ByVal args() As String)
         Dim folder As String = args(0)

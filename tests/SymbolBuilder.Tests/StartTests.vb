@@ -1,19 +1,17 @@
-Imports System.Drawing
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Reflection
-Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Windows.Forms
-Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Diagram.Controls
 Imports Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 Imports Syncfusion.Windows.Forms.Tools
 
 ''' <summary>
-''' The symbol builder's start (frmMain.StartBuilder) on a small site made here: Site.nam/Site.ini
-''' and Param.mdb in the application folder, the site database and three palettes under
-''' Media\Palettes in the ini's DbsFolder. The error reports go through the messaging stand-in
-''' (stubs/bin): a daemon on the default port, and a host that prints what group op1 receives.
+''' The symbol builder's start (frmMain.StartBuilder) on the sample site of start.sh: Site.nam,
+''' Site.ini and Param.mdb in the application folder, the site database and the palettes
+''' (004_Syncfusion/SampleSite) under Media\Palettes in the ini's DbsFolder. The error reports go
+''' through the messaging stand-in (stubs/bin): a daemon on the default port, and a host that
+''' prints what group op1 receives.
 ''' </summary>
 <Collection("AppFolder")>
 Public Class StartTests
@@ -46,16 +44,9 @@ Public Class StartTests
         Threading.Thread.Sleep(300)
         Write("Site.nam", "")
         Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
-        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql",
-            "INSERT INTO ANIMATION_GROUPS VALUES (1,'Door default',3,1,1,1,1,1,1,1,1,1,1,1,1,1);" &
-            "INSERT INTO SYMBOL_PROPERTY VALUES (1,'Door1','',1,'O','01/01/2024','Doors',1,3,1),(2,'Door1','',1,'C','01/01/2024','Doors',1,3,1);")
-        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql",
-            "INSERT INTO Multilang VALUES ('DOORS_ANIMATION','EN','frmSymbolBuilder','Door animation');" &
-            "INSERT INTO COMPONENT_ANIMATION_STATES VALUES (1,'EN',3,'Physical',1,'Open'),(2,'EN',3,'Physical',1,'Close'),(5,'EN',3,'Relay',3,'Relay on'),(6,'EN',3,'Relay',3,'Relay off');")
-        Dim palettes As String = Directory.CreateDirectory(Path.Combine(dbsFolder, "Media", "Palettes")).FullName
-        WritePalette(palettes, "Doors", "Door1_OPEN", 1L, "Door1_CLOSE", 2L)
-        WritePalette(palettes, "Attachments", "Armed", 0L)
-        WritePalette(palettes, "Miscellaneous", "Pump", 0L)
+        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", "site.sql")
+        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", "param.sql")
+        SampleSite.Main(New String() {Directory.CreateDirectory(Path.Combine(dbsFolder, "Media", "Palettes")).FullName})
     End Sub
 
     Private Shared Function IsDaemonListening() As Boolean
@@ -74,28 +65,17 @@ Public Class StartTests
         written.Add(file)
     End Sub
 
-    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
+    ''' <summary>sqlite3 file &lt; 001's schema, followed by the sample site's rows.</summary>
     Private Sub CreateDatabase(file As String, schema As String, rows As String)
         System.IO.File.Delete(file)
         Dim schemaFolder As String = Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "Database")
         Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
         Using sqlite As Process = Process.Start(start)
-            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & rows)
+            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & System.IO.File.ReadAllText(Path.Combine(schemaFolder, "..", "SampleSite", rows)))
             sqlite.StandardInput.Close()
             sqlite.WaitForExit()
         End Using
         written.Add(file)
-    End Sub
-
-    ''' <summary>A palette file as the builder saves it: a SymbolPalette through BinaryFormatter.</summary>
-    Private Shared Sub WritePalette(folder As String, name As String, ParamArray symbols As Object())
-        Dim palette As New SymbolPalette With {.Name = name}
-        For i As Integer = 0 To symbols.Length - 1 Step 2
-            palette.AppendChild(New RectangleShape With {.Name = CStr(symbols(i)), .Tag = symbols(i + 1), .Size = New SizeF(40, 60), .PinPoint = New PointF(50, 50)})
-        Next
-        Using stream As New FileStream(Path.Combine(folder, name & ".edp"), FileMode.Create)
-            Call New BinaryFormatter().Serialize(stream, palette)
-        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -134,7 +114,7 @@ Public Class StartTests
             names.Add(bar.GetPalette(i).Name)
         Next
         names.Sort()
-        Assert.Equal({"Attachments", "Doors", "Miscellaneous"}, names.ToArray())
+        Assert.Equal({"Attachments", "Doors", "Inputs", "Miscellaneous", "Outputs"}, names.ToArray())
 
         ' The operator picks Door1_OPEN in the Doors palette and double-clicks it.
         For i As Integer = 0 To bar.PaletteCount - 1
@@ -157,6 +137,9 @@ Public Class StartTests
         Dim group As TreeNodeAdv = CType(tree.Nodes(0), TreeNodeAdv)
         Assert.Equal("Door animation", group.Text)
         Assert.True(group.Optioned)
+        Dim physical As TreeNodeAdv = CType(group.Nodes(0), TreeNodeAdv)
+        Assert.Equal("Physical", physical.Text)
+        Assert.Equal("Closed", CType(physical.Nodes(1), TreeNodeAdv).Text)
         Assert.DoesNotContain("Fatal Error", Reports())
         form.Close()
     End Sub
