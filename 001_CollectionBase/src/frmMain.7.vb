@@ -336,7 +336,7 @@ Partial Public Class frmMain
                 diagram1.Model.BackgroundStyle.Type = FillStyleType.Texture
                 ' Clamp draws the map image once rather than tiling it across the diagram.
                 diagram1.Model.BackgroundStyle.TextureWrapMode = Drawing2D.WrapMode.Clamp
-                diagram1.Model.BackgroundStyle.Texture = Image.FromFile(MapName)
+                diagram1.Model.BackgroundStyle.Texture = Image.FromFile(MapName.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Catch exFile As System.Exception
                 objComOper.SendErrorToAm5(Marshal.GetHRForException(exFile).ToString, _
                                                      "Fatal Error:Map file not exists!" & exFile.Message, _
@@ -485,7 +485,7 @@ Partial Public Class frmMain
                 End If
 
                 ' The map image is loaded here so its height and width can size the diagram model.
-                PictureBox1.Load(objMapDiagram.FullMapFileName)
+                PictureBox1.Load(objMapDiagram.FullMapFileName.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
                 objMapDiagram.OptimizeMapSize(diagram1.Model, PictureBox1.Height, PictureBox1.Width)
 

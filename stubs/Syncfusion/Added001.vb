@@ -21,3 +21,25 @@ Namespace Syncfusion.Windows.Forms.Diagram
     End Class
 
 End Namespace
+
+Namespace Syncfusion.Windows.Forms.Tools
+
+    Partial Public Class GradientLabel
+        Private _border3D As Border3DStyle = Border3DStyle.Flat
+        ''' <summary>The label's border is a 3D border, drawn on the sides BorderSides names (all when none).</summary>
+        Public Shadows Property BorderStyle As Border3DStyle
+            Get
+                Return _border3D
+            End Get
+            Set(value As Border3DStyle)
+                _border3D = value
+                Invalidate()
+            End Set
+        End Property
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, _border3D, If(BorderSides = 0, Border3DSide.All, BorderSides))
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,65 @@
+-- Sample site (stands in for the host's configuration): one site, one operator, two maps with their
+-- doors, inputs, outputs, controller, camera and action, and the symbols placed on the maps.
+-- Inserted after 001_CollectionBase/src/Database/Site.sql; setup.sh adds the PC row of this machine.
+
+-- the site; its messaging group io_1 is managed by PC 1
+INSERT INTO SOC (ID, Name, ManagedBy) VALUES (1, 'Main site', 1);
+
+-- operator 5: level 1, which may use every screen, read-write on site 1
+INSERT INTO AUTLVL (ID, Name, AllScreen) VALUES (1, 'Operators', 1);
+INSERT INTO AUTSCN (Authlvl, Menu, Mode) VALUES (1, '24', 1);
+INSERT INTO "USER" (ID, "Level") VALUES (5, 1);
+INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (5, 1, 1);
+
+-- maps: pictures under Media/Maps, diagrams <ID>.edd beside them (made by MakeSite)
+INSERT INTO Map (ID, Name, File, SOC, "Default") VALUES (1, 'Ground floor', 'ground.png', 1, 1);
+INSERT INTO Map (ID, Name, File, SOC, "Default") VALUES (2, 'First floor', 'first.png', 1, 0);
+
+INSERT INTO Controller (ID, Name, SOC, ID_NET, Address, Active, PollingOK) VALUES (1, 'Controller 1', 1, 1, 1, 1, 1);
+INSERT INTO Network (ID, Name, SOC) VALUES (1, 'Network 1', 1);
+INSERT INTO Input (ID, Name, SOC, Num, Controller, Actual_mode, Instruction) VALUES
+  (1, 'Front door contact', 1, 1, 1, 1, 'Check the front door'),
+  (2, 'Back door contact', 1, 2, 1, 1, 'Check the back door'),
+  (3, 'PIR hall', 1, 3, 1, 1, 'Send the guard to the hall'),
+  (4, 'Window office', 1, 4, 1, 1, 'Close the office window');
+INSERT INTO Output (ID, Name, SOC, Num, Controller) VALUES
+  (1, 'Front door lock', 1, 1, 1),
+  (2, 'Back door lock', 1, 2, 1),
+  (3, 'Siren', 1, 3, 1);
+INSERT INTO Reader (ID, Name, SOC, DOOR_Contact, Adr_Relay1) VALUES
+  (1, 'Front door', 1, 1, 1),
+  (2, 'Back door', 1, 2, 2);
+INSERT INTO Camera (ID, Name, SOC) VALUES (1, 'Hall camera', 1);
+INSERT INTO Action (ID, Name, SOC, Type, Des1, Des2, Des4) VALUES (1, 'Lights on', 1, 1, '', '', '');
+INSERT INTO Process (ID, Name, SOC) VALUES (1, 'Lock down', 1);
+
+-- every input armed all day, every day
+INSERT INTO DLYPRG (ID, Start1, End1) VALUES (1, '00:00:00', '23:59:59');
+INSERT INTO WP (ID, DLP1, DLP2, DLP3, DLP4, DLP5, DLP6, DLP7, DLP8) VALUES (1, 1, 1, 1, 1, 1, 1, 1, 1);
+INSERT INTO ehp (ID, active) VALUES (1, 1);
+INSERT INTO Alarm (Input, WP, ehp, Instr_DSP) VALUES (1, 1, 1, ''), (2, 1, 1, ''), (3, 1, 1, ''), (4, 1, 1, '');
+
+-- palette symbols (Symbol_Type_ID: 2 free, 3 door, 4 input, 5 output, 6 controller, 7 camera, 10 map)
+INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
+  (1, 'Door', 'N', 'Doors', 1, 3),
+  (2, 'Input', 'N', 'Inputs', 1, 4),
+  (3, 'Output', 'N', 'Outputs', 1, 5),
+  (4, 'Controller', 'N', 'Attachments', 1, 6),
+  (5, 'Camera', 'N', 'Attachments', 1, 7),
+  (6, 'Action', 'N', 'Attachments', 1, 2),
+  (7, 'MapLink', 'N', 'Attachments', 1, 10);
+
+-- symbols placed on the maps; MakeSite draws a node for each row, named Symbol_Positioned_Name and
+-- tagged with Symbol_Position_Tag_ID
+INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
+    Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
+  (1, 1, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Front door'),
+  (2, 1, 2, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Back door'),
+  (3, 2, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'PIR hall'),
+  (4, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Window office'),
+  (5, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Siren'),
+  (6, 4, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Controller 1'),
+  (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Hall camera'),
+  (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Lights on'),
+  (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'First floor'),
+  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Window office');
