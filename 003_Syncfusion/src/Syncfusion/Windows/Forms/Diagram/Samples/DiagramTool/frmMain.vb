@@ -142,6 +142,7 @@ Partial Public Class frmMain
             MapForm.MdiParent = Me
             MapForm.MapName = MapName
             MapForm.Tag = MapDiagram
+            MapForm.WindowState = FormWindowState.Maximized
             ' Shown first: its Load builds the DDSModel that the tag check below reports through.
             MapForm.Show()
 
