@@ -259,14 +259,15 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                     MsgBox(objTranslation.INSERT_ANOTHER_NAME, MsgBoxStyle.Exclamation, objTranslation.RENAME_SYMBOL_TITLE)
                     Exit Sub
                 End If
-                objSymbol.OldName = objSymbol.Name
+                Dim OldName As String = objSymbol.Name
+                objSymbol.OldName = OldName
                 objSymbol.Name = dlgRename.NewName
                 Dim UpdatedSymbolID As Long
                 If objSymbol.Tag <> 0 Then objSymbol.UpdateSymbolInDB(UpdatedSymbolID)
                 ' The palette nodes of the symbol (both variants of an open/close pair) take the name.
                 For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
-                    If objSymbol.OldName IsNot Nothing AndAlso PaletteNode.Name.StartsWith(objSymbol.OldName) Then
-                        PaletteNode.Name = objSymbol.Name & PaletteNode.Name.Substring(objSymbol.OldName.Length)
+                    If PaletteNode.Name = OldName OrElse (objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(OldName & "_")) Then
+                        PaletteNode.Name = objSymbol.Name & PaletteNode.Name.Substring(OldName.Length)
                     End If
                 Next
                 If activeSymbolForm IsNot Nothing Then activeSymbolForm.FileName = objSymbol.Name
