@@ -12,8 +12,9 @@ INSERT INTO "USER" (ID, "Level") VALUES (5, 1);
 INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (5, 1, 1);
 
 -- maps: pictures under Media/Maps, diagrams <ID>.edd beside them (made by MakeSite)
-INSERT INTO Map (ID, Name, File, SOC, "Default") VALUES (1, 'Ground floor', 'ground.png', 1, 1);
-INSERT INTO Map (ID, Name, File, SOC, "Default") VALUES (2, 'First floor', 'first.png', 1, 0);
+INSERT INTO Map (ID, Name, File, SOC, "Default", Diagram_Magnification, Overview_Top, Overview_Left, Overview_Width, Overview_Height)
+  VALUES (1, 'Ground floor', 'ground.png', 1, 1, 100, 5, 5, 800, 600),
+         (2, 'First floor', 'first.png', 1, 0, 100, 5, 5, 800, 600);
 
 INSERT INTO Controller (ID, Name, SOC, ID_NET, Address, Active, PollingOK) VALUES (1, 'Controller 1', 1, 1, 1, 1, 1);
 INSERT INTO Network (ID, Name, SOC) VALUES (1, 'Network 1', 1);
@@ -39,27 +40,28 @@ INSERT INTO WP (ID, DLP1, DLP2, DLP3, DLP4, DLP5, DLP6, DLP7, DLP8) VALUES (1, 1
 INSERT INTO ehp (ID, active) VALUES (1, 1);
 INSERT INTO Alarm (Input, WP, ehp, Instr_DSP) VALUES (1, 1, 1, ''), (2, 1, 1, ''), (3, 1, 1, ''), (4, 1, 1, '');
 
--- palette symbols (Symbol_Type_ID: 2 free, 3 door, 4 input, 5 output, 6 controller, 7 camera, 10 map)
+-- palette symbols (Symbol_Type_ID: 2 free, 3 door, 4 input, 5 output, 6 controller, 7 camera, 10 map);
+-- a door, input or output is placed as its <Name>_CLOSE symbol, and <Name>_OPEN shows over it when open
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
   (1, 'Door', 'N', 'Doors', 1, 3),
   (2, 'Input', 'N', 'Inputs', 1, 4),
   (3, 'Output', 'N', 'Outputs', 1, 5),
-  (4, 'Controller', 'N', 'Attachments', 1, 6),
-  (5, 'Camera', 'N', 'Attachments', 1, 7),
+  (4, 'Controller', 'N', 'Controllers', 1, 6),
+  (5, 'Camera', 'N', 'Cameras', 1, 7),
   (6, 'Action', 'N', 'Attachments', 1, 2),
-  (7, 'MapLink', 'N', 'Attachments', 1, 10);
+  (7, 'MapLink', 'N', 'Maps', 1, 10);
 
 -- symbols placed on the maps; MakeSite draws a node for each row, named Symbol_Positioned_Name and
--- tagged with Symbol_Position_Tag_ID
+-- tagged with Symbol_Position_Tag_ID (the components' names come from their tables)
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (1, 1, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Front door'),
-  (2, 1, 2, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Back door'),
-  (3, 2, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'PIR hall'),
-  (4, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Window office'),
-  (5, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Siren'),
+  (1, 1, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#1)'),
+  (2, 1, 2, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#2)'),
+  (3, 2, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#3)'),
+  (4, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#4)'),
+  (5, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Output_CLOSE(#5)'),
   (6, 4, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Controller 1'),
   (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Hall camera'),
   (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Lights on'),
   (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'First floor'),
-  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Window office');
+  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)');

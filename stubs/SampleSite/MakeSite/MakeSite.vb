@@ -50,9 +50,10 @@ Module MakeSite
             Shape("NotActive", "ellipse", Color.Gray, 0, 0, 8, 8), Shape("Controller", "rect", Color.SteelBlue, 0, 0, 40, 30),
             Shape("Camera", "rect", Color.Plum, 0, 0, 30, 20), Shape("Action", "ellipse", Color.Gold, 0, 0, 30, 30),
             Shape("MapLink", "rect", Color.LightSkyBlue, 0, 0, 60, 24))
-        SavePalette(palettes, "Doors", Shape("Door", "rect", Color.SaddleBrown, 0, 0, 40, 12))
-        SavePalette(palettes, "Inputs", Shape("Input", "ellipse", Color.MediumSeaGreen, 0, 0, 24, 24))
-        SavePalette(palettes, "Outputs", Shape("Output", "rect", Color.Coral, 0, 0, 24, 24))
+        ' Doors, inputs and outputs: the closed symbol that is placed, and the open one shown over it.
+        SavePalette(palettes, "Doors", Shape("Door_CLOSE", "rect", Color.SaddleBrown, 0, 0, 40, 12), Shape("Door_OPEN", "rect", Color.Orange, 0, 0, 40, 12))
+        SavePalette(palettes, "Inputs", Shape("Input_CLOSE", "ellipse", Color.MediumSeaGreen, 0, 0, 24, 24), Shape("Input_OPEN", "ellipse", Color.Tomato, 0, 0, 24, 24))
+        SavePalette(palettes, "Outputs", Shape("Output_CLOSE", "rect", Color.Coral, 0, 0, 24, 24), Shape("Output_OPEN", "rect", Color.Yellow, 0, 0, 24, 24))
 
         SavePicture(Path.Combine(maps, "ground.png"), Color.Beige, 800, 600)
         SavePicture(Path.Combine(maps, "first.png"), Color.Lavender, 800, 600)
@@ -72,7 +73,9 @@ Module MakeSite
                               "JOIN SYMBOL_PROPERTY s ON s.Symbol_Tag_ID = p.Symbol_Tag_ID ORDER BY p.Symbol_Position_Tag_ID"
             Dim r = cmd.ExecuteReader(), i = 0
             While r.Read()
-                Dim n = CType(look(CStr(r("Name"))).Clone(), Node)
+                Dim name = CStr(r("Name"))
+                If look.ContainsKey(name & "_CLOSE") Then name &= "_CLOSE"
+                Dim n = CType(look(name).Clone(), Node)
                 n.Name = CStr(r("Symbol_Positioned_Name"))
                 n.Tag = CLng(r("Symbol_Position_Tag_ID"))
                 n.PinPoint = New PointF(120 + (i Mod 4) * 170, 120 + (i \ 4) * 150)
