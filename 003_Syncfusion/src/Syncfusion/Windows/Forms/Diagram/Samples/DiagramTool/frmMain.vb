@@ -220,6 +220,10 @@ Partial Public Class frmMain
 
     ''' <summary>The map commands are offered only for a map the user may change.</summary>
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As System.EventArgs)
+        If IsDisposed Then
+            RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
+            Exit Sub
+        End If
         If IsApplicationIdleSuspend Then Exit Sub
         Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso CType(ActiveMap.Tag, DDSMapDiagram).MapMode = DDSMapDiagram.ModeTypes.ReadWriteMode
         pbiMapMaintenance.Enabled = IsWritable
