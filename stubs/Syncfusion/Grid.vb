@@ -598,6 +598,9 @@ Namespace Syncfusion.Windows.Forms.Grid.Grouping
             Controls.Add(_tableControl)
             Controls.Add(_caption)
             AddHandler _tableControl.SelectionChanged, AddressOf OnGridSelectionChanged
+            AddHandler _table.CurrentChanged, Sub(r)
+                                                  If Not _tableControl.UserSelecting AndAlso r IsNot Nothing Then SelectRow(_table.Records.IndexOf(r))
+                                              End Sub
             AddHandler _tableControl.ColumnHeaderMouseClick, AddressOf OnHeaderClick
             For Each c As DataGridViewColumn In _tableControl.Columns
                 c.SortMode = DataGridViewColumnSortMode.Programmatic
