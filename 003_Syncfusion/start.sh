@@ -4,7 +4,8 @@
 # The sample site (stubs/SampleSite/setup.sh) is laid anew beside the program, which its Site.ini
 # takes as DbsFolder. The command line is the one the site's programs take,
 # "<application>,<language>,<user ID>,<user name>" (default 1,EN,5,operator1: read-write on site 1).
-# A messaging daemon (stubs/bin) is started unless one runs; error reports go to it.
+# A messaging daemon (stubs/bin) is started unless one runs (and stopped with the program); error
+# reports go to it.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
@@ -19,6 +20,7 @@ printf 'DbsFolder=%s\r\nDBType=1\r\nLanguage=EN\r\nMultiSite=0\r\nFontName=DejaV
 if ! (exec 3<>/dev/tcp/127.0.0.1/4803) 2>/dev/null; then
     mkdir -p out
     stubs/bin/spread-daemon > out/003-spread-daemon.log 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
     sleep 0.3
 fi
-exec mono "$app/Position.exe" "${1:-1,EN,5,operator1}"
+mono "$app/Position.exe" "${1:-1,EN,5,operator1}"
