@@ -1,0 +1,99 @@
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Drawing
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+
+''' <summary>
+''' Runs ActiveAlarms.exe as the operator starts it: a copy of its build folder with the sample site
+''' (stubs/SampleSite/setup.sh) and the log flag, the messaging daemon on a free port and the host
+''' stand-in serving the sample alarms. Host holds what the host stand-in printed.
+''' </summary>
+Public NotInheritable Class SampleSiteRun
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = FindRoot()
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "activealarms-" & Guid.NewGuid().ToString("N"))
+    Public Program As Process
+    Private ReadOnly helpers As New List(Of Process)
+    Private ReadOnly hostOut As New StringBuilder
+
+    Private Shared Function FindRoot() As String
+        Dim d = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until File.Exists(Path.Combine(d.FullName, "All.sln"))
+            d = d.Parent
+        Loop
+        Return d.FullName
+    End Function
+
+    Private Shared Function Start(file As String, args As String, dir As String, env As Dictionary(Of String, String)) As Process
+        Dim si As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .WorkingDirectory = dir, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        For Each kv In env : si.EnvironmentVariables(kv.Key) = kv.Value : Next
+        Return Process.Start(si)
+    End Function
+
+    Public Sub New(commandLine As String)
+        Directory.CreateDirectory(Folder)
+        For Each f In Directory.GetFiles(Path.Combine(Root, "001_CollectionBase", "src", "bin", "Debug"))
+            File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+        Next
+        Dim setup = Start("bash", """" & Path.Combine(Root, "stubs", "SampleSite", "setup.sh") & """ """ & Folder & """", Root, New Dictionary(Of String, String))
+        setup.StandardOutput.ReadToEnd() : setup.WaitForExit()
+        File.WriteAllText(Path.Combine(Folder, "PleaseWiteToLandeVelLogFile.txt"), "")
+        Directory.CreateDirectory(Path.Combine(Folder, "AME"))
+
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start() : Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port : listener.Stop()
+        Dim env As New Dictionary(Of String, String) From {{"MONO_IOMAP", "all"}, {"TSPD_DAEMON", port & "@127.0.0.1"}}
+        Dim bin = Path.Combine(Root, "stubs", "bin"), site = Path.Combine(Root, "stubs", "SampleSite")
+        helpers.Add(Start(Path.Combine(bin, "spread-daemon"), "-p " & port & " -a 127.0.0.1", Folder, env))
+        Threading.Thread.Sleep(500)
+        Dim standin = Start(Path.Combine(bin, "host-standin"), String.Format("-d {0}@127.0.0.1 -g op1 -a ""{1}/alarms.xml"" -i ""{1}/io.xml"" -m ""{1}/modes.xml""", port, site), Folder, env)
+        AddHandler standin.OutputDataReceived, Sub(s, e)
+                                                SyncLock hostOut
+                                                    hostOut.AppendLine(e.Data)
+                                                End SyncLock
+                                            End Sub
+        standin.BeginOutputReadLine()
+        helpers.Add(standin)
+        WaitFor(Function() Host.Contains("joined op1"), 10)
+        Program = Start("mono", "ActiveAlarms.exe " & commandLine, Folder, env)
+    End Sub
+
+    Public ReadOnly Property Host As String
+        Get
+            SyncLock hostOut : Return hostOut.ToString() : End SyncLock
+        End Get
+    End Property
+
+    Public Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > until Then Return False
+            Threading.Thread.Sleep(250)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>How many pixels of the screen have the colour (every second pixel each way).</summary>
+    Public Shared Function PixelsOf(color As Color) As Integer
+        Dim size = Windows.Forms.Screen.PrimaryScreen.Bounds.Size, n = 0
+        Using b As New Bitmap(size.Width, size.Height), g = Graphics.FromImage(b)
+            g.CopyFromScreen(0, 0, 0, 0, size)
+            For x = 0 To size.Width - 1 Step 2
+                For y = 0 To size.Height - 1 Step 2
+                    If b.GetPixel(x, y).ToArgb() = color.ToArgb() Then n += 1
+                Next
+            Next
+        End Using
+        Return n
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p In {Program}.Concat(helpers)
+            If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill() : p.WaitForExit(5000)
+        Next
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
