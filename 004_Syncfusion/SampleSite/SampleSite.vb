@@ -19,6 +19,8 @@ Public Module SampleSite
         Next
         WritePalette(folder, "Attachments", overlays.ToArray())
         WritePalette(folder, "Miscellaneous", Lamp("Pump", 0, Color.LightBlue))
+        ' A user palette: one symbol, not an open/close pair.
+        WritePalette(folder, "Lamps", Lamp("Lamp", 10000, Color.Orange))
     End Sub
 
     Private Sub WritePalette(ByVal folder As String, ByVal name As String, ByVal ParamArray symbols() As Node)

@@ -1,5 +1,5 @@
 -- Rows of the sample site's Param.mdb, after 001's Database/Param.sql (start.sh): the symbol
--- builder's captions and the door animation states (AnimationStatusID 1 physical, 2 armed,
+-- builder's captions and the door, input and output animation states (AnimationStatusID 1 physical, 2 armed,
 -- 3 relay, 4 alarm; AnimationStatusName and Caption are the keys the builder translates).
 INSERT INTO Multilang VALUES
   ('DOORS_ANIMATION', 'EN', 'frmSymbolBuilder', 'Door animation'),
@@ -29,4 +29,9 @@ INSERT INTO COMPONENT_ANIMATION_STATES VALUES
   (5, 'EN', 3, 'Relay Status', 3, 'Relay On'), (6, 'EN', 3, 'Relay Status', 3, 'Relay Off'),
   (7, 'EN', 3, 'Relay Status', 3, 'Relay Always Open'), (8, 'EN', 3, 'Relay Status', 3, 'Relay Always Closed'),
   (9, 'EN', 3, 'Alarm Status', 4, 'New Alarm Forced'), (10, 'EN', 3, 'Alarm Status', 4, 'New Alarm Left Open Too Long'),
-  (11, 'EN', 3, 'Alarm Status', 4, 'Acknowledge'), (12, 'EN', 3, 'Alarm Status', 4, 'Confirmed');
+  (11, 'EN', 3, 'Alarm Status', 4, 'Acknowledge'), (12, 'EN', 3, 'Alarm Status', 4, 'Confirmed'),
+  (1, 'EN', 4, 'Physical Status', 1, 'Open'), (2, 'EN', 4, 'Physical Status', 1, 'Close'),
+  (3, 'EN', 4, 'Armed Status', 2, 'Armed'), (4, 'EN', 4, 'Armed Status', 2, 'Not Armed'),
+  (9, 'EN', 4, 'Alarm Status', 4, 'New Alarm Forced'), (10, 'EN', 4, 'Alarm Status', 4, 'New Alarm Left Open Too Long'),
+  (11, 'EN', 4, 'Alarm Status', 4, 'Acknowledge'), (12, 'EN', 4, 'Alarm Status', 4, 'Confirmed'),
+  (1, 'EN', 5, 'Physical Status', 1, 'Open'), (2, 'EN', 5, 'Physical Status', 1, 'Close');

@@ -359,6 +359,7 @@ Public Class DDSPalette
             If (savedPaletteDlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
                 Return False
             End If
+            If Not IsASystemPaletteSelected() Then prvSelectedPalette.Name = savedPaletteDlg.txtPaletteName.Text
 
             Return WriteSelectedPaletteToDisk()
         Catch ex As Exception
@@ -430,7 +431,7 @@ Public Class DDSPalette
             ' changes the target file.
             paletteFullPath = PaletteFolderPath & prvSelectedPalette.Name & "." & EDP
 
-            paletteFilestream = New FileStream(paletteFullPath, FileMode.OpenOrCreate, FileAccess.Write)
+            paletteFilestream = New FileStream(paletteFullPath, FileMode.Create, FileAccess.Write)
             paletteBinaryFormater = New BinaryFormatter
 
             ' BinaryFormatter writes the whole object graph of the palette, so every node and

@@ -112,6 +112,8 @@ Public Class WELDAVIKDoorAnimationGroup
                 If RelayOffNode.Optioned Then
                     Return WELDAVIKDoorAppendSymbol.RelayAnimationStates.RelayOff
                 End If
+                If RelayAlwaysOpenNode.Optioned Then Return WELDAVIKDoorAppendSymbol.RelayAnimationStates.AlwaysOpen
+                If RelayAlwaysClosedNode.Optioned Then Return WELDAVIKDoorAppendSymbol.RelayAnimationStates.AlwaysClosed
                 Return WELDAVIKDoorAppendSymbol.RelayAnimationStates.RelayOff
             Catch ex As Exception
                 weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -516,7 +518,7 @@ Public Class WELDAVIKDoorAnimationGroup
             tnPhysicalNode.ShowOptionButton = False
             Dim objDDSDB As DDSDB = New DDSDB
             tnRelayNode.ShowOptionButton = False
-            tnRelayNode.ShowOptionButton = False
+            tnArmedNode.ShowOptionButton = False
             tnAlarmNode.ShowOptionButton = False
             Dim PreStateVariable As AnimationStates = AnimationStates.NoState
             Dim PreAnimationStatus As String = Nothing
@@ -581,14 +583,13 @@ Public Class WELDAVIKDoorAnimationGroup
                                         tnPhysicalNode.Text = PreAnimationStatus
                                         tnPhysicalNode.Expand()
                                         trvaNode.Nodes.Add(tnPhysicalNode)
-                                    ' The armed header gets its text and is disabled, but it is
-                                    ' never added to the group node. Its states therefore stay out
-                                    ' of the visible tree, while SetNode still records ArmedNode
-                                    ' and NotArmedNode.
+                                    ' The armed header is added collapsed and disabled; its
+                                    ' states are chosen once it is expanded.
                                     Case AnimationStates.ArmedState
                                         tnArmedNode.Text = PreAnimationStatus
                                         tnArmedNode.Expanded = False
                                         tnArmedNode.Enabled = False
+                                        trvaNode.Nodes.Add(tnArmedNode)
                                     Case AnimationStates.RelayState
                                         tnRelayNode.Text = PreAnimationStatus
                                         tnRelayNode.Expand()

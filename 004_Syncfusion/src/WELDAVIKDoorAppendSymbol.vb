@@ -714,8 +714,8 @@ Public Class WELDAVIKDoorAppendSymbol
             SizeOfAttach.Height = HeightAttach
             SizeOfAttach.Width = WidthAttach
 
-            prvArmedAttachSymbol.Size = SizeOfAttach
             If Not prvArmedAttachSymbol Is Nothing Then
+                prvArmedAttachSymbol.Size = SizeOfAttach
                 Dim measureUnit As Syncfusion.Windows.Forms.Diagram.MeasureUnits = MeasureUnits.Coordinates
                 CType(prvArmedAttachSymbol, IUnitIndependent).SetPinPoint(PinPointAttach, measureUnit)
                 prvArmedAttachSymbol.EnableCentralPort = True
@@ -810,7 +810,7 @@ Public Class WELDAVIKDoorAppendSymbol
         Try
             RelayAlwaysClosedAttachSymbol = objAttachmentPalette.GetSymbolByName(RELAY_ALWAYS_CLOSED)
             SizeOfAttach = GetSizeOfAttach(RelayAlwaysClosedAttachSymbol, 0.6)
-            prvRelayAlwaysOpenOriginalSize = RelayAlwaysClosedAttachSymbol.Size
+            prvRelayAlwaysClosedOriginalSize = RelayAlwaysClosedAttachSymbol.Size
             RelayAlwaysClosedAttachSymbol.Size = SizeOfAttach
             PinPointAttach = prvSelectedNode.PinPoint
             SetPinPointOfAttach(RelayAlwaysClosedAttachSymbol, PinPointAttach)
@@ -830,8 +830,8 @@ Public Class WELDAVIKDoorAppendSymbol
             SizeOfAttach.Height = HeightAttach
             SizeOfAttach.Width = WidthAttach
 
-            prvRelayAlwaysOpenAttachSymbol.Size = SizeOfAttach
             If Not prvRelayAlwaysOpenAttachSymbol Is Nothing Then
+                prvRelayAlwaysOpenAttachSymbol.Size = SizeOfAttach
                 Dim measureUnit As Syncfusion.Windows.Forms.Diagram.MeasureUnits = MeasureUnits.Coordinates
                 CType(prvRelayAlwaysOpenAttachSymbol, IUnitIndependent).SetPinPoint(PinPointAttach, measureUnit)
                 prvRelayAlwaysOpenAttachSymbol.EnableCentralPort = True
@@ -852,7 +852,7 @@ Public Class WELDAVIKDoorAppendSymbol
 
             RelayAlwaysClosedAttachSymbol = objAttachmentPalette.GetSymbolByName(RELAY_ALWAYS_CLOSED)
             SizeOfAttach = GetSizeOfAttach(RelayAlwaysClosedAttachSymbol, 0.6)
-            prvRelayAlwaysOpenOriginalSize = RelayAlwaysClosedAttachSymbol.Size
+            prvRelayAlwaysClosedOriginalSize = RelayAlwaysClosedAttachSymbol.Size
             RelayAlwaysClosedAttachSymbol.Size = SizeOfAttach
 
             PinPointAttach = prvSelectedNode.PinPoint()

@@ -14,7 +14,7 @@ Imports Syncfusion.Windows.Forms.Tools
 ''' prints what group op1 receives.
 ''' </summary>
 <Collection("AppFolder")>
-Public Class StartTests
+Partial Public Class StartTests
     Implements IDisposable
 
     Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
@@ -114,7 +114,7 @@ Public Class StartTests
             names.Add(bar.GetPalette(i).Name)
         Next
         names.Sort()
-        Assert.Equal({"Attachments", "Doors", "Inputs", "Miscellaneous", "Outputs"}, names.ToArray())
+        Assert.Equal({"Attachments", "Doors", "Inputs", "Lamps", "Miscellaneous", "Outputs"}, names.ToArray())
 
         ' The operator picks Door1_OPEN in the Doors palette and double-clicks it.
         For i As Integer = 0 To bar.PaletteCount - 1
@@ -144,11 +144,14 @@ Public Class StartTests
         form.Close()
     End Sub
 
-    ''' <summary>What the host received so far, after a moment for the last report to arrive.</summary>
+    ''' <summary>
+    ''' The builder's reports the host received so far (other programs may report to the same
+    ''' daemon), after a moment for the last report to arrive.
+    ''' </summary>
     Private Function Reports() As String
         Threading.Thread.Sleep(500)
         SyncLock received
-            Return received.ToString()
+            Return String.Join(vbLf, received.ToString().Split(CChar(vbLf)).Where(Function(line) line.Contains("SymbolBuilder_")))
         End SyncLock
     End Function
 

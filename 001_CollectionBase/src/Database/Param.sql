@@ -9,4 +9,4 @@ CREATE INDEX Multilang_key ON Multilang(Field, Lang, Screen);
 CREATE TABLE COMPONENT_ANIMATION_STATES (
   ID INTEGER, Lang TEXT COLLATE NOCASE, Symbol_Type_ID INTEGER,
   AnimationStatusName TEXT COLLATE NOCASE, AnimationStatusID INTEGER, Caption TEXT,
-  PRIMARY KEY (ID, Lang));
+  PRIMARY KEY (ID, Symbol_Type_ID, Lang));

@@ -30,11 +30,12 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Private objPalette As DDSPalette
         Private objSymbol As DDSSymbol
         Private objAnimationGroup As DDSDoorAnimationGroup
+        Private objAppendSymbol As DDSDoorAppendSymbol
         Private activeSymbolForm As SymbolForm
 
         Friend WithEvents mainFrameBarManager1 As MainFrameBarManager
         Friend WithEvents barSymbols As Bar
-        Friend WithEvents biOpenSymbol, biNewSymbol, biRenameSymbol, biSavePalette, biRemoveSymbol As BarItem
+        Friend WithEvents biOpenSymbol, biNewSymbol, biRenameSymbol, biSavePalette, biRemoveSymbol, biSwitchOpenClose As BarItem
         Friend WithEvents PaletteGroupBar1 As PaletteGroupBar
         Friend WithEvents trvaAnimations As TreeViewAdv
         Private pnlRight As Panel
@@ -52,10 +53,11 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
             Me.biRenameSymbol = New BarItem With {.Text = "Rename", .ID = "Rename"}
             Me.biSavePalette = New BarItem With {.Text = "Save", .ID = "Save"}
             Me.biRemoveSymbol = New BarItem With {.Text = "Remove", .ID = "Remove"}
+            Me.biSwitchOpenClose = New BarItem With {.Text = "Open/Close", .ID = "OpenClose"}
             Me.barSymbols.BarName = "Symbols"
             Me.barSymbols.Caption = "Symbols"
             Me.barSymbols.BarStyle = BarStyle.Visible Or BarStyle.DrawDragBorder
-            Me.barSymbols.Items.AddRange(New BarItem() {Me.biOpenSymbol, Me.biNewSymbol, Me.biRenameSymbol, Me.biSavePalette, Me.biRemoveSymbol})
+            Me.barSymbols.Items.AddRange(New BarItem() {Me.biOpenSymbol, Me.biNewSymbol, Me.biRenameSymbol, Me.biSavePalette, Me.biRemoveSymbol, Me.biSwitchOpenClose})
             Me.barSymbols.Manager = Me.mainFrameBarManager1
             Me.mainFrameBarManager1.Bars.Add(Me.barSymbols)
             Me.mainFrameBarManager1.Items.AddRange(Me.barSymbols.Items)
@@ -221,6 +223,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 If activeSymbolForm IsNot Nothing Then activeSymbolForm.Close()
                 activeSymbolForm = New SymbolForm(objTranslation, objSymbol)
                 activeSymbolForm.MdiParent = Me
+                AddHandler activeSymbolForm.FormClosed, AddressOf SymbolForm_FormClosed
                 If SymbolNode IsNot Nothing Then activeSymbolForm.Diagram.Model.AppendChild(SymbolNode)
                 activeSymbolForm.FileName = objSymbol.Name
                 activeSymbolForm.Show()
@@ -354,6 +357,88 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
             Catch ex As Exception
                 objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Shows the other variant of an open/close pair (Door1_OPEN and Door1_CLOSE) in the form;
+        ''' a symbol that is not one of a pair is reported (SwitchOpenCloseType) and stays.
+        ''' </summary>
+        Private Sub biSwitchOpenClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles biSwitchOpenClose.Click
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If objSymbol Is Nothing Then Exit Sub
+                Dim OldType As DDSSymbol.OpenCloseSymbolTypes = objSymbol.OpenCloseType
+                objSymbol.SwitchOpenCloseType()
+                If objSymbol.OpenCloseType = OldType Then Exit Sub
+                Dim SymbolNode As Node = objPalette.GetSymbolByName(objSymbol.GetFullName())
+                If SymbolNode Is Nothing Then Exit Sub
+                objSymbol.SetSelectedNode(SymbolNode, objPalette.SelectedPalette.Nodes.IndexOf(SymbolNode), objPalette, objSymbol.OpenCloseType)
+                OpenSymbolForm(CType(SymbolNode.Clone(), Node))
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Choosing a state in the animation tree previews the open symbol in the states optioned:
+        ''' its nodes are locked (Preview), the open or close variant is shown and the overlays of
+        ''' the Attachments palette are appended, sized from it; a relay turned on pulses in size
+        ''' and an alarm frame blinks.
+        ''' </summary>
+        Private Sub trvaAnimations_NodeMouseClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles trvaAnimations.NodeMouseClick
+            Try
+                ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+                If objAnimationGroup Is Nothing OrElse activeSymbolForm Is Nothing Then Exit Sub
+                objAnimationGroup.ValidateOptions()
+                RestoreAttachmentSizes()
+                objSymbol.State = DDSSymbol.SymbolStates.Preview
+                Dim objAttachmentPalette As New DDSPalette(objPalette.GetPaletteByName(DDSPalette.ATTACHMENTS, PaletteGroupBar1))
+                Dim SymbolNode As Node = activeSymbolForm.Diagram.Model.Nodes(0)
+                Select Case objPalette.Name
+                    Case DDSPalette.DOORS
+                        objAppendSymbol = New DDSDoorAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, objAnimationGroup.RelayState, objAnimationGroup.AlarmState, objAttachmentPalette, objPalette)
+                    Case DDSPalette.INPUTS
+                        objAppendSymbol = New DDSInputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, objAnimationGroup.AlarmState, objAttachmentPalette, objPalette)
+                    Case Else
+                        objAppendSymbol = New DDSOutputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, DDSDoorAppendSymbol.ArmedAnimationStates.NoArm, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, DDSDoorAppendSymbol.AlarmAnimationStates.NoAlarm, objAttachmentPalette, objPalette)
+                End Select
+                objAppendSymbol.PrepareAttachSymbolForAnimationState()
+                objAppendSymbol.AnimateByAppending()
+                If objAppendSymbol.RelayAnimationState = DDSDoorAppendSymbol.RelayAnimationStates.RelayOn Then
+                    objAppendSymbol.BlinkBySizeChanging(objAppendSymbol.prvRelayOnAttachSymbol, 2, 5, 1, 0)
+                End If
+                If objAppendSymbol.AlarmAnimationState = DDSDoorAppendSymbol.AlarmAnimationStates.Forced OrElse objAppendSymbol.AlarmAnimationState = DDSDoorAppendSymbol.AlarmAnimationStates.LeftOpenTooLong Then
+                    objAppendSymbol.BlinkByVisibleInvisible(2, 1)
+                End If
+            Catch ex As Exception
+                objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' The relay overlay of the last preview (a node of the Attachments palette) gets back the
+        ''' size it has in the palette.
+        ''' </summary>
+        Private Sub RestoreAttachmentSizes()
+            If objAppendSymbol Is Nothing Then Exit Sub
+            Select Case objAppendSymbol.RelayAnimationState
+                Case DDSDoorAppendSymbol.RelayAnimationStates.RelayOn
+                    objAppendSymbol.SetOriginalRelaysSize()
+                Case DDSDoorAppendSymbol.RelayAnimationStates.AlwaysOpen
+                    objAppendSymbol.SetOriginalRelayAlwaysOpenSizes()
+                Case DDSDoorAppendSymbol.RelayAnimationStates.AlwaysClosed
+                    objAppendSymbol.SetOriginalRelayAlwaysClosedSizes()
+            End Select
+            objAppendSymbol = Nothing
+        End Sub
+
+        ''' <summary>The animation tree of the symbol goes with its form.</summary>
+        Private Sub SymbolForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+            RestoreAttachmentSizes()
+            trvaAnimations.Nodes.Clear()
+            objAnimationGroup = Nothing
+            If objSymbol IsNot Nothing AndAlso objSymbol.State = DDSSymbol.SymbolStates.Preview Then objSymbol.State = DDSSymbol.SymbolStates.IdleNodeSelected
+            If sender Is activeSymbolForm Then activeSymbolForm = Nothing
         End Sub
 
         Private Sub frmMain_MdiChildActivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.MdiChildActivate
