@@ -2,12 +2,13 @@
 # Starts the alarm monitor on the sample site under the current display ($DISPLAY): the messaging
 # daemon, the host stand-in serving alarms.xml / io.xml / modes.xml, then ActiveAlarms as operator 5
 # (read-write, every right) with the command line AUTH,LANG,USERID,USERNAME. Stops the two helpers
-# when the program ends. Build first (bash build.sh --no-test). SPREAD_PORT (default 4803, as Site.ini
-# says) moves the daemon elsewhere, through the client library's TSPD_DAEMON.
+# when the program ends. Builds first when ActiveAlarms.exe is missing. SPREAD_PORT (default 4803,
+# as Site.ini says) moves the daemon elsewhere, through the client library's TSPD_DAEMON.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
 exe=$root/001_CollectionBase/src/bin/Debug
+[ -f "$exe/ActiveAlarms.exe" ] || bash "$root/build.sh" --no-test
 bash "$here/setup.sh" "$exe"
 port=${SPREAD_PORT:-4803}
 export MONO_IOMAP=all LANG=C.UTF-8 TSPD_DAEMON=$port@127.0.0.1
