@@ -465,7 +465,7 @@ Public MustInherit Class DDSPositionSymbol
                 ' False with no row inserted.
                 If Not objDDSDB.InsertNewSymbolPosition(ObjSymbol.Tag, ComponentID, IsDisplayAlways, ZoomLevelFrom, _
                                                         ZoomLevelTo, DBExecuteType, ExecuteObjID, _
-                                                        CLng(System.IO.Path.GetFileNameWithoutExtension(DiagramName)), DateString, SOC, 1, SymbolPositionedName, outSymbolPositionID) Then Return False
+                                                        CLng(System.IO.Path.GetFileNameWithoutExtension(DiagramName)), DateString, MapSOC, 1, SymbolPositionedName, outSymbolPositionID) Then Return False
 
                 ' From here on the instance refers to the new row, so later updates and deletes by
                 ' position tag reach it.

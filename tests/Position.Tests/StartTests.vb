@@ -9,6 +9,7 @@ Public Class StartTests
 
     Public Sub New(site As SampleSite)
         Me.site = site
+        site.Reset()
     End Sub
 
     <Fact>
@@ -16,7 +17,7 @@ Public Class StartTests
         Using main As New frmMain("1,EN,5,operator1")
             main.Show()
             ' "Cellar" has no image file and "Other site" belongs to site 2.
-            Assert.Equal(New Object() {"Ground floor", "Lobby"}, main.objMapDiagram.MapsList.ToArray())
+            Assert.Equal(New Object() {"Ground floor", "Lobby", "NetworkDiagram"}, main.objMapDiagram.MapsList.ToArray())
             Assert.Equal(DDSPalette.arrDefaultDisplayedPalettes.Length, main.Controls.OfType(Of PaletteGroupBar)().Single().PaletteCount)
 
             Dim map As SymbolForm = Assert.IsType(Of SymbolForm)(Assert.Single(main.MdiChildren))

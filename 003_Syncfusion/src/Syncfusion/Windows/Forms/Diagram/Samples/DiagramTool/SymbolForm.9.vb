@@ -270,6 +270,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                                     'Quit the enumeration loop
                                     If myResult <> DialogResult.Yes Then  'New behaviour
                                         objModel.ShouldNotRemove = True
+                                        Me.Diagram.Controller.View.SelectionList.Clear() ' the diagram then has nothing to delete
                                         objModel.ShouldRemoveWithoutChecking = False
                                         Exit Sub ' 'Quit this sub If the uniform answer is making so
                                     End If

@@ -195,7 +195,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Called by a map window when a symbol is deleted: its position row goes (and, for a symbol
-    ''' made on the fly, its symbol row), then the map file is saved.
+    ''' made on the fly, its symbol row), and the map file is saved without its deleted nodes.
     ''' </summary>
     Public Shared Sub RemoveSymbolAndSaveDiagramFile(ByVal ObjPositionSymbol As DDSPositionSymbol)
         Try
@@ -205,10 +205,15 @@ Partial Public Class frmMain
                     DDSPositionSymbol.RemoveSymbolFromSymbolPropertyTable(.SymbolTagID)
                 End If
             End With
-            If ActiveMap IsNot Nothing Then ActiveMap.SaveDiagramFile(CType(ActiveMap.Tag, DDSMapDiagram).MapFolderPath)
+            ' Saved once the map's Delete key has removed the nodes (the map window is still going through its selection).
+            If ActiveMap IsNot Nothing Then ActiveMap.BeginInvoke(New MethodInvoker(AddressOf SaveActiveMap))
         Catch ex As Exception
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, "frmMain_RemoveSymbolAndSaveDiagramFile")
         End Try
+    End Sub
+
+    Private Shared Sub SaveActiveMap()
+        ActiveMap.SaveDiagramFile(CType(ActiveMap.Tag, DDSMapDiagram).MapFolderPath)
     End Sub
 
     Private Sub frmMain_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
@@ -227,7 +232,8 @@ Partial Public Class frmMain
         If IsApplicationIdleSuspend Then Exit Sub
         Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso CType(ActiveMap.Tag, DDSMapDiagram).MapMode = DDSMapDiagram.ModeTypes.ReadWriteMode
         pbiMapMaintenance.Enabled = IsWritable
-        If Not IsWritable Then biSaveMap.Enabled = False
+        ' A changed map may be saved.
+        biSaveMap.Enabled = IsWritable AndAlso (biSaveMap.Enabled OrElse ActiveMap.Diagram.Model.Modified)
         If IsWritable Then biInitializeNetworksDiagram.Enabled = ActiveMap.MapName.StartsWith(DDSMapDiagram.NETWORK_DIAGRAM)
     End Sub
 #End Region
