@@ -27,9 +27,9 @@ INSERT INTO Output (ID, Name, SOC, Num, Controller) VALUES
   (1, 'Front door lock', 1, 1, 1),
   (2, 'Back door lock', 1, 2, 1),
   (3, 'Siren', 1, 3, 1);
-INSERT INTO Reader (ID, Name, SOC, DOOR_Contact, Adr_Relay1) VALUES
-  (1, 'Front door', 1, 1, 1),
-  (2, 'Back door', 1, 2, 2);
+INSERT INTO Reader (ID, Name, SOC, Num, Controller, DOOR_Contact, Adr_Relay1) VALUES
+  (1, 'Front door', 1, 1, 1, 1, 1),
+  (2, 'Back door', 1, 2, 1, 2, 2);
 INSERT INTO Camera (ID, Name, SOC) VALUES (1, 'Hall camera', 1);
 INSERT INTO Action (ID, Name, SOC, Type, Des1, Des2, Des4) VALUES (1, 'Lights on', 1, 1, '', '', '');
 INSERT INTO Process (ID, Name, SOC) VALUES (1, 'Lock down', 1);

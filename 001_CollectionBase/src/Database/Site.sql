@@ -75,7 +75,7 @@ CREATE TABLE Map (
   Overview_Height INTEGER, Overview_Width INTEGER
 );
 CREATE TABLE Reader (ID INTEGER PRIMARY KEY, Name TEXT COLLATE NOCASE, SOC INTEGER,
-  DOOR_Contact INTEGER, Adr_Relay1 INTEGER);
+  Num INTEGER, Controller INTEGER, DOOR_Contact INTEGER, Adr_Relay1 INTEGER);
 CREATE TABLE Input (ID INTEGER PRIMARY KEY, Name TEXT COLLATE NOCASE, SOC INTEGER,
   Num INTEGER, Controller INTEGER, Actual_mode INTEGER,
   Instruction TEXT);                 -- optional column; if absent Alarm.Instr_DSP is used
