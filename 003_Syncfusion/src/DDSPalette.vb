@@ -405,6 +405,7 @@ Public Class DDSPalette
             If ans <> DialogResult.OK Then
                 Return False
             End If
+            prvSelectedPalette.Name = SavePalForm.txtPaletteName.Text
             Return WriteSelectedPaletteToDisk()
         Catch ex As Exception
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString(), _

@@ -36,10 +36,11 @@ INSERT INTO Network (ID, Name, SOC) VALUES (1, 'Net1', 1);
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always, Execute_Type, Map_ID, SOC, Symbol_Positioned_Name, Diagram_Update_Date_Time)
   VALUES (100, 3, 17, 1, 'NOTHING_CHECKED', 42, 1, 'Door3', '2024-12-15 10:30:00');
 "
-    ''' <summary>The two colour items' captions, and the picker's caption for a fill colour, which differs from its item's.</summary>
+    ''' <summary>The two colour items' captions, the picker's caption for a fill colour (which differs from its item's) and three dash styles.</summary>
     Private Const PARAM_ROWS As String = "
 INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'), ('FILL_COLOR', 'EN', 'frmPosition', 'Fill colour'),
-  ('biLineColor', 'EN', 'frmPosition', 'Line Color'), ('LINE_COLOR', 'EN', 'frmPosition', 'Line Color');
+  ('biLineColor', 'EN', 'frmPosition', 'Line Color'), ('LINE_COLOR', 'EN', 'frmPosition', 'Line Color'),
+  ('SOLID_DASH_STYLE', 'EN', 'frmPosition', 'Solid'), ('DASH_DASH_STYLE', 'EN', 'frmPosition', 'Dash'), ('DOT_DASH_STYLE', 'EN', 'frmPosition', 'Dot');
 "
 
     Public Sub New()
@@ -55,6 +56,7 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
 
     ''' <summary>The site database, map images, palettes and map 42's diagram as first made (for a test that changes them).</summary>
     Public Sub Reset()
+        If Samples.DiagramTool.frmMain.DBConnection IsNot Nothing Then Samples.DiagramTool.frmMain.DBConnection.Close()
         CreateDatabase(Path.Combine(DbsFolder, "Site.mdb"), "Site.sql", ROWS)
 
         Dim maps As String = Directory.CreateDirectory(Path.Combine(DbsFolder, "Media", "Maps")).FullName

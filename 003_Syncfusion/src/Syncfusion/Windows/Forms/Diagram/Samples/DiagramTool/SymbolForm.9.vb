@@ -53,7 +53,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                         ' the node has a FillStyle. In every other case the color goes to the line
                         ' whenever a LineStyle exists, including a fill request on a node without
                         ' FillStyle.
-                        If strSenderType = objTranslation.FILL_COLOR AndAlso Not objectProperties("FillStyle") Is Nothing Then 'Is it FillStyle color set or LineStyle value set?
+                        If strSenderType = objTranslation.BI_FILL_COLOR AndAlso Not objectProperties("FillStyle") Is Nothing Then 'Is it FillStyle color set or LineStyle value set?
                             tempObj = objectProperties("FillStyle").GetValue(selectedNode) 'get FillStyle object data
                             DirectCast(tempObj, FillStyle).Color = ColorPickerUIAdv1.SelectedItem.Color 'set picked color 
                         ElseIf Not objectProperties("LineStyle") Is Nothing Then

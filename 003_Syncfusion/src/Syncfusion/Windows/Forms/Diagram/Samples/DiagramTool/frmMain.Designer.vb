@@ -16,6 +16,8 @@ Partial Public Class frmMain
     Friend WithEvents biNewLibrary As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
     Friend WithEvents biSaveLibrary As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
     Friend WithEvents biCloseLibrary As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
+    Friend WithEvents pbiOpenLibrary As Syncfusion.Windows.Forms.Tools.XPMenus.ParentBarItem
+    Friend WithEvents biAddToLibrary As Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
     Friend WithEvents PaletteGroupBar1 As Syncfusion.Windows.Forms.Diagram.Controls.PaletteGroupBar
     Friend WithEvents propertyEditor1 As Syncfusion.Windows.Forms.Diagram.Controls.PropertyEditor
 
@@ -34,6 +36,8 @@ Partial Public Class frmMain
         Me.biNewLibrary = New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
         Me.biSaveLibrary = New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
         Me.biCloseLibrary = New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
+        Me.pbiOpenLibrary = New Syncfusion.Windows.Forms.Tools.XPMenus.ParentBarItem
+        Me.biAddToLibrary = New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem
         Me.PaletteGroupBar1 = New Syncfusion.Windows.Forms.Diagram.Controls.PaletteGroupBar(Me.components)
         Me.propertyEditor1 = New Syncfusion.Windows.Forms.Diagram.Controls.PropertyEditor(Me.components)
         CType(Me.mainFrameBarManager1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -46,7 +50,7 @@ Partial Public Class frmMain
         Me.mainFrameBarManager1.Categories.Add("MainMenu")
         Me.mainFrameBarManager1.EnableCustomizing = False
         Me.mainFrameBarManager1.Form = Me
-        Me.mainFrameBarManager1.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.pbiOpenMap, Me.biSaveMap, Me.pbiMapMaintenance, Me.biUnallocateAllSymbols, Me.biUnallocateSelectedSymbols, Me.biRemoveAllSymbols, Me.biInitializeNetworksDiagram, Me.pbiLibrary, Me.biNewLibrary, Me.biSaveLibrary, Me.biCloseLibrary})
+        Me.mainFrameBarManager1.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.pbiOpenMap, Me.biSaveMap, Me.pbiMapMaintenance, Me.biUnallocateAllSymbols, Me.biUnallocateSelectedSymbols, Me.biRemoveAllSymbols, Me.biInitializeNetworksDiagram, Me.pbiLibrary, Me.biNewLibrary, Me.biSaveLibrary, Me.biCloseLibrary, Me.pbiOpenLibrary, Me.biAddToLibrary})
         '
         'mainBar
         '
@@ -75,11 +79,13 @@ Partial Public Class frmMain
         '
         'pbiLibrary
         '
-        Me.pbiLibrary.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.biNewLibrary, Me.biSaveLibrary, Me.biCloseLibrary})
+        Me.pbiLibrary.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.biNewLibrary, Me.pbiOpenLibrary, Me.biAddToLibrary, Me.biSaveLibrary, Me.biCloseLibrary})
         Me.pbiLibrary.Text = "Library"
         Me.biNewLibrary.Text = "New user library"
         Me.biSaveLibrary.Text = "Save user library"
         Me.biCloseLibrary.Text = "Close user library"
+        Me.pbiOpenLibrary.Text = "Open user library"
+        Me.biAddToLibrary.Text = "Add selected symbols to the library"
         '
         'PaletteGroupBar1
         '

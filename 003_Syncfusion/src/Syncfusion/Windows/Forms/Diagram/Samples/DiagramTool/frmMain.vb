@@ -44,7 +44,6 @@ Partial Public Class frmMain
     Private UserServersArrList As ArrayList
     ''' <summary>The user's maps, for the map list; each open map gets its own DDSMapDiagram in its Tag.</summary>
     Public objMapDiagram As DDSMapDiagram
-    Private objUserPalette As DDSPalette
 
     Public Sub New()
         Me.New(Command())
@@ -97,6 +96,7 @@ Partial Public Class frmMain
             For Each PaletteName As String In DDSPalette.arrDefaultDisplayedPalettes
                 DDSPalette.LoadPalette(PaletteName, PaletteGroupBar1, True)
             Next
+            FillLibrariesList()
 
             If objMapDiagram.GetDefaultMapName IsNot Nothing Then
                 OpenMap(objMapDiagram.GetDefaultMapName)
@@ -344,26 +344,75 @@ Partial Public Class frmMain
 #End Region
 
 #Region "User library"
-    ''' <summary>A new, empty user library below the default ones; Save writes it as &lt;name&gt;.edp.</summary>
+    ''' <summary>A new, empty user library below the default ones, selected; Save writes it as &lt;name&gt;.edp.</summary>
     Private Sub biNewLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biNewLibrary.Click
         Dim UserPalette As New SymbolPalette
         UserPalette.Name = "UserLibrary" & PaletteGroupBar1.PaletteCount.ToString
         PaletteGroupBar1.AddPalette(UserPalette)
-        objUserPalette = New DDSPalette(UserPalette)
+        PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
+    End Sub
+
+    ''' <summary>
+    ''' The library selected in the palette bar when it is a user library: the system libraries
+    ''' (doors, inputs, outputs, ...) are not changed here.
+    ''' </summary>
+    Private Function SelectedUserLibrary() As DDSPalette
+        If PaletteGroupBar1.SelectedItem < 0 OrElse PaletteGroupBar1.SelectedItem >= PaletteGroupBar1.GroupBarItems.Count Then Return Nothing
+        Dim PaletteView As PaletteGroupView = TryCast(PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Client, PaletteGroupView)
+        If PaletteView Is Nothing Then Return Nothing
+        Dim UserLibrary As New DDSPalette(PaletteView.Palette)
+        If UserLibrary.IsASystemPaletteSelected() Then Return Nothing
+        Return UserLibrary
+    End Function
+
+    ''' <summary>The symbols selected on the map join the selected user library (once each, without their map tag).</summary>
+    Private Sub biAddToLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biAddToLibrary.Click
+        Dim UserLibrary As DDSPalette = SelectedUserLibrary()
+        If UserLibrary Is Nothing OrElse ActiveMap Is Nothing Then Exit Sub
+        For Each MapNode As Node In ActiveMap.Diagram.Controller.SelectionList
+            If UserLibrary.IsNodeInPalette(MapNode.Name) Then Continue For
+            Dim Symbol As Node = CType(MapNode.Clone(), Node)
+            Symbol.Tag = Nothing
+            UserLibrary.SelectedPalette.AppendChild(Symbol)
+        Next
+        UserLibrary.SelectedPalette.UpdateIcons()
+        PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Client.Refresh()
     End Sub
 
     Private Sub biSaveLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biSaveLibrary.Click
-        If objUserPalette Is Nothing Then Exit Sub
-        objUserPalette.SaveSelectedPalette()
+        Dim UserLibrary As DDSPalette = SelectedUserLibrary()
+        If UserLibrary Is Nothing Then Exit Sub
+        If UserLibrary.SaveSelectedPalette() Then
+            PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Text = UserLibrary.SelectedPalette.Name
+            FillLibrariesList()
+        End If
     End Sub
 
     Private Sub biCloseLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biCloseLibrary.Click
-        If objUserPalette Is Nothing Then Exit Sub
-        For i As Integer = PaletteGroupBar1.GroupBarItems.Count - 1 To 0 Step -1
-            Dim PaletteView As PaletteGroupView = TryCast(PaletteGroupBar1.GroupBarItems(i).Client, PaletteGroupView)
-            If PaletteView IsNot Nothing AndAlso PaletteView.Palette Is objUserPalette.SelectedPalette Then PaletteGroupBar1.GroupBarItems.RemoveAt(i)
+        If SelectedUserLibrary() Is Nothing Then Exit Sub
+        PaletteGroupBar1.GroupBarItems.RemoveAt(PaletteGroupBar1.SelectedItem)
+        PaletteGroupBar1.SelectedItem = 0
+    End Sub
+
+    ''' <summary>One item under "Open user library" for each saved library that is not a system one.</summary>
+    Private Sub FillLibrariesList()
+        pbiOpenLibrary.Items.Clear()
+        Dim Libraries As New DDSPalette()
+        For Each LibraryFile As String In IO.Directory.GetFiles(New DDSPublicConstants(objComOper).PaletteFolderPath, "*.edp")
+            Dim LibraryName As String = IO.Path.GetFileNameWithoutExtension(LibraryFile)
+            If Libraries.IsSystemPalette(LibraryName) Then Continue For
+            Dim biLibrary As New BarItem
+            biLibrary.Text = LibraryName
+            AddHandler biLibrary.Click, AddressOf biLibrary_Click
+            pbiOpenLibrary.Items.Add(biLibrary)
+            mainFrameBarManager1.Items.Add(biLibrary)
         Next
-        objUserPalette = Nothing
+    End Sub
+
+    Private Sub biLibrary_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If DDSPalette.LoadPalette(CType(sender, BarItem).Text, PaletteGroupBar1, False) IsNot Nothing Then
+            PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
+        End If
     End Sub
 #End Region
 
