@@ -1,5 +1,5 @@
 -- Rows of the sample site's Param.mdb, after 001's Database/Param.sql (start.sh): the symbol
--- builder's captions and the door, input and output animation states (AnimationStatusID 1 physical, 2 armed,
+-- builder's captions (its node popup's under frmPosition) and the door, input and output animation states (AnimationStatusID 1 physical, 2 armed,
 -- 3 relay, 4 alarm; AnimationStatusName and Caption are the keys the builder translates).
 INSERT INTO Multilang VALUES
   ('DOORS_ANIMATION', 'EN', 'frmSymbolBuilder', 'Door animation'),
@@ -22,7 +22,15 @@ INSERT INTO Multilang VALUES
   ('NEW_ALARM_FORCED', 'EN', 'frmSymbolBuilder', 'Forced'),
   ('NEW_ALARM_LEFT_OPEN_TOO_LONG', 'EN', 'frmSymbolBuilder', 'Left open too long'),
   ('ACKNOWLEDGE', 'EN', 'frmSymbolBuilder', 'Acknowledged'),
-  ('CONFIRMED', 'EN', 'frmSymbolBuilder', 'Confirmed');
+  ('CONFIRMED', 'EN', 'frmSymbolBuilder', 'Confirmed'),
+  ('pbiAlign', 'EN', 'frmPosition', 'Align'), ('pbiFlip', 'EN', 'frmPosition', 'Flip'),
+  ('pbiGrouping', 'EN', 'frmPosition', 'Grouping'), ('pbiOrder', 'EN', 'frmPosition', 'Order'),
+  ('pbiRotate', 'EN', 'frmPosition', 'Rotate'), ('pbiResize', 'EN', 'frmPosition', 'Resize'),
+  ('biFillColor', 'EN', 'frmPosition', 'Fill colour'), ('biLineColor', 'EN', 'frmPosition', 'Line colour'),
+  ('cboBarDashStyle', 'EN', 'frmPosition', 'Dash style'), ('txtBarLineWidth', 'EN', 'frmPosition', 'Line width'),
+  ('SOLID_DASH_STYLE', 'EN', 'frmPosition', 'Solid'), ('DASH_DASH_STYLE', 'EN', 'frmPosition', 'Dash'),
+  ('DOT_DASH_STYLE', 'EN', 'frmPosition', 'Dot'), ('DASH_DOT_DASH_STYLE', 'EN', 'frmPosition', 'Dash dot'),
+  ('DASH_DOT_DOT_DASH_STYLE', 'EN', 'frmPosition', 'Dash dot dot');
 INSERT INTO COMPONENT_ANIMATION_STATES VALUES
   (1, 'EN', 3, 'Physical Status', 1, 'Open'), (2, 'EN', 3, 'Physical Status', 1, 'Close'),
   (3, 'EN', 3, 'Armed Status', 2, 'Armed'), (4, 'EN', 3, 'Armed Status', 2, 'Not Armed'),

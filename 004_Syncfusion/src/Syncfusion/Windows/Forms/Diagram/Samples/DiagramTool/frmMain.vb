@@ -274,6 +274,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                     End If
                 Next
                 If activeSymbolForm IsNot Nothing Then activeSymbolForm.FileName = objSymbol.Name
+                PaletteGroupBar1.Invalidate(True)
             Catch ex As Exception
                 objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
             End Try
