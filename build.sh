@@ -10,7 +10,7 @@ dotnet build All.sln -nologo -v q -clp:ErrorsOnly
 [ "${1:-}" = "--no-test" ] && exit 0
 
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-dlls=$(ls tests/*/bin/Debug/*.Tests.dll)
+dlls=$(ls tests/*/bin/Debug/*.Tests.dll tests/*/bin/Debug/*.Tests.exe 2>/dev/null)
 mkdir -p out
 set +e
 xvfb-run -a mono "$runner" $dlls -noshadow -parallel none -xml out/tests.xml

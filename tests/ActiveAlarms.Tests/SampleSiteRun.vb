@@ -8,7 +8,9 @@ Imports System.Text
 ''' <summary>
 ''' Runs ActiveAlarms.exe as the operator starts it: a copy of its build folder with the sample site
 ''' (stubs/SampleSite/setup.sh) and the log flag, the messaging daemon on a free port and the host
-''' stand-in serving the sample alarms. Host holds what the host stand-in printed.
+''' stand-in serving the sample alarms. Host holds what the host stand-in printed. With a scenario
+''' ("Class.Method"), the program runs inside this test exe, which calls the method once frmMain has
+''' loaded (Scenario.vb); Output holds what the program printed.
 ''' </summary>
 Public NotInheritable Class SampleSiteRun
     Implements IDisposable
@@ -18,8 +20,10 @@ Public NotInheritable Class SampleSiteRun
     Public Program As Process
     Private ReadOnly helpers As New List(Of Process)
     Private ReadOnly hostOut As New StringBuilder
+    Private ReadOnly programOut As New StringBuilder
 
     Private Shared Function FindRoot() As String
+        If Environment.GetEnvironmentVariable("AA_ROOT") IsNot Nothing Then Return Environment.GetEnvironmentVariable("AA_ROOT")
         Dim d = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Do Until File.Exists(Path.Combine(d.FullName, "All.sln"))
             d = d.Parent
@@ -33,10 +37,21 @@ Public NotInheritable Class SampleSiteRun
         Return Process.Start(si)
     End Function
 
-    Public Sub New(commandLine As String)
+    Private Shared Sub Collect(p As Process, into As StringBuilder)
+        AddHandler p.OutputDataReceived, Sub(s, e)
+                                             SyncLock into
+                                                 into.AppendLine(e.Data)
+                                             End SyncLock
+                                         End Sub
+        p.BeginOutputReadLine()
+    End Sub
+
+    Public Sub New(commandLine As String, Optional scenario As String = Nothing)
         Directory.CreateDirectory(Folder)
-        For Each f In Directory.GetFiles(Path.Combine(Root, "001_CollectionBase", "src", "bin", "Debug"))
-            File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+        For Each source In {Path.Combine(Root, "001_CollectionBase", "src", "bin", "Debug"), AppDomain.CurrentDomain.BaseDirectory}
+            For Each f In Directory.GetFiles(source)
+                If Not File.Exists(Path.Combine(Folder, Path.GetFileName(f))) Then File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+            Next
         Next
         Dim setup = Start("bash", """" & Path.Combine(Root, "stubs", "SampleSite", "setup.sh") & """ """ & Folder & """", Root, New Dictionary(Of String, String))
         setup.StandardOutput.ReadToEnd() : setup.WaitForExit()
@@ -50,16 +65,35 @@ Public NotInheritable Class SampleSiteRun
         helpers.Add(Start(Path.Combine(bin, "spread-daemon"), "-p " & port & " -a 127.0.0.1", Folder, env))
         Threading.Thread.Sleep(500)
         Dim standin = Start(Path.Combine(bin, "host-standin"), String.Format("-d {0}@127.0.0.1 -g op1 -a ""{1}/alarms.xml"" -i ""{1}/io.xml"" -m ""{1}/modes.xml""", port, site), Folder, env)
-        AddHandler standin.OutputDataReceived, Sub(s, e)
-                                                SyncLock hostOut
-                                                    hostOut.AppendLine(e.Data)
-                                                End SyncLock
-                                            End Sub
-        standin.BeginOutputReadLine()
+        Collect(standin, hostOut)
         helpers.Add(standin)
         WaitFor(Function() Host.Contains("joined op1"), 10)
-        Program = Start("mono", "ActiveAlarms.exe " & commandLine, Folder, env)
+        If scenario Is Nothing Then
+            Program = Start("mono", "ActiveAlarms.exe " & commandLine, Folder, env)
+        Else
+            env("AA_SCENARIO") = scenario
+            env("AA_ROOT") = Root
+            Program = Start("mono", "ActiveAlarms.Tests.exe " & commandLine, Folder, env)
+        End If
+        Collect(Program, programOut)
     End Sub
+
+    ''' <summary>Runs a scenario to its end and gives back what it reported, one line a report.</summary>
+    Public Shared Function RunScenario(scenario As String, Optional commandLine As String = "1111111111111,EN,5,operator1", Optional ByRef host As String = Nothing) As String
+        Using run As New SampleSiteRun(commandLine, scenario)
+            run.Program.WaitForExit(240000)
+            host = run.Host
+            Dim reports = String.Join(vbLf, run.Output.Split({vbCr(0), vbLf(0)}).Where(Function(l) l.StartsWith("REPORT ")).Select(Function(l) l.Substring(7)))
+            Assert.True(reports.EndsWith("DONE"), reports & vbLf & run.Output)
+            Return reports
+        End Using
+    End Function
+
+    Public ReadOnly Property Output As String
+        Get
+            SyncLock programOut : Return programOut.ToString() : End SyncLock
+        End Get
+    End Property
 
     Public ReadOnly Property Host As String
         Get
