@@ -97,6 +97,22 @@ Public Class MapJobTests
         Assert.Contains(door.Name & "=" & id, SavedMap(site, 42))
     End Sub
 
+    ''' <summary>
+    ''' A free symbol of the map with no tag and no symbol row is named with (#n) once positions
+    ''' exist (here Door3's and that of the Pump tied first).
+    ''' </summary>
+    <Fact>
+    Public Sub UntaggedFreeSymbolGetsAUniqueName()
+        Dim pump = DropSymbol(main, "Miscellaneous", "Pump", diagram, New PointF(300, 200))
+        SelectNode(diagram, pump)
+        WhenShown(Function(f) TypeOf f Is TabSheetsWithComboDropDown.frmSymbolProperty, Sub(dialog) Find(Of Button)(dialog, "btnOK").PerformClick())
+        map.OpenSymbolProperty()
+        Dim valve As New RectangleShape With {.Name = "Valve", .Tag = 0L, .Size = New SizeF(40, 30), .PinPoint = New PointF(400, 300)}
+        diagram.Model.AppendChild(valve)
+        SelectNode(diagram, valve)
+        Assert.Equal("Valve(#1)", valve.Name)
+    End Sub
+
     <Fact>
     Public Sub AnalyzerRepairsAWrongTag()
         Dim door3 = NodeNamed("Door3")

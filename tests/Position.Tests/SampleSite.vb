@@ -82,12 +82,12 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
         End Using
     End Sub
 
-    ''' <summary>Gate (two rows: open and close), GreenController (tag 251), Pump (free, no row).</summary>
+    ''' <summary>Gate (two rows: open and close), GreenController (tag 251), Pump and Valve (free, no row).</summary>
     Private Shared Function PaletteSymbols(palette As String) As String()
         Select Case palette
             Case "Doors" : Return {"Gate_CLOSE", "Gate_OPEN"}
             Case "Controllers" : Return {"GreenController"}
-            Case "Miscellaneous" : Return {"Pump"}
+            Case "Miscellaneous" : Return {"Pump", "Valve"}
         End Select
         Return {palette & "1"}
     End Function
