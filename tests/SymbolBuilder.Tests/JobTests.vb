@@ -124,6 +124,15 @@ Partial Public Class StartTests
         diagram.Controller.SelectionList.Add(rectangle)
         symbolForm.biRotate90Clockwise.PerformClick()
         Assert.Equal(90.0F, rectangle.RotationAngle)
+        ' Line style through the node popup's items, for the node under the mouse.
+        Raise(diagram, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 130, 120, 0))
+        Raise(diagram, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 120, 0))
+        Member(Of TextBoxBarItem)(symbolForm, "txtBarLineWidth").TextBoxValue = "3"
+        Member(Of TextBoxBarItem)(symbolForm, "txtBarLineWidth").PerformClick()
+        Member(Of ComboBoxBarItem)(symbolForm, "cboBarDashStyle").TextBoxValue = "Dash"
+        Member(Of ComboBoxBarItem)(symbolForm, "cboBarDashStyle").PerformClick()
+        Assert.Equal(3.0F, rectangle.LineStyle.LineWidth)
+        Assert.Equal(Drawing2D.DashStyle.Dash, rectangle.LineStyle.DashStyle)
         symbolForm.cbiMagnification.TextBoxValue = "150%"
         symbolForm.cbiMagnification.PerformClick()
         Assert.Equal(150.0F, diagram.View.Magnification)
