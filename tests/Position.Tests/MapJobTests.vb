@@ -44,6 +44,16 @@ Public Class MapJobTests
         Assert.Empty(lobby.Diagram.Model.Nodes)
     End Sub
 
+    ''' <summary>Lobby links to the map of site 2, which user 5 has not: it opens read-only.</summary>
+    <Fact>
+    Public Sub MapWithALinkToAnotherSitesMapIsReadOnly()
+        Sql(site, "INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES (7, 'MapLink', 'N', 'Maps', 1, 10);" &
+                  "INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Tag_ID, Component_ID, Execute_Type, Executed_Obj_ID, Map_ID, SOC) VALUES (7, 9, 'MAP', 9, 3, 0)")
+        Dim lobby = main.OpenMap("Lobby")
+        Assert.Equal(DDSMapDiagram.ModeTypes.ReadOnlyMode, CType(lobby.Tag, DDSMapDiagram).MapMode)
+        Assert.Equal(DDSMapDiagram.ModeTypes.ReadWriteMode, CType(map.Tag, DDSMapDiagram).MapMode)
+    End Sub
+
     <Fact>
     Public Sub SaveWritesTheMapFileAndAMapWithoutNameIsRefused()
         Drag(diagram, NodeNamed("Door3").PinPoint, New PointF(300, 300))

@@ -172,9 +172,11 @@ Partial Public Class frmMain
         End Try
     End Function
 
+    ''' <summary>Also read-only: a map holding links to maps of sites that are not the user's.</summary>
     Private Function IsMapWritable(ByVal MapDiagram As DDSMapDiagram) As Boolean
         Return UserAuthorization = DDSCommandLineAndAuthorization.UserAuthorizationTypes.ReadWriteAuthorization AndAlso _
-            objCommandLine.IsExistReadWriteScreenModeInAuthLevel(POSITION_SCREEN_ID, MapDiagram.MapMode)
+            objCommandLine.IsExistReadWriteScreenModeInAuthLevel(POSITION_SCREEN_ID, MapDiagram.MapMode) AndAlso _
+            objCommandLine.IsUserAuthorizedForMapSymbols(UserSocsArrList, MapDiagram.MapID)
     End Function
 
     ''' <summary>A map already open is brought to the front rather than opened twice.</summary>
