@@ -10,18 +10,26 @@ dotnet build All.sln -nologo -v q -clp:ErrorsOnly
 [ "${1:-}" = "--no-test" ] && exit 0
 
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-dlls=$(ls tests/*/bin/Debug/*.Tests.dll tests/*/bin/Debug/*.Tests.exe 2>/dev/null)
-mkdir -p out
-set +e
-xvfb-run -a mono "$runner" $dlls -noshadow -parallel none -xml out/tests.xml
-rc=$?
-set -e
-# The closing line: N passed, N failed.
+rm -rf out/tests && mkdir -p out/tests
+rc=0
+# One runner a test assembly, each writing its own results.
+for dll in tests/*/bin/Debug/*.Tests.dll tests/*/bin/Debug/*.Tests.exe; do
+  [ -f "$dll" ] || continue
+  name=$(basename "${dll%.*}")
+  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "out/tests/$name.xml" || rc=1
+done
+# The closing line: N passed, N failed (an assembly whose run wrote no results counts as one failure).
 python3 - <<'PY'
-import xml.etree.ElementTree as ET
-r = ET.parse('out/tests.xml').getroot()
-p = sum(int(a.get('passed', 0)) for a in r.iter('assembly'))
-f = sum(int(a.get('failed', 0)) + int(a.get('errors', 0)) for a in r.iter('assembly'))
+import glob, os, xml.etree.ElementTree as ET
+p = f = 0
+for d in glob.glob('tests/*/bin/Debug/*.Tests.dll') + glob.glob('tests/*/bin/Debug/*.Tests.exe'):
+    x = 'out/tests/' + os.path.splitext(os.path.basename(d))[0] + '.xml'
+    if not os.path.exists(x):
+        f += 1
+        continue
+    for a in ET.parse(x).getroot().iter('assembly'):
+        p += int(a.get('passed', 0))
+        f += int(a.get('failed', 0)) + int(a.get('errors', 0))
 print(f"{p} passed, {f} failed")
 PY
 exit $rc
