@@ -4,7 +4,7 @@
 #   bash build.sh --no-test build only
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=C.UTF-8
 [ -f stubs/Makefile ] && make -s -C stubs
 dotnet build All.sln -nologo -v q -clp:ErrorsOnly
 [ "${1:-}" = "--no-test" ] && exit 0
