@@ -2,7 +2,7 @@
 # Starts the symbol builder (SymbolBuilder.exe) on a sample site under the current display.
 #   bash 004_Syncfusion/start.sh [site folder] [command line]
 # The site folder (default /tmp/symbol-builder-site) is made anew: the site database, Media\Palettes
-# with the palettes of SampleSite/, and beside the program Site.nam, Site.ini and Param.mdb. The
+# with the palettes of stubs/SymbolBuilderSite, and beside the program Site.nam, Site.ini and Param.mdb. The
 # command line is the one the site's programs take, "<application>,<language>,<user ID>,<user name>"
 # (default 1,EN,5,operator1). A messaging daemon (stubs/bin) is started unless one runs.
 set -euo pipefail
@@ -13,13 +13,13 @@ app=004_Syncfusion/src/bin/Debug
 
 [ -f stubs/Makefile ] && make -s -C stubs
 dotnet build 004_Syncfusion/src/App.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null
-dotnet build 004_Syncfusion/SampleSite/SampleSite.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null
+dotnet build stubs/SymbolBuilderSite/SampleSite.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null
 
 rm -rf "$site" "$app/Param.mdb"
 mkdir -p "$site/Media/Palettes"
-cat 001_CollectionBase/src/Database/Site.sql 004_Syncfusion/SampleSite/site.sql | sqlite3 "$site/Site.mdb"
-cat 001_CollectionBase/src/Database/Param.sql 004_Syncfusion/SampleSite/param.sql | sqlite3 "$app/Param.mdb"
-mono 004_Syncfusion/SampleSite/bin/Debug/SampleSite.exe "$site/Media/Palettes"
+cat 001_CollectionBase/src/Database/Site.sql stubs/SymbolBuilderSite/site.sql | sqlite3 "$site/Site.mdb"
+cat 001_CollectionBase/src/Database/Param.sql stubs/SymbolBuilderSite/param.sql | sqlite3 "$app/Param.mdb"
+mono stubs/SymbolBuilderSite/bin/Debug/SampleSite.exe "$site/Media/Palettes"
 : > "$app/Site.nam"
 printf 'DbsFolder=%s\r\nDBType=1\r\nLanguage=EN\r\nMultiSite=0\r\nFontName=DejaVu Sans\r\nCharSet=0\r\n' "$site" > "$app/Site.ini"
 

@@ -9,7 +9,7 @@ Imports Syncfusion.Windows.Forms.Tools
 ''' <summary>
 ''' The symbol builder's start (frmMain.StartBuilder) on the sample site of start.sh: Site.nam,
 ''' Site.ini and Param.mdb in the application folder, the site database and the palettes
-''' (004_Syncfusion/SampleSite) under Media\Palettes in the ini's DbsFolder. The error reports go
+''' (stubs/SymbolBuilderSite) under Media\Palettes in the ini's DbsFolder. The error reports go
 ''' through the messaging stand-in (stubs/bin): a daemon on the default port, and a host that
 ''' prints what group op1 receives.
 ''' </summary>

@@ -1,3 +1,4 @@
+' Sample site of the symbol builder (stands in for a site's configuration): writes its palettes.
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports Syncfusion.Windows.Forms.Diagram
 
