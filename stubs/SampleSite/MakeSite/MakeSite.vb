@@ -54,6 +54,10 @@ Module MakeSite
         SavePalette(palettes, "Doors", Shape("Door_CLOSE", "rect", Color.SaddleBrown, 0, 0, 40, 12), Shape("Door_OPEN", "rect", Color.Orange, 0, 0, 40, 12))
         SavePalette(palettes, "Inputs", Shape("Input_CLOSE", "ellipse", Color.MediumSeaGreen, 0, 0, 24, 24), Shape("Input_OPEN", "ellipse", Color.Tomato, 0, 0, 24, 24))
         SavePalette(palettes, "Outputs", Shape("Output_CLOSE", "rect", Color.Coral, 0, 0, 24, 24), Shape("Output_OPEN", "rect", Color.Yellow, 0, 0, 24, 24))
+        ' The map designer's other default palettes; GreenController is the networks map's controller.
+        SavePalette(palettes, "Cameras", Shape("Camera", "rect", Color.Plum, 0, 0, 30, 20))
+        SavePalette(palettes, "Controllers", Shape("Controller", "rect", Color.SteelBlue, 0, 0, 40, 30), Shape("GreenController", "rect", Color.SeaGreen, 0, 0, 40, 30))
+        SavePalette(palettes, "Miscellaneous", Shape("Pump", "ellipse", Color.LightGray, 0, 0, 30, 30))
 
         SavePicture(Path.Combine(maps, "ground.png"), Color.Beige, 800, 600)
         SavePicture(Path.Combine(maps, "first.png"), Color.Lavender, 800, 600)
