@@ -63,6 +63,24 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' The grid actions and the confirmation dialog read the row the operator chose from these
+    ''' fields: they are taken from the grid's current record when it is clicked, found for a
+    ''' symbol, or opened with the context menu.
+    ''' </summary>
+    Private Sub SetSelectedRowFields()
+        If gridAlarms.Table.CurrentRecord Is Nothing Then Exit Sub
+        With gridAlarms.Table.CurrentRecord
+            selectedRowID = CLng(.GetValue(INPUT_ID))
+            selectedRowName = .GetValue(INPUT_NAME)
+            selectedRowDate = .GetValue(ALARM_DATE)
+            selectedRowTypeName = .GetValue(ALARM_TYPE_NAME)
+            selectedRowType = .GetValue(ALARM_TYPE)
+            selectedRowAlarmValue = .GetValue(ACTIVE_ALARM_VALUE)
+            selectedRowSpreadServerName = .GetValue(ALARM_SERVER_NAME)
+        End With
+    End Sub
+
     Private Sub AcknowledgeSelectedAlarm(ByVal InputID As Long, ByVal SpreadServerName As String)
 
         Try

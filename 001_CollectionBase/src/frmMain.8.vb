@@ -35,6 +35,7 @@ Partial Public Class frmMain
             TimerBlink.Enabled = False
             ' Without auto-select, a click forgets the previously remembered input.
             If Not AutoSelectLastAlarm Then userSelectedInputID = 0
+            SetSelectedRowFields()
 
             ' A single click only clears any symbol selection. Locating the alarm on the map
             ' happens on a double click.
@@ -275,6 +276,7 @@ Partial Public Class frmMain
                 objComOper.SendErrorToAm5("0", "ShouldHighlightFoundRecord = false!", weldavikErrContext)
             End If
 
+            If result IsNot Nothing Then SetSelectedRowFields()
             If shouldHideInputIDColumn Then gridAlarms.TableDescriptor.VisibleColumns.Remove(SearchInputID)
 
             Return (result IsNot Nothing)

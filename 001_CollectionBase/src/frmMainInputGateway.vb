@@ -50,6 +50,7 @@ Partial Public Class frmMain
         Try
             If gridAlarms.Table.Records.Count > 0 Then
                 Dim selectedRowAlarmAnimationState As DDSAttachments.AlarmAnimationStates
+                SetSelectedRowFields()
 
                 ' selectedRowAlarmValue is compared as a string. Only "0" and "1" map to a state.
                 Select Case selectedRowAlarmValue

@@ -64,7 +64,8 @@ INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Com
   (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Hall camera'),
   (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Lights on'),
   (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'First floor'),
-  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)');
+  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)'),
+  (12, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Lock down');
 
 -- the map designer (003): the networks map's controller symbol, and the date it reads with each placed symbol
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
