@@ -258,7 +258,7 @@ Public Class DDSIOXML
 
         Try
             Select Case SymbolType
-                Case DDSPositionSymbol.SymbolTypes.Input, DDSPositionSymbol.SymbolTypes.InputsGroup
+                Case DDSPositionSymbol.SymbolTypes.Input, DDSPositionSymbol.SymbolTypes.InputsGroup, DDSPositionSymbol.SymbolTypes.Door
                     Return IOComponentTypes.ioInput
                 Case DDSPositionSymbol.SymbolTypes.Output
                     Return IOComponentTypes.ioOutput

@@ -54,7 +54,7 @@ Public Class Operational
             End If
 
             'input can be within Some WP during any day and hour 
-            Return IIf(NowDuringWP(wpId, CDate("00:00:00")), 2, 1)
+            Return NowDuringWP(wpId, CDate("00:00:00"))
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
             Call objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
