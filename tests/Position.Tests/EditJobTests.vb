@@ -108,7 +108,9 @@ Public Class EditJobTests
     Public Sub LineAndFillStyleFromThePopup()
         Dim shape = CType(DropTwo()(0), RectangleShape)
         SelectNode(diagram, shape)
-        map.PopupMenu1.ShowPopup(diagram, Point.Round(diagram.ModelToClient(shape.PinPoint)))
+        ' The right click's preparation of the popup (the popup itself is not shown).
+        Dim at = Point.Round(diagram.ModelToClient(shape.PinPoint))
+        map.GetType().GetMethod("PopupMenu1_BeforePopup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(map, {map.PopupMenu1, New Syncfusion.Windows.Forms.CancelMouseEventArgs(New MouseEventArgs(MouseButtons.Right, 1, at.X, at.Y, 0))})
         Dim line = shape.LineStyle.LineColor
         map.biFillColor.PerformClick()
         Pick(Color.Red)
