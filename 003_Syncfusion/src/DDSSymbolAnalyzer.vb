@@ -106,7 +106,7 @@ Public Class DDSSymbolAnalyzer
                     Return False
                 End If
             Else
-                If CLng(SelectedNode.Tag) <= 0 Then
+                If CLng(SelectedNode.Tag) = 0 Then
                     If symbolType = DDSSymbol.SymbolTypes.FreeEstablished OrElse symbolType = DDSSymbol.SymbolTypes.FreeOnTheFly Then
                         ' "(#" is the marker GetTagTypeAndSymbolInfo uses to recognise a saved
                         ' free-established symbol, so names already carrying it are left alone.

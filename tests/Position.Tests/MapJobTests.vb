@@ -107,20 +107,19 @@ Public Class MapJobTests
         Assert.Contains(door.Name & "=" & id, SavedMap(site, 42))
     End Sub
 
-    ''' <summary>
-    ''' A free symbol of the map with no tag and no symbol row is named with (#n) once positions
-    ''' exist (here Door3's and that of the Pump tied first).
-    ''' </summary>
+    ''' <summary>A symbol whose name is already placed on the map is placed under that name made unique with (#n), and is known by it afterwards.</summary>
     <Fact>
-    Public Sub UntaggedFreeSymbolGetsAUniqueName()
+    Public Sub SymbolNameAlreadyOnTheMapIsMadeUnique()
+        Sql(site, "INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Tag_ID, Component_ID, Execute_Type, Map_ID, SOC, Symbol_Positioned_Name) VALUES (0, 0, 'NOTHING_CHECKED', 42, 1, 'Pump')")
         Dim pump = DropSymbol(main, "Miscellaneous", "Pump", diagram, New PointF(300, 200))
         SelectNode(diagram, pump)
         WhenShown(Function(f) TypeOf f Is TabSheetsWithComboDropDown.frmSymbolProperty, Sub(dialog) Find(Of Button)(dialog, "btnOK").PerformClick())
         map.OpenSymbolProperty()
-        Dim valve As New RectangleShape With {.Name = "Valve", .Tag = 0L, .Size = New SizeF(40, 30), .PinPoint = New PointF(400, 300)}
-        diagram.Model.AppendChild(valve)
-        SelectNode(diagram, valve)
-        Assert.Equal("Valve(#1)", valve.Name)
+        Assert.StartsWith("Pump(#", pump.Name)
+        Assert.Equal("Pump|" & pump.Name, Sql(site, "SELECT p.Name, Symbol_Positioned_Name FROM SYMBOL_PROPERTY p JOIN SYMBOL_POSITION_PROPERTY USING (Symbol_Tag_ID) WHERE Symbol_Position_Tag_ID = " & pump.Tag.ToString()))
+        Dim tag = pump.Tag
+        SelectNode(diagram, pump)
+        Assert.Equal(tag, pump.Tag)
     End Sub
 
     <Fact>
