@@ -977,6 +977,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             ElseIf TypeOf o Is Layer Then
                 If Not n.Layers.Contains(CType(o, Layer)) Then n.Layers.Add(CType(o, Layer))
             End If
+            If TypeOf o Is Model AndAlso String.IsNullOrEmpty(n.Name) Then n.Name = CType(o, Model).NewNodeName(n)
             ChangeStamp.Bump()
             If TypeOf o Is Model Then CType(o, Model).OnNodesChanged(CollectionExChangeType.Insert, n)
             If Notify IsNot Nothing Then Notify(CollectionExChangeType.Insert, n)
@@ -1137,6 +1138,16 @@ Namespace Syncfusion.Windows.Forms.Diagram
             If n Is Nothing OrElse _nodes.Contains(n) Then Return -1
             If n._parent IsNot Nothing Then CType(n._parent, Group).Nodes.Remove(n)
             Return _nodes.Add(n)
+        End Function
+        ''' <summary>Name for a node added without one: its type's name (less "Shape") and the first number no top-level node uses, e.g. "Rectangle1".</summary>
+        Friend Function NewNodeName(n As Node) As String
+            Dim baseName = n.GetType().Name
+            If baseName.EndsWith("Shape") AndAlso baseName.Length > 5 Then baseName = baseName.Substring(0, baseName.Length - 5)
+            Dim i = 1
+            While _nodes(baseName & i.ToString()) IsNot Nothing
+                i += 1
+            End While
+            Return baseName & i.ToString()
         End Function
         Public Function RemoveChild(n As Node) As Boolean
             If n Is Nothing Then Return False
