@@ -357,6 +357,18 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             TrackMouse(e.Location)
             If CurrentTool IsNot Nothing Then CurrentTool.OnMouseMove(ClientToModel(e.Location), e)
             MyBase.OnMouseMove(e)
+            ShowToolTipsAlways()
+        End Sub
+        ''' <summary>
+        ''' A tooltip the form's code set on the diagram (a ToolTip in the same components container) shows on hover
+        ''' whichever form is active: Mono shows one only for the active form (ShowAlways aside), and an MDI child or
+        ''' a display without a window manager has none.
+        ''' </summary>
+        Private Sub ShowToolTipsAlways()
+            If Site Is Nothing OrElse Site.Container Is Nothing Then Return
+            For Each t In Site.Container.Components.OfType(Of ToolTip)()
+                If Not t.ShowAlways AndAlso t.GetToolTip(Me) <> "" Then t.ShowAlways = True
+            Next
         End Sub
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
             TrackMouse(e.Location)
@@ -772,7 +784,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         Private _selected As Integer = -1
         Private _downAt As Point
         Private _downIndex As Integer = -1
-        Private ReadOnly _tip As New ToolTip
+        Private ReadOnly _tip As New ToolTip With {.ShowAlways = True}
         Private _scroll As Integer
         Public Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
