@@ -71,3 +71,10 @@ INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Com
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
   (251, 'GreenController', 'N', 'Controllers', 1, 6);
 UPDATE SYMBOL_POSITION_PROPERTY SET Diagram_Update_Date_Time = '2024-12-15 10:30:00' WHERE Diagram_Update_Date_Time IS NULL;
+
+-- the actions gate (screen 24 = the alarm monitor): operator 21's level has no AllScreen but screen 24
+-- read-write, operator 22's level another screen only; operator 23 (level 1) has site 1 read-only (Mode 2)
+INSERT INTO AUTLVL (ID, Name, AllScreen) VALUES (21, 'Alarm monitor', 0), (22, 'Other screens', 0);
+INSERT INTO AUTSCN (Authlvl, Menu, Mode) VALUES (21, '24', 1), (22, '25', 1);
+INSERT INTO "USER" (ID, "Level") VALUES (21, 21), (22, 22), (23, 1);
+INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (21, 1, 1), (22, 1, 1), (23, 1, 2);
