@@ -280,6 +280,11 @@ Namespace Syncfusion.Windows.Forms.Diagram
                 Return _size
             End Get
             Set(value As SizeF)
+                If _pinOffsetSet Then
+                    ' A set pin offset keeps its place in the frame (the centre stays the centre).
+                    _pinOffset = New SizeF(If(_size.Width = 0, value.Width / 2, _pinOffset.Width * value.Width / _size.Width),
+                                           If(_size.Height = 0, value.Height / 2, _pinOffset.Height * value.Height / _size.Height))
+                End If
                 _size = value : ChangeStamp.Bump()
             End Set
         End Property
@@ -291,7 +296,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
                 _pin = value : ChangeStamp.Bump()
             End Set
         End Property
-        ''' <summary>Offset of the pin point from the frame's top-left corner; the centre unless set.</summary>
+        ''' <summary>Offset of the pin point from the frame's top-left corner; the centre unless set. A set offset follows Size in proportion.</summary>
         Public Property PinPointOffset As SizeF
             Get
                 If _pinOffsetSet Then Return _pinOffset
