@@ -368,9 +368,11 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             If container IsNot Nothing Then container.Add(Me)
         End Sub
         Public Property ParentForm As System.Windows.Forms.Form
-        ''' <summary>Shows the popup menu when the control is right-clicked.</summary>
+        ''' <summary>Shows the popup menu when the control is right-clicked, in place of the control's own context menu.</summary>
         Public Sub SetXPContextMenu(target As Control, menu As PopupMenu)
             If target Is Nothing OrElse menu Is Nothing Then Return
+            target.ContextMenu = Nothing
+            target.ContextMenuStrip = Nothing
             AddHandler target.MouseUp, Sub(s, e)
                                            If e.Button = MouseButtons.Right Then menu.ShowPopup(target, e.Location)
                                        End Sub
