@@ -67,6 +67,21 @@ INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Com
   (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)'),
   (12, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Lock down');
 
+-- operators 16 and 17 (same rights as 5) with a view saved at their last exit: 16 last used the
+-- default map at 150 % with the inputs layer hidden; 17 last used the first floor at 150 %
+INSERT INTO "USER" (ID, "Level") VALUES (16, 1), (17, 1);
+INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (16, 1, 1), (17, 1, 1);
+INSERT INTO USERS_PROFILE (User_ID, Is_Networks_Layer_Visible, Is_Controllers_Layer_Visible, Is_Doors_Layer_Visible,
+    Is_Inputs_Layer_Visible, Is_Outputs_Layer_Visible, Is_Cameras_Layer_Visible, Diagram_Magnification,
+    Overview_Top, Overview_Left, Overview_Width, Overview_Height, Last_Recently_Inused_Map_ID) VALUES
+  (16, 0, 0, 1, 0, 1, 1, 150, 5, 5, 800, 600, 1),
+  (17, 0, 0, 1, 1, 1, 1, 150, 5, 5, 800, 600, 2);
+
+-- a camera on the first floor drawn only between 50 % and 200 %
+INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
+    Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
+  (11, 5, 1, 0, 50, 200, 'CAMERA', 1, 2, 1, 'Hall camera');
+
 -- the map designer (003): the networks map's controller symbol, and the date it reads with each placed symbol
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
   (251, 'GreenController', 'N', 'Controllers', 1, 6);
@@ -78,3 +93,8 @@ INSERT INTO AUTLVL (ID, Name, AllScreen) VALUES (21, 'Alarm monitor', 0), (22, '
 INSERT INTO AUTSCN (Authlvl, Menu, Mode) VALUES (21, '24', 1), (22, '25', 1);
 INSERT INTO "USER" (ID, "Level") VALUES (21, 21), (22, 22), (23, 1);
 INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (21, 1, 1), (22, 1, 1), (23, 1, 2);
+
+-- a second symbol of the input "Window office" on the first floor (the search lists it as "Window office(#)")
+INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
+    Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
+  (31, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#31)');
