@@ -226,10 +226,11 @@ Public Class DDSAAXML
                     tmpDate1 = DateTime.FromOADate(CDbl(alarmDate))
                     alarmDate = tmpDate1.ToString
                 Catch ex As Exception
-                    ' A format mismatch lands here. The decimal point is turned into a comma
-                    ' before conversion, e.g. "45000.5" becomes "45000,5". If conversion still
-                    ' fails, the error leaves the loop and the whole call returns Nothing.
-                    alarmDate = alarmDate.ToString.Replace(".", ",")
+                    ' A format mismatch lands here. The decimal point is turned into the current
+                    ' culture's separator before conversion, e.g. "45000.5" becomes "45000,5" where
+                    ' the separator is a comma. If conversion still fails, the error leaves the
+                    ' loop and the whole call returns Nothing.
+                    alarmDate = alarmDate.ToString.Replace(".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                     tmpDate1 = DateTime.FromOADate(CDbl(alarmDate))
                     alarmDate = tmpDate1.ToString
                 End Try

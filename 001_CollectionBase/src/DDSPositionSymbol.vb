@@ -33,11 +33,11 @@ Public MustInherit Class DDSPositionSymbol
         Doors = Door : Inputs = Input : Outputs = Output : Controllers = Controller : Cameras = Camera : Networks = Network : Maps = Map
         Reader_Input = Input : Analog = Input : Digital = Door : Relay = Output : Elevator_Controller = Controller
         Camara = Camera : NetworkAmNet = Network : MESH_Network = Network : InputGroup = InputsGroup : Input_Group = InputsGroup
-        MapIcon = Map : Map_Node = Map : LinkingAction = Map
+        MapIcon = Map : Map_Node = Map : LinkingAction = Map : ActiveAlarms = Attachments
         Action = FreeEstablished : Actions = FreeEstablished : NotASymbol = FreeEstablished : Annotation = FreeEstablished
         Procedure = FreeOnTheFly : Processes = FreeOnTheFly : ActionCall = FreeOnTheFly : Free = FreeOnTheFly : FreeShape = FreeOnTheFly : FreeSymbol = FreeOnTheFly
         ' Kinds no symbol of this program has
-        Shutter = 101 : KeyPad : TriCam : TextArea : ActiveAlarms
+        Shutter = 101 : KeyPad : TriCam : TextArea
     End Enum
 
     Public Enum ExecuteTypes

@@ -1,7 +1,17 @@
 -- A few captions of the alarm monitor in English (Param.mdb, inserted after
 -- 001_CollectionBase/src/Database/Param.sql); captions with no row stay empty.
 INSERT INTO Multilang (Field, Lang, Screen, Caption) VALUES
-  ('lblVersion', 'EN', 'frmAbout', 'Version');
+  ('lblVersion', 'EN', 'frmAbout', 'Version'),
+  ('START_OF_ALARM', 'EN', 'frmLOG', 'Start of alarm'),
+  ('InputDelayed1', 'EN', 'All', 'Delayed'),
+  ('IOArmed2', 'EN', 'All', 'Armed'),
+  ('NOT_ARMED', 'EN', 'frmLOG', 'Not armed'),
+  ('COMM_OK', 'EN', 'frmLOG', 'OK'),
+  ('COMM_ERROR', 'EN', 'frmLOG', 'Communication error'),
+  ('NOT_ACTIVE', 'EN', 'frmLOG', 'Not active'),
+  ('UNALLOCATED_SYMBOL', 'EN', 'frmLOG', 'Unallocated'),
+  ('ConnectionFailed', 'EN', 'All', 'Connection failed'),
+  ('ActiveAlarmsConnectionFailed', 'EN', 'frmLOG', 'The host does not answer. OK: ask it again; Cancel: close Active Alarms.');
 
 -- the operator's commands: menu items, the confirmation messages, the free symbol's item
 INSERT INTO Multilang (Field, Lang, Screen, Caption) VALUES

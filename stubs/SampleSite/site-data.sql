@@ -98,3 +98,8 @@ INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (21, 1, 1), (22, 1, 1), (23, 
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
   (31, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#31)');
+
+-- the alarm monitor (001): operator 6 watches two sites
+INSERT INTO SOC (ID, Name, ManagedBy) VALUES (2, 'Second site', 1);
+INSERT INTO "USER" (ID, "Level") VALUES (6, 1);
+INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (6, 1, 1), (6, 2, 1);

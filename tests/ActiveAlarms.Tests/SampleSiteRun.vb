@@ -7,7 +7,7 @@ Imports System.Text
 
 ''' <summary>
 ''' Runs ActiveAlarms.exe as the operator starts it: a copy of its build folder with the sample site
-''' (stubs/SampleSite/setup.sh) and the log flag, the messaging daemon on a free port and the host
+''' (stubs/SampleSite/setup.sh) and the log and machine-name flags, the messaging daemon on a free port and the host
 ''' stand-in serving the sample alarms. Host holds what the host stand-in printed. With a scenario
 ''' ("Class.Method"), the program runs inside this test exe, which calls the method once frmMain has
 ''' loaded (Scenario.vb); Output holds what the program printed.
@@ -56,6 +56,7 @@ Public NotInheritable Class SampleSiteRun
         Dim setup = Start("bash", """" & Path.Combine(Root, "stubs", "SampleSite", "setup.sh") & """ """ & Folder & """", Root, New Dictionary(Of String, String))
         setup.StandardOutput.ReadToEnd() : setup.WaitForExit()
         File.WriteAllText(Path.Combine(Folder, "PleaseWiteToLandeVelLogFile.txt"), "")
+        File.WriteAllText(Path.Combine(Folder, "PleaseDisplayMachineName.txt"), "")
         Directory.CreateDirectory(Path.Combine(Folder, "AME"))
 
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
