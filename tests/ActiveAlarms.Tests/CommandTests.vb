@@ -140,7 +140,7 @@ Public Class CommandTests
         Assert.Contains(relay("1", "1", "0"), host)
     End Sub
 
-    ' ---- 6. property screens; 7. camera preview ----
+    ' ---- 6. property screens ----
     Public Shared Sub Screens(s As Scenario)
         Ready(s)
         Click(s, 1, s.Form.miDoorOpenReaderProperty)
@@ -149,18 +149,30 @@ Public Class CommandTests
         Click(s, 7, s.Form.miCameraOpenProperties)
         Click(s, 9, s.Form.miMapOpenProperties)
         GridRow(s, 1, s.Form.miGridOpenInputProperty)
-        Click(s, 7, s.Form.miCameraActivate)
         Settle()
     End Sub
 
     <Fact>
-    Public Sub PropertyScreenItemsAndCameraPreviewSendTheScreenAndTheRecord()
+    Public Sub PropertyScreenItemsSendTheScreenAndTheRecord()
         Dim host As String = Nothing
         SampleSiteRun.RunScenario("CommandTests.Screens", , host)
         For Each screen In {"ID_Reader 1", "ID_Input 3", "ID_Output 3", "ID_Camera 1", "ID_Maps 2", "ID_Input 1"}
             Dim p = screen.Split(" "c)
             Assert.Contains(Sent("OpenScreen", "<tt><Param1>" & p(0) & "</Param1><onRecordID>" & p(1) & "</onRecordID></tt>"), host)
         Next
+    End Sub
+
+    ' ---- 7. camera preview ----
+    Public Shared Sub Camera(s As Scenario)
+        Ready(s)
+        Click(s, 7, s.Form.miCameraActivate)
+        Settle()
+    End Sub
+
+    <Fact>
+    Public Sub ActivateCameraSendsThePreviewForThisMachine()
+        Dim host As String = Nothing
+        SampleSiteRun.RunScenario("CommandTests.Camera", , host)
         Assert.Contains(Sent("PreviewVideo", "<tt><Param1>1</Param1> <Param2>" & Environment.MachineName & "</Param2></tt>"), host)
     End Sub
 
