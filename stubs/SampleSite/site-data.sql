@@ -103,3 +103,5 @@ INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Com
 INSERT INTO SOC (ID, Name, ManagedBy) VALUES (2, 'Second site', 1);
 INSERT INTO "USER" (ID, "Level") VALUES (6, 1);
 INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (6, 1, 1), (6, 2, 1);
+-- the daily program's unused windows are empty ones (00:00 to 00:00), as the armed check reads all four
+UPDATE DLYPRG SET Start2 = '00:00:00', End2 = '00:00:00', Start3 = '00:00:00', End3 = '00:00:00', Start4 = '00:00:00', End4 = '00:00:00';
