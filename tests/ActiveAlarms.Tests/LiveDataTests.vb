@@ -214,7 +214,6 @@ Public Class LiveDataTests
 
     <Fact>
     Public Sub J1_RefreshFillsTheTableNewestFirstWithCountersAndConfirmAll()
-        If Environment.GetEnvironmentVariable("AA_REPORTS") IsNot Nothing Then IO.File.WriteAllText(Environment.GetEnvironmentVariable("AA_REPORTS"), Run.Value(0) & vbLf & "---HOST" & vbLf & Run.Value(1))
         ' Site 2 is not the operator's: its alarm is neither listed nor counted.
         Assert.Equal(" 1 | 1 ", R("j1.counters"))
         Assert.Equal("Window office,1," & New Date(2024, 12, 15, 10, 10, 0).ToString & ",3,Delayed;PIR hall,0," & New Date(2024, 12, 15, 10, 0, 0).ToString & ",1,Start of alarm", R("j1.grid"))
