@@ -43,3 +43,37 @@ Namespace Syncfusion.Windows.Forms.Tools
     End Class
 
 End Namespace
+
+Namespace Syncfusion.Windows.Forms.Tools.XPMenus
+
+    Partial Public Class BarManager
+        ''' <summary>A key pressed in the form that is the Shortcut of one of the manager's items clicks that item.</summary>
+        Private Sub HandleShortcuts(form As Form)
+            Application.AddMessageFilter(New ShortcutFilter(Me, form))
+        End Sub
+
+        Private NotInheritable Class ShortcutFilter
+            Implements IMessageFilter
+            Private ReadOnly _manager As BarManager
+            Private ReadOnly _form As Form
+            Public Sub New(manager As BarManager, form As Form)
+                _manager = manager
+                _form = form
+            End Sub
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If m.Msg <> &H100 AndAlso m.Msg <> &H104 Then Return False ' WM_KEYDOWN, WM_SYSKEYDOWN
+                Dim target = Control.FromHandle(m.HWnd)
+                If target Is Nothing OrElse target.FindForm() IsNot _form Then Return False
+                Dim keys = CType(m.WParam.ToInt32(), Keys) Or Control.ModifierKeys
+                For Each item In _manager.Items.OfType(Of BarItem)()
+                    If item.Shortcut <> Shortcut.None AndAlso CType(item.Shortcut, Keys) = keys AndAlso item.Enabled Then
+                        item.PerformClick()
+                        Return True
+                    End If
+                Next
+                Return False
+            End Function
+        End Class
+    End Class
+
+End Namespace

@@ -425,6 +425,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
                     Managers(value) = Me
                 End SyncLock
                 AddHandler value.Load, Sub(s, e) Build()
+                HandleShortcuts(value)
             End Set
         End Property
         Public Property Style As Syncfusion.Windows.Forms.VisualStyle
