@@ -842,6 +842,9 @@ Public Class DDSMapDiagram
     ''' </summary>
     Public Sub SetMapPropertiesByMapIndex(ByVal MapIndex As Integer)
         Try
+            Me.previousFullMapFileName = Me.prvFullMapFileName
+            Me.previousShortDiagramName = Me.prvShortDiagramName
+            Me.previousMapName = Me.prvMapName
             Me.prvFullMapFileName = DDSMapDiagram.MapFolderPath + CStr(Me.prvArrListMapFiles.Item(MapIndex))
             If Me.prvFullMapFileName IsNot Nothing Then
                 Me.prvShortDiagramName = Me.prvArrListMapIDs(MapIndex).ToString & ".edd"

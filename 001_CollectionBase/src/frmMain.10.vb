@@ -82,6 +82,7 @@ Partial Public Class frmMain
             End If
 
             gridAlarms.Table.Records(0).SetCurrent()
+            SetSelectedRowFields()
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)

@@ -66,7 +66,8 @@ Partial Public Class frmMain
     ''' <summary>
     ''' The grid actions and the confirmation dialog read the row the operator chose from these
     ''' fields: they are taken from the grid's current record when it is clicked, found for a
-    ''' symbol, or opened with the context menu.
+    ''' symbol, moved to the newest alarm, or opened with the context menu. The Instruction panel
+    ''' shows the row's instruction.
     ''' </summary>
     Private Sub SetSelectedRowFields()
         If gridAlarms.Table.CurrentRecord Is Nothing Then Exit Sub
@@ -79,6 +80,7 @@ Partial Public Class frmMain
             selectedRowAlarmValue = .GetValue(ACTIVE_ALARM_VALUE)
             selectedRowSpreadServerName = .GetValue(ALARM_SERVER_NAME)
         End With
+        rtxtInstruction.Text = CStr(InputsInstructionCollection(CInt(selectedRowID) - 1))
     End Sub
 
     Private Sub AcknowledgeSelectedAlarm(ByVal InputID As Long, ByVal SpreadServerName As String)

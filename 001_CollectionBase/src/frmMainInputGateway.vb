@@ -107,11 +107,11 @@ Partial Public Class frmMain
     Private Sub biAlarmTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biAlarmTable.Click
         Try
             biAlarmTable.Checked = Not biAlarmTable.Checked
-            If Not biAlarmTable.Checked Then
+            If biAlarmTable.Checked Then
                 splitContainerAdv2.CollapsedPanel = Enums.CollapsedPanel.None
             Else
-                ' Checked collapses Panel2. Unchecked shows both panels.
-                splitContainerAdv2.CollapsedPanel = Enums.CollapsedPanel.Panel2
+                ' Unchecked collapses Panel1, the alarm table's side. Checked shows both panels.
+                splitContainerAdv2.CollapsedPanel = Enums.CollapsedPanel.Panel1
             End If
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod().Name
@@ -416,9 +416,8 @@ Partial Public Class frmMain
     End Function
     Private Sub gridAlarms_TableControlQueryAllowSortColumn(sender As Object, e As Syncfusion.Windows.Forms.Grid.Grouping.GridQueryAllowSortColumnEventArgs) Handles gridAlarms.TableControlQueryAllowSortColumn
         Try
-            ' Sorting turns auto-select off by setting the check state only. userSelectedInputID
-            ' and the tooltip are left as they were, unlike biAutoSelectLastAlarm_Click.
-            biAutoSelectLastAlarm.Checked = False
+            ' Sorting turns auto-select off as biAutoSelectLastAlarm_Click does.
+            If biAutoSelectLastAlarm.Checked Then biAutoSelectLastAlarm_Click(sender, e)
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error:" & ex.Message, ddsErrContext)

@@ -41,3 +41,15 @@ INSERT INTO Multilang (Field, Lang, Screen, Caption) VALUES
   ('ALARMS_CONFIRMATION', 'EN', 'frmLOG', 'Alarms confirmation'),
   ('CannotConfirm', 'EN', 'All', 'The input is still in alarm: it cannot be confirmed.'),
   ('CannotConfirm2', 'EN', 'All', 'The input is still in alarm. Confirm anyway?');
+
+-- the layer list and the search types (layer names)
+INSERT INTO Multilang (Field, Lang, Screen, Caption) VALUES
+  ('Doors', 'EN', 'frmLOG', 'Doors'),
+  ('Inputs', 'EN', 'frmLOG', 'Inputs'),
+  ('Outputs', 'EN', 'frmLOG', 'Outputs'),
+  ('Cameras', 'EN', 'frmLOG', 'Cameras'),
+  ('optInputsGroup', 'EN', 'frmPosition', 'Inputs groups'),
+  ('frmMap', 'EN', 'frmMap', 'Maps'),
+  ('pbiActions', 'EN', 'frmLOG', 'Actions'),
+  ('rptChoice_Process', 'EN', 'All', 'Processes'),
+  ('isAll', 'EN', 'All', 'All');

@@ -61,5 +61,7 @@ Public Module ScenarioHost
             End Sub) With {.IsBackground = True}
         runner.Start()
         GetType(frmMain).Assembly.EntryPoint.Invoke(Nothing, {args})
+        ' The program's window was closed by the steps: they go on to their end.
+        runner.Join(60000)
     End Sub
 End Module
