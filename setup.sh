@@ -3,4 +3,4 @@
 set -euo pipefail
 export DEBIAN_FRONTEND=noninteractive
 apt-get update -qq
-apt-get install -y -qq mono-devel libmono-sqlite4.0-cil libsqlite3-0 sqlite3 xvfb xauth libgdiplus make gcc >/dev/null
+apt-get install -y -qq mono-devel libmono-sqlite4.0-cil libsqlite3-0 sqlite3 xvfb xauth xdotool libgdiplus make gcc >/dev/null
