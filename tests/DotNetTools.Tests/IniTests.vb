@@ -9,24 +9,16 @@ Public Class IniTests
     Implements IDisposable
 
     Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
-    Private ReadOnly written As New List(Of String)
-
-    Private Sub Write(name As String, text As String)
-        Dim path As String = System.IO.Path.Combine(appFolder, name)
-        System.IO.File.WriteAllText(path, text)
-        written.Add(path)
-    End Sub
+    Private ReadOnly files As New SiteFiles
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each path As String In written
-            System.IO.File.Delete(path)
-        Next
+        files.DeleteAll()
     End Sub
 
     <Fact>
     Public Sub JetSiteBuildsConnectionStringsFromDbsFolder()
-        Write("Site.nam", "")
-        Write("Site.ini", "; comment" & vbCrLf & "DbsFolder = C:\Data\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf & "MultiSite=0" & vbCrLf)
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "; comment" & vbCrLf & "DbsFolder = C:\Data\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf & "MultiSite=0" & vbCrLf)
         Dim ini As New DotNetTools.Ini()
         Assert.Equal("Site", ini.appName)
         Assert.Equal("C:\Data", ini.DbsFolder)
@@ -39,8 +31,8 @@ Public Class IniTests
 
     <Fact>
     Public Sub SqlServerSiteTakesSqlConnect()
-        Write("Site.nam", "")
-        Write("Site.ini", "DBType=2" & vbCrLf & "SQL_Connect=Provider=SQLOLEDB;Data Source=srv" & vbCrLf & "MultiSite=1" & vbCrLf & "isWS=1" & vbCrLf & "myServerName=srv1" & vbCrLf)
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "DBType=2" & vbCrLf & "SQL_Connect=Provider=SQLOLEDB;Data Source=srv" & vbCrLf & "MultiSite=1" & vbCrLf & "isWS=1" & vbCrLf & "myServerName=srv1" & vbCrLf)
         Dim ini As New DotNetTools.Ini()
         Assert.Equal("Provider=SQLOLEDB;Data Source=srv", ini.ConnectionString)
         Assert.Equal(ini.ConnectionString, ini.JournalConnectionString)
@@ -50,7 +42,7 @@ Public Class IniTests
 
     <Fact>
     Public Sub FolderWithoutNamLeavesConnectionStringsEmpty()
-        Write("Site.ini", "DBType=1" & vbCrLf)
+        files.Write("Site.ini", "DBType=1" & vbCrLf)
         Dim ini As New DotNetTools.Ini()
         Assert.Equal("", ini.appName)
         Assert.Equal("", ini.ConnectionString)

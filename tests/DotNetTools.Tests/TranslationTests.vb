@@ -11,39 +11,19 @@ Public Class TranslationTests
 
     Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
     Private ReadOnly dbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "TranslationTests")).FullName
-    Private ReadOnly written As New List(Of String)
-
-    Private Sub Write(name As String, text As String)
-        Dim file As String = Path.Combine(appFolder, name)
-        System.IO.File.WriteAllText(file, text)
-        written.Add(file)
-    End Sub
-
-    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
-    Private Sub CreateDatabase(file As String, schema As String, rows As String)
-        Dim schemaFolder As String = Path.Combine(Path.GetDirectoryName(GetType(TranslationTests).Assembly.Location), "Database")
-        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
-        Using sqlite As Process = Process.Start(start)
-            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & rows)
-            sqlite.StandardInput.Close()
-            sqlite.WaitForExit()
-        End Using
-        written.Add(file)
-    End Sub
+    Private ReadOnly files As New SiteFiles
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each file As String In written
-            System.IO.File.Delete(file)
-        Next
+        files.DeleteAll()
         Directory.Delete(dbsFolder, True)
     End Sub
 
     <Fact>
     Public Sub TranslationReadsAndWritesCaptionsOfParamMdb()
-        Write("Site.nam", "")
-        Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf)
-        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", "INSERT INTO COMPONENT_ANIMATION_STATES VALUES (1, 'FR', 3, 'Open', 1, 'Ouverte');")
-        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", "INSERT INTO Multilang VALUES ('lblUser', 'FR', 'frmLOG', 'Utilisateur de <AppName>');")
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=FR" & vbCrLf)
+        files.CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", "INSERT INTO COMPONENT_ANIMATION_STATES VALUES (1, 'FR', 3, 'Open', 1, 'Ouverte');")
+        files.CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", "INSERT INTO Multilang VALUES ('lblUser', 'FR', 'frmLOG', 'Utilisateur de <AppName>');")
         Dim ini As New DotNetTools.Ini()
         Dim site As New OleDbConnection(ini.ConnectionString)
         Dim param As New OleDbConnection(ini.ParamConnectionString)
@@ -64,8 +44,8 @@ Public Class TranslationTests
 
     <Fact>
     Public Sub MissingSiteDatabaseGivesOleDbException()
-        Write("Site.nam", "")
-        Write("Site.ini", "DbsFolder=" & dbsFolder & vbCrLf)
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "DbsFolder=" & dbsFolder & vbCrLf)
         Dim ini As New DotNetTools.Ini()
         Dim ex As OleDbException = Assert.Throws(Of OleDbException)(Sub() Call New OleDbConnection(ini.ConnectionString).Open())
         Assert.Equal(&H80004005, ex.ErrorCode)

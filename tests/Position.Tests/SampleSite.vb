@@ -16,7 +16,7 @@ Public Class SampleSite
     Public ReadOnly AppFolder As String = New DotNetTools.File().GetAppPath()
     Public ReadOnly DbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "PositionTests")).FullName
     Public ReadOnly MapImageSize As New Size(640, 480)
-    Private ReadOnly written As New List(Of String)
+    Private ReadOnly files As New SiteFiles
     Private daemon As Process
 
     Private Const ROWS As String = "
@@ -48,16 +48,16 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
         daemon = Process.Start(New ProcessStartInfo(Path.Combine(repo, "stubs", "bin", "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Threading.Thread.Sleep(300)
 
-        Write("Site.nam", "")
-        Write("Site.ini", "DbsFolder=" & DbsFolder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
-        CreateDatabase(Path.Combine(AppFolder, "Param.mdb"), "Param.sql", PARAM_ROWS)
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "DbsFolder=" & DbsFolder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
+        files.CreateDatabase(Path.Combine(AppFolder, "Param.mdb"), "Param.sql", PARAM_ROWS)
         Reset()
     End Sub
 
     ''' <summary>The site database, map images, palettes and map 42's diagram as first made (for a test that changes them).</summary>
     Public Sub Reset()
         If Samples.DiagramTool.frmMain.DBConnection IsNot Nothing Then Samples.DiagramTool.frmMain.DBConnection.Close()
-        CreateDatabase(Path.Combine(DbsFolder, "Site.mdb"), "Site.sql", ROWS)
+        files.CreateDatabase(Path.Combine(DbsFolder, "Site.mdb"), "Site.sql", ROWS)
 
         Dim maps As String = Directory.CreateDirectory(Path.Combine(DbsFolder, "Media", "Maps")).FullName
         For Each image As String In {"ground.bmp", "lobby.bmp"}
@@ -92,28 +92,8 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
         Return {palette & "1"}
     End Function
 
-    Private Sub Write(name As String, text As String)
-        Dim file As String = Path.Combine(AppFolder, name)
-        System.IO.File.WriteAllText(file, text)
-        written.Add(file)
-    End Sub
-
-    ''' <summary>sqlite3 file &lt; schema, followed by the given rows.</summary>
-    Private Sub CreateDatabase(file As String, schema As String, rows As String)
-        System.IO.File.Delete(file)
-        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
-        Using sqlite As Process = Process.Start(start)
-            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(AppFolder, "Database", schema)) & rows)
-            sqlite.StandardInput.Close()
-            sqlite.WaitForExit()
-        End Using
-        written.Add(file)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each file As String In written
-            System.IO.File.Delete(file)
-        Next
+        files.DeleteAll()
         Directory.Delete(DbsFolder, True)
         If Not daemon.HasExited Then daemon.Kill()
     End Sub

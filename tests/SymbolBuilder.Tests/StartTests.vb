@@ -20,7 +20,7 @@ Partial Public Class StartTests
     Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
     Private ReadOnly dbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "SymbolBuilderTests")).FullName
     Private ReadOnly stubBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "..", "..", "..", "..", "stubs", "bin"))
-    Private ReadOnly written As New List(Of String)
+    Private ReadOnly files As New SiteFiles
     Private daemon As Process
     Private ReadOnly host As Process
     Private ReadOnly received As New System.Text.StringBuilder
@@ -42,10 +42,10 @@ Partial Public Class StartTests
                                             End Sub
         host.BeginOutputReadLine()
         Threading.Thread.Sleep(300)
-        Write("Site.nam", "")
-        Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
-        CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", "site.sql")
-        CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", "param.sql")
+        files.Write("Site.nam", "")
+        files.Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
+        files.CreateDatabase(Path.Combine(dbsFolder, "Site.mdb"), "Site.sql", SampleSiteRows("site.sql"))
+        files.CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", SampleSiteRows("param.sql"))
         SampleSite.Main(New String() {Directory.CreateDirectory(Path.Combine(dbsFolder, "Media", "Palettes")).FullName})
     End Sub
 
@@ -59,29 +59,13 @@ Partial Public Class StartTests
         End Try
     End Function
 
-    Private Sub Write(name As String, text As String)
-        Dim file As String = Path.Combine(appFolder, name)
-        System.IO.File.WriteAllText(file, text)
-        written.Add(file)
-    End Sub
-
-    ''' <summary>sqlite3 file &lt; 001's schema, followed by the sample site's rows.</summary>
-    Private Sub CreateDatabase(file As String, schema As String, rows As String)
-        System.IO.File.Delete(file)
-        Dim schemaFolder As String = Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "Database")
-        Dim start As New ProcessStartInfo("sqlite3", """" & file & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
-        Using sqlite As Process = Process.Start(start)
-            sqlite.StandardInput.Write(System.IO.File.ReadAllText(Path.Combine(schemaFolder, schema)) & System.IO.File.ReadAllText(Path.Combine(schemaFolder, "..", "SampleSite", rows)))
-            sqlite.StandardInput.Close()
-            sqlite.WaitForExit()
-        End Using
-        written.Add(file)
-    End Sub
+    ''' <summary>The sample site's rows (stubs/SymbolBuilderSite), for 001's schema.</summary>
+    Private Shared Function SampleSiteRows(rows As String) As String
+        Return System.IO.File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "SampleSite", rows))
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each file As String In written
-            System.IO.File.Delete(file)
-        Next
+        files.DeleteAll()
         Directory.Delete(dbsFolder, True)
         host.Kill()
         host.WaitForExit()
