@@ -7,23 +7,10 @@ Imports Syncfusion.Windows.Forms.Tools.XPMenus
 ''' <summary>Map maintenance, drawing and styling, view, and user libraries, from the main window and the map's bars.</summary>
 <Collection("SampleSite")>
 Public Class EditJobTests
-    Implements IDisposable
-    Private ReadOnly site As SampleSite
-    Private ReadOnly main As frmMain
-    Private ReadOnly map As SymbolForm
-    Private ReadOnly diagram As Controls.Diagram
+    Inherits MapWindowTests
 
     Public Sub New(site As SampleSite)
-        Me.site = site
-        site.Reset()
-        main = New frmMain("1,EN,5,operator1")
-        main.Show()
-        map = CType(main.MdiChildren.Single(), SymbolForm)
-        diagram = map.Diagram
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        main.Dispose()
+        MyBase.New(site)
     End Sub
 
     Private Function Nodes() As Node()

@@ -7,23 +7,10 @@ Imports Syncfusion.Windows.Forms.Tools.XPMenus
 ''' <summary>The designer's jobs on a map, each from the main window as the user starts it.</summary>
 <Collection("SampleSite")>
 Public Class MapJobTests
-    Implements IDisposable
-    Private ReadOnly site As SampleSite
-    Private ReadOnly main As frmMain
-    Private ReadOnly map As SymbolForm
-    Private ReadOnly diagram As Controls.Diagram
+    Inherits MapWindowTests
 
     Public Sub New(site As SampleSite)
-        Me.site = site
-        site.Reset()
-        main = New frmMain("1,EN,5,operator1")
-        main.Show()
-        map = CType(main.MdiChildren.Single(), SymbolForm)
-        diagram = map.Diagram
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        main.Dispose()
+        MyBase.New(site)
     End Sub
 
     ''' <summary>The main window's idle refresh (the test runs no message loop).</summary>

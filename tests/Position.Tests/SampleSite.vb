@@ -103,3 +103,25 @@ End Class
 Public Class SampleSiteCollection
     Implements ICollectionFixture(Of SampleSite)
 End Class
+
+''' <summary>The main window of user 5 on the sample site as first made, with its default map 42 open.</summary>
+Public MustInherit Class MapWindowTests
+    Implements IDisposable
+    Protected ReadOnly site As SampleSite
+    Protected ReadOnly main As Samples.DiagramTool.frmMain
+    Protected ReadOnly map As Samples.DiagramTool.SymbolForm
+    Protected ReadOnly diagram As Controls.Diagram
+
+    Protected Sub New(site As SampleSite)
+        Me.site = site
+        site.Reset()
+        main = New Samples.DiagramTool.frmMain("1,EN,5,operator1")
+        main.Show()
+        map = CType(main.MdiChildren.Single(), Samples.DiagramTool.SymbolForm)
+        diagram = map.Diagram
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        main.Dispose()
+    End Sub
+End Class
