@@ -73,12 +73,7 @@ Module Drive
 
     ''' <summary>One query's answer from the site database, rows on lines, columns split by |.</summary>
     Function Sql(site As SampleSite, query As String) As String
-        Dim start As New ProcessStartInfo("sqlite3", """" & Path.Combine(site.DbsFolder, "Site.mdb") & """ """ & query & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using sqlite As Process = Process.Start(start)
-            Dim text = sqlite.StandardOutput.ReadToEnd()
-            sqlite.WaitForExit()
-            Return text.Trim()
-        End Using
+        Return SiteFiles.Query(Path.Combine(site.DbsFolder, "Site.mdb"), query)
     End Function
 
     ''' <summary>The nodes of a saved map file, as names and tags.</summary>

@@ -30,6 +30,16 @@ Public Class SiteFiles
         Add(file)
     End Sub
 
+    ''' <summary>sqlite3's answer to one query of a database: rows on lines, columns split by |.</summary>
+    Public Shared Function Query(file As String, sql As String) As String
+        Dim start As New ProcessStartInfo("sqlite3", """" & file & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using sqlite As Process = Process.Start(start)
+            Dim result As String = sqlite.StandardOutput.ReadToEnd().Trim()
+            sqlite.WaitForExit()
+            Return result.Replace(vbCrLf, vbLf)
+        End Using
+    End Function
+
     Public Sub DeleteAll()
         For Each file As String In Me
             System.IO.File.Delete(file)

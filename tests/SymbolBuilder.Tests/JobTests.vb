@@ -77,12 +77,7 @@ Partial Public Class StartTests
 
     ''' <summary>sqlite3's lines for a query of the site database.</summary>
     Private Function Rows(sql As String) As String
-        Dim start As New ProcessStartInfo("sqlite3", """" & Path.Combine(dbsFolder, "Site.mdb") & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using sqlite As Process = Process.Start(start)
-            Dim result As String = sqlite.StandardOutput.ReadToEnd().Trim()
-            sqlite.WaitForExit()
-            Return result.Replace(vbCrLf, vbLf)
-        End Using
+        Return SiteFiles.Query(Path.Combine(dbsFolder, "Site.mdb"), sql)
     End Function
 
     ''' <summary>The symbols of a palette file, read as the PaletteGroupBar reads it; the whole file is the palette.</summary>
