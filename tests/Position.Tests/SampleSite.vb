@@ -44,9 +44,7 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
 "
 
     Public Sub New()
-        Dim repo As String = Path.GetFullPath(Path.Combine(AppFolder, "..", "..", "..", ".."))
-        daemon = Process.Start(New ProcessStartInfo(Path.Combine(repo, "stubs", "bin", "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Threading.Thread.Sleep(300)
+        daemon = StartDaemon()
 
         files.Write("Site.nam", "")
         files.Write("Site.ini", "DbsFolder=" & DbsFolder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
@@ -95,7 +93,7 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
     Public Sub Dispose() Implements IDisposable.Dispose
         files.DeleteAll()
         Directory.Delete(DbsFolder, True)
-        If Not daemon.HasExited Then daemon.Kill()
+        If daemon IsNot Nothing AndAlso Not daemon.HasExited Then daemon.Kill()
     End Sub
 End Class
 

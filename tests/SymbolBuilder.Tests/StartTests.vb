@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram.Controls
@@ -19,22 +18,14 @@ Partial Public Class StartTests
 
     Private ReadOnly appFolder As String = New DotNetTools.File().GetAppPath()
     Private ReadOnly dbsFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "SymbolBuilderTests")).FullName
-    Private ReadOnly stubBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location), "..", "..", "..", "..", "stubs", "bin"))
     Private ReadOnly files As New SiteFiles
     Private daemon As Process
     Private ReadOnly host As Process
     Private ReadOnly received As New System.Text.StringBuilder
 
     Public Sub New()
-        ' A daemon is started only when none answers on the port the code names.
-        If Not IsDaemonListening() Then
-            daemon = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim waited As Integer = 0
-            Do Until IsDaemonListening() OrElse waited > 5000
-                Threading.Thread.Sleep(100) : waited += 100
-            Loop
-        End If
-        host = Process.Start(New ProcessStartInfo(Path.Combine(stubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
+        daemon = StartDaemon()
+        host = Process.Start(New ProcessStartInfo(Path.Combine(StubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
         AddHandler host.OutputDataReceived, Sub(s, e)
                                                 SyncLock received
                                                     received.AppendLine(e.Data)
@@ -48,16 +39,6 @@ Partial Public Class StartTests
         files.CreateDatabase(Path.Combine(appFolder, "Param.mdb"), "Param.sql", SampleSiteRows("param.sql"))
         SampleSite.Main(New String() {Directory.CreateDirectory(Path.Combine(dbsFolder, "Media", "Palettes")).FullName})
     End Sub
-
-    Private Shared Function IsDaemonListening() As Boolean
-        Try
-            Using client As New TcpClient("127.0.0.1", 4803)
-                Return True
-            End Using
-        Catch ex As SocketException
-            Return False
-        End Try
-    End Function
 
     ''' <summary>The sample site's rows (stubs/SymbolBuilderSite), for 001's schema.</summary>
     Private Shared Function SampleSiteRows(rows As String) As String
