@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram.Controls
 Imports Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
@@ -56,14 +55,6 @@ Partial Public Class StartTests
         End If
     End Sub
 
-    Private Shared Function Field(Of T)(main As frmMain, name As String) As T
-        ' WithEvents fields are properties over a hidden field.
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        Dim plain As FieldInfo = GetType(frmMain).GetField(name, flags)
-        If plain IsNot Nothing Then Return CType(plain.GetValue(main), T)
-        Return CType(GetType(frmMain).GetProperty(name, flags).GetValue(main), T)
-    End Function
-
     <Fact>
     Public Sub StartsWithThePalettesAndOpensAPaletteSymbolInASymbolForm()
         Dim main As New frmMain()
@@ -73,7 +64,7 @@ Partial Public Class StartTests
         Assert.Equal(ConnectionState.Open, frmMain.DBConnection.State)
         Assert.Equal(ConnectionState.Open, frmMain.uniqueConnectionParam.State)
 
-        Dim bar As PaletteGroupBar = Field(Of PaletteGroupBar)(main, "PaletteGroupBar1")
+        Dim bar As PaletteGroupBar = Member(Of PaletteGroupBar)(main, "PaletteGroupBar1")
         Dim names As New List(Of String)
         For i As Integer = 0 To bar.PaletteCount - 1
             names.Add(bar.GetPalette(i).Name)
@@ -86,18 +77,17 @@ Partial Public Class StartTests
             If bar.GetPalette(i).Name = "Doors" Then bar.SelectedItem = i
         Next
         Dim view As PaletteGroupView = CType(bar.GroupBarItems(bar.SelectedItem).Client, PaletteGroupView)
-        Dim onMouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-        onMouseDown.Invoke(view, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+        Raise(view, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
         Assert.Equal("Door1_OPEN", view.SelectedNode.Name)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, New Object() {EventArgs.Empty})
+        Raise(view, "OnDoubleClick", EventArgs.Empty)
 
-        Dim form As SymbolForm = Field(Of SymbolForm)(main, "activeSymbolForm")
+        Dim form As SymbolForm = Member(Of SymbolForm)(main, "activeSymbolForm")
         Assert.NotNull(form)
         Assert.Same(main, form.MdiParent)
         Assert.Equal("Door1", form.FileName)
         Assert.Equal("Door1_OPEN", form.Diagram.Model.Nodes(0).Name)
         ' The door palette's animation groups fill the tree: one group, the default one.
-        Dim tree As TreeViewAdv = Field(Of TreeViewAdv)(main, "trvaAnimations")
+        Dim tree As TreeViewAdv = Member(Of TreeViewAdv)(main, "trvaAnimations")
         Assert.Equal(1, tree.Nodes.Count)
         Dim group As TreeNodeAdv = CType(tree.Nodes(0), TreeNodeAdv)
         Assert.Equal("Door animation", group.Text)
