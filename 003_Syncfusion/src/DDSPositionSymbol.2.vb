@@ -234,7 +234,8 @@ Public MustInherit Class DDSPositionSymbol
 
             DiagramUpdateDateTime = CDate(row("Diagram_Update_Date_Time"))
             SOC = CInt(row("SOC"))
-            SiteName = DDSMapDiagram.GetSiteNameBySOC(SOC)
+            ' Site names are read only in multi-site mode (DDSDB.GetUserSocsAndModes), as the other callers test.
+            If New DotNetTools.Ini().MultiSite Then SiteName = DDSMapDiagram.GetSiteNameBySOC(SOC)
             Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
