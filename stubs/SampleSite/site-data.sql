@@ -61,11 +61,11 @@ INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Com
   (4, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#4)'),
   (5, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Output_CLOSE(#5)'),
   (6, 4, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Controller 1'),
-  (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Hall camera'),
-  (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Lights on'),
-  (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'First floor'),
+  (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Camera(#7)'),
+  (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Action(#8)'),
+  (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'MapLink(#9)'),
   (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)'),
-  (12, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Lock down');
+  (12, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Action(#12)');
 
 -- operators 16 and 17 (same rights as 5) with a view saved at their last exit: 16 last used the
 -- default map at 150 % with the inputs layer hidden; 17 last used the first floor at 150 %
@@ -80,7 +80,7 @@ INSERT INTO USERS_PROFILE (User_ID, Is_Networks_Layer_Visible, Is_Controllers_La
 -- a camera on the first floor drawn only between 50 % and 200 %
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (11, 5, 1, 0, 50, 200, 'CAMERA', 1, 2, 1, 'Hall camera');
+  (11, 5, 1, 0, 50, 200, 'CAMERA', 1, 2, 1, 'Camera(#11)');
 
 -- the map designer (003): the networks map's controller symbol, and the date it reads with each placed symbol
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES

@@ -92,7 +92,7 @@ Public Class LiveDataTests
         s.Report("j1.counters=" & Counters(s))
         s.Report("j1.grid=" & Grid(s))
         s.Report("j1.confirmAll=" & s.UI(Function() CStr(s.Call("biConfirmAll").Enabled)))
-        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "First floor"}
+        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "MapLink(#9)"}
             s.Report("j2." & name & "=" & State(s, name))
         Next
         s.Report("j2.layer0=" & s.UI(Function() String.Join(",", CType(s.Call("diagram1"), Controls.Diagram).Model.Layers(0).Nodes.Cast(Of Node)().Select(Function(n) n.Name).Distinct())))
@@ -127,7 +127,7 @@ Public Class LiveDataTests
 
         ' J7: tooltips (input 4 gets a week program whose only window is one second after midnight).
         Sql("INSERT INTO DLYPRG VALUES (2, '00:00:00', '00:00:01', '00:00:00', '00:00:00', '00:00:00', '00:00:00', '00:00:00', '00:00:00'); INSERT INTO WP (ID, DLP1, DLP2, DLP3, DLP4, DLP5, DLP6, DLP7, DLP8) VALUES (2, 2, 2, 2, 2, 2, 2, 2, 2); UPDATE Alarm SET WP = 2 WHERE Input = 4;")
-        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "Output(#5)", "First floor", "Lights on"}
+        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "Output(#5)", "MapLink(#9)", "Action(#8)"}
             s.Report("j7." & name & "=" & Tip(s, name))
         Next
 
@@ -137,7 +137,7 @@ Public Class LiveDataTests
         s.Call("RefreshMap")
         s.Report("j5.Controller 1=" & State(s, "Controller 1"))
         Dim galaxy = Function()
-                         Dim n = Node(s, "Lights on")
+                         Dim n = Node(s, "Action(#8)")
                          Return String.Format("galaxy={0} arm={1} alarm={2}", n.IsGalaxy, CInt(n.GalaxyGroupArmAnimationState), CInt(n.GalaxyGroupAlarmAnimationState))
                      End Function
         Dim loaded = galaxy()
@@ -226,7 +226,7 @@ Public Class LiveDataTests
         Assert.Contains("aa=1", R("j2.Input(#3)"))
         Assert.Contains("aa=3", R("j2.Input(#4)"))
         Assert.Contains("aa=4", R("j2.Door(#1)"))
-        Assert.Contains("aa=3", R("j2.First floor"))
+        Assert.Contains("aa=3", R("j2.MapLink(#9)"))
         Assert.Contains("Forced3", R("j2.layer0"))
         Assert.Equal("True", R("j2.blinks"))
     End Sub
@@ -268,8 +268,8 @@ Public Class LiveDataTests
         Assert.Equal("Window office (Not armed)", R("j7.Input(#4)"))
         Assert.Equal("Front door (Armed)", R("j7.Door(#1)"))
         Assert.Equal("Siren (OK)", R("j7.Output(#5)"))
-        Assert.Equal("First floor", R("j7.First floor"))
-        Assert.Equal("Lights on", R("j7.Lights on"))
+        Assert.Equal("First floor", R("j7.MapLink(#9)"))
+        Assert.Equal("Lights on", R("j7.Action(#8)"))
     End Sub
 
     <Fact>
