@@ -37,15 +37,6 @@ Public NotInheritable Class SampleSiteRun
         Return Process.Start(si)
     End Function
 
-    Private Shared Sub Collect(p As Process, into As StringBuilder)
-        AddHandler p.OutputDataReceived, Sub(s, e)
-                                             SyncLock into
-                                                 into.AppendLine(e.Data)
-                                             End SyncLock
-                                         End Sub
-        p.BeginOutputReadLine()
-    End Sub
-
     Public Sub New(commandLine As String, Optional scenario As String = Nothing)
         Directory.CreateDirectory(Folder)
         For Each source In {Path.Combine(Root, "001_CollectionBase", "src", "bin", "Debug"), AppDomain.CurrentDomain.BaseDirectory}
@@ -101,15 +92,6 @@ Public NotInheritable Class SampleSiteRun
             SyncLock hostOut : Return hostOut.ToString() : End SyncLock
         End Get
     End Property
-
-    Public Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
-        Dim until = Now.AddSeconds(seconds)
-        Do Until condition()
-            If Now > until Then Return False
-            Threading.Thread.Sleep(250)
-        Loop
-        Return True
-    End Function
 
     ''' <summary>How many pixels of the screen have the colour (every second pixel each way).</summary>
     Public Shared Function PixelsOf(color As Color) As Integer

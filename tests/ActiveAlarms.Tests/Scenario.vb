@@ -31,7 +31,7 @@ Public NotInheritable Class Scenario
     End Sub
 
     Public Shared Function WaitUntil(condition As Func(Of Boolean), seconds As Integer) As Boolean
-        Return SampleSiteRun.WaitFor(condition, seconds)
+        Return WaitFor(condition, seconds)
     End Function
 
     ''' <summary>Has the host stand-in push a command ("refresh aa gui", "sync gui", ...) with its data files.</summary>
@@ -49,7 +49,7 @@ Public Module ScenarioHost
         Dim runner As New Thread(
             Sub()
                 Dim s As New Scenario
-                SampleSiteRun.WaitFor(Function() Application.OpenForms.OfType(Of frmMain).Any(Function(f) f.Visible), 120)
+                WaitFor(Function() Application.OpenForms.OfType(Of frmMain).Any(Function(f) f.Visible), 120)
                 s.Form = Application.OpenForms.OfType(Of frmMain).First()
                 Try
                     steps.Invoke(Nothing, {s})

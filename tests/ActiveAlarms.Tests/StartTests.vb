@@ -8,7 +8,7 @@ Public Class StartTests
     Public Sub StartLoadsTheSampleSiteAndShowsItsDefaultMap()
         Using run As New SampleSiteRun("1111111111111,EN,5,operator1")
             ' The host is asked for its data only once the user's sites and the default map are loaded.
-            Assert.True(SampleSiteRun.WaitFor(Function() run.Host.Contains("<cmd>Get_ActualMode_XML</cmd>"), 90), run.Host)
+            Assert.True(WaitFor(Function() run.Host.Contains("<cmd>Get_ActualMode_XML</cmd>"), 90), run.Host)
             Assert.Contains("myID=""aa_" & Environment.MachineName & """", run.Host)
             Assert.False(run.Program.HasExited)
             Threading.Thread.Sleep(5000)
@@ -34,7 +34,7 @@ Public Class StartTests
     Public Sub UserWithoutSitesGetsNoFurtherThanTheCheck()
         ' User 9 has no USERSOC row: the start stops at "GetUserSocsAndModes() methods failure!".
         Using run As New SampleSiteRun("1111111111111,EN,9,nobody")
-            Assert.False(SampleSiteRun.WaitFor(Function() run.Host.Contains("Get_aaXML"), 30))
+            Assert.False(WaitFor(Function() run.Host.Contains("Get_aaXML"), 30))
             Assert.False(run.Program.HasExited)
             Assert.Equal(0, SampleSiteRun.PixelsOf(Color.Beige))
         End Using

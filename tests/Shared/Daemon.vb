@@ -1,7 +1,10 @@
 Imports System.IO
 Imports System.Net.Sockets
 
-''' <summary>The messaging stand-in's daemon (stubs/bin/spread-daemon) on the port the code names.</summary>
+''' <summary>
+''' The messaging stand-in's daemon (stubs/bin/spread-daemon) on the port the code names; what a
+''' stand-in process prints; a wait for a condition.
+''' </summary>
 Public Module Daemon
     ''' <summary>stubs/bin, seen from the tests' bin/Debug folder.</summary>
     Public ReadOnly StubBin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Daemon).Assembly.Location), "..", "..", "..", "..", "stubs", "bin"))
@@ -10,11 +13,28 @@ Public Module Daemon
     Public Function StartDaemon() As Process
         If IsDaemonListening() Then Return Nothing
         Dim started As Process = Process.Start(New ProcessStartInfo(Path.Combine(StubBin, "spread-daemon")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim waited As Integer = 0
-        Do Until IsDaemonListening() OrElse waited > 5000
-            Threading.Thread.Sleep(100) : waited += 100
-        Loop
+        WaitFor(AddressOf IsDaemonListening, 5)
         Return started
+    End Function
+
+    ''' <summary>Collects what the process prints, line by line, as it prints it.</summary>
+    Public Sub Collect(p As Process, into As Text.StringBuilder)
+        AddHandler p.OutputDataReceived, Sub(s, e)
+                                             SyncLock into
+                                                 into.AppendLine(e.Data)
+                                             End SyncLock
+                                         End Sub
+        p.BeginOutputReadLine()
+    End Sub
+
+    ''' <summary>Waits until the condition holds, for the seconds given at most; False when it never did.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > until Then Return False
+            Threading.Thread.Sleep(250)
+        Loop
+        Return True
     End Function
 
     Private Function IsDaemonListening() As Boolean

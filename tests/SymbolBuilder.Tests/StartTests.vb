@@ -25,12 +25,7 @@ Partial Public Class StartTests
     Public Sub New()
         daemon = StartDaemon()
         host = Process.Start(New ProcessStartInfo(Path.Combine(StubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
-        AddHandler host.OutputDataReceived, Sub(s, e)
-                                                SyncLock received
-                                                    received.AppendLine(e.Data)
-                                                End SyncLock
-                                            End Sub
-        host.BeginOutputReadLine()
+        Collect(host, received)
         Threading.Thread.Sleep(300)
         files.Write("Site.nam", "")
         files.Write("Site.ini", "DbsFolder=" & dbsFolder & "\" & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "FontName=DejaVu Sans" & vbCrLf)
@@ -113,10 +108,7 @@ Partial Public Class StartTests
     <Fact>
     Public Sub EmptyCommandLineIsReportedToTheHostAndRejected()
         Assert.False(New frmMain().StartBuilder(""))
-        Dim waited As Integer = 0
-        Do Until Reports().Contains("No arguments accepted!") OrElse waited > 5000
-            waited += 500
-        Loop
+        WaitFor(Function() Reports().Contains("No arguments accepted!"), 5)
         Assert.Contains("<cmd>AddError</cmd><param><query><ErrNum>0</ErrNum><ErrDescription>No arguments accepted!</ErrDescription>", Reports())
     End Sub
 End Class
