@@ -92,10 +92,10 @@ Partial Public Class frmMain
                     ' DDSOutputLayer.
                     If .SymbolType <> DDSPositionSymbol.SymbolTypes.InputsGroup AndAlso .SymbolType <> DDSPositionSymbol.SymbolTypes.Map AndAlso .SymbolType <> DDSPositionSymbol.SymbolTypes.FreeEstablished Then CType(ddsLayer1, DDSOutputLayer).HideOpenOrCloseLayerOffSymbol(ddsNode1)
                     If ddsLayer1.Visible Then ddsNode1.ControlSymbolVisibilityByZoomValue(MagnificationValue)
-                    ' Free shapes animate through line and fill colour, doors and inputs through
-                    ' appended attachments. Other symbol types get no animation call here.
+                    ' Free shapes, inputs groups and map links animate through line and fill colour,
+                    ' doors and inputs through appended attachments, as when they are laid on the map.
                     Select Case .SymbolType
-                        Case DDSPositionSymbol.SymbolTypes.FreeEstablished, DDSPositionSymbol.SymbolTypes.FreeShape
+                        Case DDSPositionSymbol.SymbolTypes.FreeEstablished, DDSPositionSymbol.SymbolTypes.FreeShape, DDSPositionSymbol.SymbolTypes.InputsGroup, DDSPositionSymbol.SymbolTypes.Map
                             .AnimateByLineAndFillColor(biAutoSelectLastAlarm.Checked)
                         Case DDSPositionSymbol.SymbolTypes.Door, DDSPositionSymbol.SymbolTypes.Input
                             .AnimateSymbolByAppending(biAutoSelectLastAlarm.Checked)

@@ -105,3 +105,19 @@ INSERT INTO "USER" (ID, "Level") VALUES (6, 1);
 INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (6, 1, 1), (6, 2, 1);
 -- the daily program's unused windows are empty ones (00:00 to 00:00), as the armed check reads all four
 UPDATE DLYPRG SET Start2 = '00:00:00', End2 = '00:00:00', Start3 = '00:00:00', End3 = '00:00:00', Start4 = '00:00:00', End4 = '00:00:00';
+
+-- an inputs group (symbol type 9) of the PIR hall and the office window, placed on the ground floor
+INSERT INTO IGRP (ID, Name, SOC) VALUES (1, 'Hall sensors', 1);
+INSERT INTO Join_Input (IGRP, ID_Input) VALUES (1, 3), (1, 4);
+INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
+  (8, 'InputsGroup', 'N', 'InputsGroup', 1, 9);
+INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
+    Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
+  (32, 8, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'InputsGroup(#32)');
+
+-- multi-site (MultiSite=1): site 3 is managed by PC 2, whose messaging group is its name server2;
+-- operator 7 watches sites 1 (managed by this machine, PC 1) and 3
+INSERT INTO SOC (ID, Name, ManagedBy) VALUES (3, 'Third site', 2);
+INSERT INTO PC (ID, PC_Name, SOC) VALUES (2, 'server2', 3);
+INSERT INTO "USER" (ID, "Level") VALUES (7, 1);
+INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (7, 1, 1), (7, 3, 1);

@@ -140,7 +140,7 @@ Public Class MapViewTests
         Dim r = Run("MapViewTests.SwitchMapsSteps").Split(vbLf(0))
         Assert.Equal("First floor 100%/100/100 Input(#10) Camera(#11) Input(#31)", r(0))
         Assert.Equal("Map 1 saved 150", r(1))
-        Assert.Equal("Ground floor 150%/150/150 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12)", r(2))
+        Assert.Equal("Ground floor 150%/150/150 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(2))
         Assert.Equal("badges 5 actions True", r(3))
         Assert.Equal(r(0), r(4))
     End Sub
@@ -198,8 +198,8 @@ Public Class MapViewTests
     Public Sub LayerListHidesAndShowsDoorsInputsOutputsAndCameras()
         Dim r = Run("MapViewTests.LayerSteps").Split(vbLf(0))
         ' the alarmed front door and PIR hall stay, as the code wants for alarmed symbols
-        Assert.Equal("Ground floor 100%/100/100 Controller 1 Action(#8) MapLink(#9) Action(#12)", r(0))
-        Assert.Equal("Ground floor 100%/100/100 Input(#4) Controller 1 Action(#8) MapLink(#9) Action(#12)", r(1))
+        Assert.Equal("Ground floor 100%/100/100 Controller 1 Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
+        Assert.Equal("Ground floor 100%/100/100 Input(#4) Controller 1 Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(1))
     End Sub
 
     Public Shared Sub LocateSteps(s As Scenario)
@@ -253,7 +253,7 @@ Public Class MapViewTests
     Public Sub SearchFiltersFromThreeCharactersFindsTheSymbolAndRefusesADuplicateName()
         Dim r = Run("MapViewTests.SearchSteps").Split(vbLf(0))
         ' two characters: no filter, no search
-        Assert.Equal("'wi' False [Front door,Back door,PIR hall,Window office,Siren,Hall camera,First floor] ", r(0))
+        Assert.Equal("'wi' False [Front door,Back door,PIR hall,Window office,Siren,Hall camera,Hall sensors,First floor] ", r(0))
         Assert.Equal("'Window office' True [Window office] Input_CLOSE(#4)", r(1))
         Assert.StartsWith("100%/", r(2))
         Assert.EndsWith(" Input_CLOSE(#4)", r(2))
@@ -273,7 +273,7 @@ Public Class MapViewTests
     Public Sub F5AndTheRefreshButtonRebuildTheIndexReloadTheMapAndAskTheHostAgain()
         Dim host As String = Nothing
         Dim r = Run("MapViewTests.RefreshSteps", host:=host).Split(vbLf(0))
-        Assert.Equal("index rebuilt True Ground floor 100%/100/100 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12)", r(0))
+        Assert.Equal("index rebuilt True Ground floor 100%/100/100 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
         For Each request In {"Get_aaXML", "Get_ioXML", "Get_ActualMode_XML"}
             Assert.Equal(3, host.Split({"<cmd>" & request & "</cmd>"}, StringSplitOptions.None).Length - 1)
         Next
@@ -295,7 +295,7 @@ Public Class MapViewTests
     <Fact>
     Public Sub ExitUpdatesTheOperatorsProfileWhichTheNextStartRestores()
         Dim r = Run("MapViewTests.ProfileSteps", "1111111111111,EN,16,operator16").Split(vbLf(0))
-        Assert.Equal("Ground floor 150%/150/150 Door(#2) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12)", r(0))
+        Assert.Equal("Ground floor 150%/150/150 Door(#2) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
         Assert.Equal("closed in time", r(1))
         Assert.Equal("1|0|1|0|200|2", r(2))
     End Sub

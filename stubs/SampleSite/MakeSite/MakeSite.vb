@@ -49,7 +49,7 @@ Module MakeSite
             Shape("LeftOpenTooLong", "ellipse", Color.DarkRed, 0, 0, 8, 8), Shape("CommError", "ellipse", Color.Black, 0, 0, 8, 8),
             Shape("NotActive", "ellipse", Color.Gray, 0, 0, 8, 8), Shape("Controller", "rect", Color.SteelBlue, 0, 0, 40, 30),
             Shape("Camera", "rect", Color.Plum, 0, 0, 30, 20), Shape("Action", "ellipse", Color.Gold, 0, 0, 30, 30),
-            Shape("MapLink", "rect", Color.LightSkyBlue, 0, 0, 60, 24))
+            Shape("MapLink", "rect", Color.LightSkyBlue, 0, 0, 60, 24), Shape("InputsGroup", "rect", Color.Khaki, 0, 0, 60, 24))
         ' Doors, inputs and outputs: the closed symbol that is placed, and the open one shown over it.
         SavePalette(palettes, "Doors", Shape("Door_CLOSE", "rect", Color.SaddleBrown, 0, 0, 40, 12), Shape("Door_OPEN", "rect", Color.Orange, 0, 0, 40, 12))
         SavePalette(palettes, "Inputs", Shape("Input_CLOSE", "ellipse", Color.MediumSeaGreen, 0, 0, 24, 24), Shape("Input_OPEN", "ellipse", Color.Tomato, 0, 0, 24, 24))
