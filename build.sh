@@ -11,12 +11,17 @@ dotnet build All.sln -nologo -v q -clp:ErrorsOnly
 
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 rm -rf out/tests && mkdir -p out/tests
-rc=0
 # One runner a test assembly, each writing its own results.
 for dll in tests/*/bin/Debug/*.Tests.dll tests/*/bin/Debug/*.Tests.exe; do
   [ -f "$dll" ] || continue
   name=$(basename "${dll%.*}")
-  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "out/tests/$name.xml" || rc=1
+  timeout 1500 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "out/tests/$name.xml" || true
+  # Mono can hang finalizing WinForms controls as the runner unloads the test domain, before the
+  # results are written: run such an assembly once more.
+  if [ ! -f "out/tests/$name.xml" ]; then
+    echo "$name: the runner ended without results; running it again"
+    timeout 1500 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "out/tests/$name.xml" || true
+  fi
 done
 # The closing line: N passed, N failed (an assembly whose run wrote no results counts as one failure).
 python3 - <<'PY'
@@ -31,5 +36,5 @@ for d in glob.glob('tests/*/bin/Debug/*.Tests.dll') + glob.glob('tests/*/bin/Deb
         p += int(a.get('passed', 0))
         f += int(a.get('failed', 0)) + int(a.get('errors', 0))
 print(f"{p} passed, {f} failed")
+exit(1 if f or not p else 0)
 PY
-exit $rc
