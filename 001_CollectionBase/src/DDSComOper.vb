@@ -74,8 +74,8 @@ Public Class DDSComOper
     ''' </summary>
     Public Enum OutputActions
         ReturnToNormalMode = 1
-        ConstantOn = 6
-        ConstantOff = 7
+        ConstantOff = 6
+        ConstantOn = 7
         ActivateForXSeconds = 12
     End Enum
 

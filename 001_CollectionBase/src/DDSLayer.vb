@@ -218,7 +218,7 @@ Public Class DDSLayer
 #Region "Public Properties"
 
     ''' <summary>
-    ''' This is a separate flag. It is independent of MyBase.Visible, which DDSVisible returns.
+    ''' This is a separate flag. It is independent of MyBase.Visible, which NodeVisibility returns.
     ''' </summary>
     Public Property Visible() As Boolean
         Get

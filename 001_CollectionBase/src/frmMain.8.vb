@@ -15,7 +15,7 @@ Partial Public Class frmMain
 
 #Region "Declarations"
     ''' <summary>
-    ''' Used both as the active value of a row and to build the grid column name "dc1".
+    ''' The active value of a row (its ActiveAlarmValue field).
     ''' </summary>
     Const ACTIVE_ALARM_ON_VALUE As String = "1"
 

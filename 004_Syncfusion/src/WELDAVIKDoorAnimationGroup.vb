@@ -100,7 +100,7 @@ Public Class WELDAVIKDoorAnimationGroup
     End Function
 
     ''' <summary>
-    ''' With neither On nor Off optioned, RelayOff is returned, the same value ValidateOptions
+    ''' The optioned relay node's state; with none optioned, RelayOff is returned, the same value ValidateOptions
     ''' selects when nothing is chosen. A failure returns the enum's default value.
     ''' </summary>
     Public Overridable Property RelayState() As WELDAVIKDoorAppendSymbol.RelayAnimationStates

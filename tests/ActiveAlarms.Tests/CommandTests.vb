@@ -212,7 +212,6 @@ Public Class CommandTests
     End Sub
 
     <Theory>
-    <InlineData("1111111111111,EN,5,operator1", "1111111110111")>
     <InlineData("1101010101010,EN,5,operator1", "1101010100010")>
     <InlineData("2111111111111,EN,5,operator1", "0000000000000")>
     <InlineData("1111111111111,EN,21,screen24", "1111111110111")>

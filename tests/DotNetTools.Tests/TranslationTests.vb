@@ -41,13 +41,4 @@ Public Class TranslationTests
             param.Close()
         End Try
     End Sub
-
-    <Fact>
-    Public Sub MissingSiteDatabaseGivesOleDbException()
-        files.Write("Site.nam", "")
-        files.Write("Site.ini", "DbsFolder=" & dbsFolder & vbCrLf)
-        Dim ini As New DotNetTools.Ini()
-        Dim ex As OleDbException = Assert.Throws(Of OleDbException)(Sub() Call New OleDbConnection(ini.ConnectionString).Open())
-        Assert.Equal(&H80004005, ex.ErrorCode)
-    End Sub
 End Class

@@ -14,15 +14,9 @@ Public Class FollowUpTests
     <Fact>
     Public Sub PositionedSymbolPropertiesOpenWithoutAnErrorOnASingleSite()
         Dim received As New Text.StringBuilder
-        Dim hostStandin As String = Path.GetFullPath(Path.Combine(site.AppFolder, "..", "..", "..", "..", "stubs", "bin", "host-standin"))
-        Dim host As Process = Process.Start(New ProcessStartInfo(hostStandin, "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
-        AddHandler host.OutputDataReceived, Sub(s, e)
-                                                SyncLock received
-                                                    received.AppendLine(e.Data)
-                                                End SyncLock
-                                            End Sub
-        host.BeginOutputReadLine()
-        Threading.Thread.Sleep(300)
+        Dim host As Process = Process.Start(New ProcessStartInfo(Path.Combine(StubBin, "host-standin"), "-g op1") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
+        Collect(host, received)
+        Assert.True(WaitFor(Function() received.ToString().Contains("joined op1"), 5))
 
         SelectNode(diagram, diagram.Model.Nodes.Cast(Of Node)().Single(Function(n) n.Name = "Door3"))
         WhenShown(Function(f) TypeOf f Is TabSheetsWithComboDropDown.frmSymbolProperty, Sub(dialog) Find(Of Button)(dialog, "btnCancel").PerformClick())

@@ -56,10 +56,6 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Public xpBarView As Bar
         Private components As System.ComponentModel.IContainer
         Public barLinks As Bar
-        ''' <summary>
-        ''' A multi-name declaration gives every name the same modifiers and type, so all five are
-        ''' WithEvents BarItem fields.
-        ''' </summary>
         Friend WithEvents biRoundRect As BarItem
         ''' <summary>
         ''' Unlike cbiMagnification, these combo boxes lack WithEvents, so their events can only be
