@@ -1,5 +1,3 @@
-Imports System.Drawing
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Tools.XPMenus
 Imports DiagramControl = Syncfusion.Windows.Forms.Diagram.Controls.Diagram

@@ -1,6 +1,3 @@
-Imports System.Diagnostics
-Imports System.Linq
-Imports System.Drawing
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text

@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Threading
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Runs a test's steps inside the alarm monitor's own process. SampleSiteRun starts this test

@@ -1,4 +1,3 @@
-Imports System.Drawing
 
 ''' <summary>The start of the alarm monitor on the sample site, and the mistakes its start checks.</summary>
 <Collection("Display")>

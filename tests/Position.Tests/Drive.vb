@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram
 
 ''' <summary>What the user does, done on the program's own windows: answering a modal window, the

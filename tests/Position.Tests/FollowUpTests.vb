@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram
 
 ''' <summary>Faults found after the designer's jobs were done, each through the main window as the user meets it.</summary>

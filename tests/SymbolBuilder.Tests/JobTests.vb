@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Diagram.Controls
 Imports Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool

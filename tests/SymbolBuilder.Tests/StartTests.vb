@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram.Controls
 Imports Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 Imports Syncfusion.Windows.Forms.Tools
