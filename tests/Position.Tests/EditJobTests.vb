@@ -38,6 +38,17 @@ Public Class EditJobTests
         Assert.False(File.Exists(Path.Combine(site.DbsFolder, "Media", "Maps", "42.edd")))
     End Sub
 
+    ''' <summary>A symbol not yet placed keeps its symbol's tag: the position row of that number (on another map) stays.</summary>
+    <Fact>
+    Public Sub UnallocateAllLeavesTheRowNumberedAsAnUnplacedSymbolsTag()
+        Sql(site, "INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Execute_Type, Map_ID, SOC) VALUES (1, 3, 18, 'NOTHING_CHECKED', 3, 1)")
+        Dim gate = DropSymbol(main, "Doors", "Gate_CLOSE", diagram, New PointF(300, 200))
+        Answer(DialogResult.Yes)
+        main.biUnallocateAllSymbols.PerformClick()
+        Assert.Equal("1|3", Sql(site, "SELECT Symbol_Position_Tag_ID, Symbol_Tag_ID FROM SYMBOL_POSITION_PROPERTY"))
+        Assert.Equal(1L, CLng(gate.Tag))
+    End Sub
+
     <Fact>
     Public Sub NetworksDiagramIsMadeFromTheControllers()
         main.OpenMap("NetworkDiagram")

@@ -278,4 +278,38 @@ Partial Public Class StartTests
         Assert.False(File.Exists(Path.Combine(dbsFolder, "Media", "Palettes", "MyDoors.edp")))
         Assert.Equal({"Door1_CLOSE", "Door1_OPEN"}, PaletteFile("Doors"))
     End Sub
+
+    ''' <summary>A new symbol renamed beside a stored one of the old name, then a stored one renamed without Save.</summary>
+    <Fact>
+    Public Sub ARenameChangesOnlyTheRenamedSymbolAndIsWritten()
+        Dim main As frmMain = StartOn("Miscellaneous", -1)
+        For Each name As String In {"", "Valve"}
+            Click(main, "biNewSymbol")
+            FormOf(main).Diagram.Model.AppendChild(New RectangleShape With {.Size = New SizeF(40, 60), .PinPoint = New PointF(20, 30)})
+            If name <> "" Then Answer(Of DialogUtility.RenameDialog)(name) : Click(main, "biRenameSymbol")
+            Answer(Of DialogUtility2.SavePaletteDialog)("Miscellaneous")
+            Click(main, "biSavePalette")
+        Next
+        Answer(Of DialogUtility.RenameDialog)("Tap")
+        Click(main, "biRenameSymbol")
+        Assert.Equal("10001|New Symbol" & vbLf & "10002|Tap", Rows("select Symbol_Tag_ID, Name from SYMBOL_PROPERTY where Symbol_Tag_ID > 10000"))
+        Assert.Equal({"Pump", "New Symbol", "Tap"}, PaletteFile("Miscellaneous"))
+    End Sub
+
+    ''' <summary>The preview shows the palette's close door locked; a palette saved afterwards holds it as it was.</summary>
+    <Fact>
+    Public Sub APaletteSavedAfterAPreviewHoldsItsSymbolsUnlocked()
+        Dim main As frmMain = Open("Doors", 0)
+        Choose(main, "Closed")
+        Application.RaiseIdle(EventArgs.Empty)
+        Click(main, "biNewSymbol")
+        FormOf(main).Diagram.Model.AppendChild(New RectangleShape With {.Size = New SizeF(40, 60), .PinPoint = New PointF(20, 30)})
+        Answer(Of DialogUtility.RenameDialog)("Door2")
+        Click(main, "biRenameSymbol")
+        Answer(Of DialogUtility2.SavePaletteDialog)("Doors")
+        Click(main, "biSavePalette")
+        Dim door As Node = New PaletteGroupBar().LoadPalette(Path.Combine(dbsFolder, "Media", "Palettes", "Doors.edp")).Palette.Nodes("Door1_CLOSE")
+        Assert.True(door.EditStyle.AllowSelect)
+        Assert.True(door.EditStyle.Enabled)
+    End Sub
 End Class

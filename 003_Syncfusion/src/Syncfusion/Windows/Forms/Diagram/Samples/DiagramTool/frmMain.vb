@@ -47,6 +47,8 @@ Partial Public Class frmMain
 
     Public Sub New()
         Me.New(Command())
+        ' A second start of the program ends here, before its window is raised.
+        Call New WELDAVIKUser32().ValidateUniqueInstance()
     End Sub
 
     ''' <summary>CommandLine as DDSCommandLineAndAuthorization reads it: "application,language,user,user name".</summary>
@@ -181,18 +183,28 @@ Partial Public Class frmMain
 
     ''' <summary>A map already open is brought to the front rather than opened twice.</summary>
     Private Sub biMap_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        For Each MapForm As Form In Me.MdiChildren
-            If TypeOf MapForm Is SymbolForm AndAlso CType(MapForm, SymbolForm).MapName = CType(sender, BarItem).Text Then
-                MapForm.Activate()
-                Exit Sub
-            End If
-        Next
-        OpenMap(CType(sender, BarItem).Text)
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            For Each MapForm As Form In Me.MdiChildren
+                If TypeOf MapForm Is SymbolForm AndAlso CType(MapForm, SymbolForm).MapName = CType(sender, BarItem).Text Then
+                    MapForm.Activate()
+                    Exit Sub
+                End If
+            Next
+            OpenMap(CType(sender, BarItem).Text)
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     Private Sub biSaveMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biSaveMap.Click
-        If ActiveMap Is Nothing Then Exit Sub
-        If ActiveMap.SaveDiagramFile(CType(ActiveMap.Tag, DDSMapDiagram).MapFolderPath) Then biSaveMap.Enabled = False
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If ActiveMap Is Nothing Then Exit Sub
+            If ActiveMap.SaveDiagramFile(CType(ActiveMap.Tag, DDSMapDiagram).MapFolderPath) Then biSaveMap.Enabled = False
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>
@@ -219,60 +231,82 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub frmMain_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
-        If TypeOf Me.ActiveMdiChild Is SymbolForm Then
-            ActiveMap = CType(Me.ActiveMdiChild, SymbolForm)
-            propertyEditor1.Diagram = ActiveMap.Diagram
-        End If
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If TypeOf Me.ActiveMdiChild Is SymbolForm Then
+                ActiveMap = CType(Me.ActiveMdiChild, SymbolForm)
+                propertyEditor1.Diagram = ActiveMap.Diagram
+            End If
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>The map commands are offered only for a map the user may change.</summary>
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As System.EventArgs)
-        If IsDisposed Then
-            RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
-            Exit Sub
-        End If
-        If IsApplicationIdleSuspend Then Exit Sub
-        Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso CType(ActiveMap.Tag, DDSMapDiagram).MapMode = DDSMapDiagram.ModeTypes.ReadWriteMode
-        pbiMapMaintenance.Enabled = IsWritable
-        ' A changed map may be saved.
-        biSaveMap.Enabled = IsWritable AndAlso (biSaveMap.Enabled OrElse ActiveMap.Diagram.Model.Modified)
-        If IsWritable Then biInitializeNetworksDiagram.Enabled = ActiveMap.MapName.StartsWith(DDSMapDiagram.NETWORK_DIAGRAM)
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If IsDisposed Then
+                RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
+                Exit Sub
+            End If
+            If IsApplicationIdleSuspend Then Exit Sub
+            ' A map window closed with its X: the map left in front takes over.
+            If ActiveMap IsNot Nothing AndAlso ActiveMap.IsDisposed Then frmMain_MdiChildActivate(Me, EventArgs.Empty)
+            Dim IsWritable As Boolean = ActiveMap IsNot Nothing AndAlso Not ActiveMap.IsDisposed AndAlso CType(ActiveMap.Tag, DDSMapDiagram).MapMode = DDSMapDiagram.ModeTypes.ReadWriteMode
+            pbiMapMaintenance.Enabled = IsWritable
+            ' A changed map may be saved.
+            biSaveMap.Enabled = IsWritable AndAlso (biSaveMap.Enabled OrElse ActiveMap.Diagram.Model.Modified)
+            If IsWritable Then biInitializeNetworksDiagram.Enabled = ActiveMap.MapName.StartsWith(DDSMapDiagram.NETWORK_DIAGRAM)
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 #End Region
 
 #Region "Map maintenance"
     Private Sub biUnallocateAllSymbols_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biUnallocateAllSymbols.Click
-        If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.UnallocateAllSymbols) <> DialogResult.Yes Then Exit Sub
-        Dim MapNodes As New ArrayList
-        For Each MapNode As Node In ActiveMap.Diagram.Model.Nodes
-            MapNodes.Add(MapNode)
-        Next
-        UnallocateSymbols(MapNodes)
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.UnallocateAllSymbols) <> DialogResult.Yes Then Exit Sub
+            Dim MapNodes As New ArrayList
+            For Each MapNode As Node In ActiveMap.Diagram.Model.Nodes
+                MapNodes.Add(MapNode)
+            Next
+            UnallocateSymbols(MapNodes)
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     Private Sub biUnallocateSelectedSymbols_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biUnallocateSelectedSymbols.Click
-        If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.UnallocateSelectedSymbols) <> DialogResult.Yes Then Exit Sub
-        Dim MapNodes As New ArrayList
-        For i As Integer = 0 To ActiveMap.Diagram.Controller.SelectionList.Count - 1
-            MapNodes.Add(ActiveMap.Diagram.Controller.SelectionList(i))
-        Next
-        UnallocateSymbols(MapNodes)
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.UnallocateSelectedSymbols) <> DialogResult.Yes Then Exit Sub
+            Dim MapNodes As New ArrayList
+            For i As Integer = 0 To ActiveMap.Diagram.Controller.SelectionList.Count - 1
+                MapNodes.Add(ActiveMap.Diagram.Controller.SelectionList(i))
+            Next
+            UnallocateSymbols(MapNodes)
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>
     ''' Each positioned symbol loses its position row and takes back its symbol's tag; the map is
-    ''' then saved.
+    ''' then saved. Positioned or not is decided by the analyzer, as for the Delete key: a symbol's
+    ''' tag in Node.Tag is no position row.
     ''' </summary>
     Private Sub UnallocateSymbols(ByVal MapNodes As ArrayList)
         Try
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             Dim MapDiagram As DDSMapDiagram = CType(ActiveMap.Tag, DDSMapDiagram)
+            Dim Analyzer As New DDSSymbolAnalyzer(ActiveMap.objModel, ActiveMap.Diagram, objIni, MapDiagram)
             For Each MapNode As Node In MapNodes
-                If MapNode.Tag Is Nothing OrElse CLng(MapNode.Tag) <= 0 Then Continue For
-                Dim PositionTag As Long = CLng(MapNode.Tag)
-                Dim SymbolTag As Long, SymbolType As DDSSymbol.SymbolTypes, PaletteName As String = Nothing, SymbolName As String = Nothing
-                If DDSPositionSymbol.GetSymbolPropertiesByPositionTag(PositionTag, SymbolTag, SymbolType, PaletteName, SymbolName) Then
-                    MapDiagram.UnallocateSymbol(PositionTag, SymbolTag, MapNode)
+                Dim ObjPositionSymbol As DDSPositionSymbol = Nothing
+                If Analyzer.AnalyzeSymbolCaptured(MapNode, ObjPositionSymbol, False, MapDiagram.DiagramName, False, False, False) AndAlso ObjPositionSymbol.SymbolPositionTagID > 0 Then
+                    MapDiagram.UnallocateSymbol(ObjPositionSymbol.SymbolPositionTagID, ObjPositionSymbol.SymbolTagID, MapNode)
                 End If
             Next
             ActiveMap.SaveDiagramFile(MapDiagram.MapFolderPath)
@@ -282,8 +316,13 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub biRemoveAllSymbols_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biRemoveAllSymbols.Click
-        If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.RemoveAllSymbols) <> DialogResult.Yes Then Exit Sub
-        CType(ActiveMap.Tag, DDSMapDiagram).RemoveMapSymbols(ActiveMap.Diagram)
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If New DDSDialog().ShowDialog(DDSDialog.MsgTypes.RemoveAllSymbols) <> DialogResult.Yes Then Exit Sub
+            CType(ActiveMap.Tag, DDSMapDiagram).RemoveMapSymbols(ActiveMap.Diagram)
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>
@@ -348,10 +387,15 @@ Partial Public Class frmMain
 #Region "User library"
     ''' <summary>A new, empty user library below the default ones, selected; Save writes it as &lt;name&gt;.edp.</summary>
     Private Sub biNewLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biNewLibrary.Click
-        Dim UserPalette As New SymbolPalette
-        UserPalette.Name = "UserLibrary" & PaletteGroupBar1.PaletteCount.ToString
-        PaletteGroupBar1.AddPalette(UserPalette)
-        PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            Dim UserPalette As New SymbolPalette
+            UserPalette.Name = "UserLibrary" & PaletteGroupBar1.PaletteCount.ToString
+            PaletteGroupBar1.AddPalette(UserPalette)
+            PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>
@@ -369,31 +413,46 @@ Partial Public Class frmMain
 
     ''' <summary>The symbols selected on the map join the selected user library (once each, without their map tag).</summary>
     Private Sub biAddToLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biAddToLibrary.Click
-        Dim UserLibrary As DDSPalette = SelectedUserLibrary()
-        If UserLibrary Is Nothing OrElse ActiveMap Is Nothing Then Exit Sub
-        For Each MapNode As Node In ActiveMap.Diagram.Controller.SelectionList
-            If UserLibrary.IsNodeInPalette(MapNode.Name) Then Continue For
-            Dim Symbol As Node = CType(MapNode.Clone(), Node)
-            Symbol.Tag = Nothing
-            UserLibrary.SelectedPalette.AppendChild(Symbol)
-        Next
-        UserLibrary.SelectedPalette.UpdateIcons()
-        PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Client.Refresh()
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            Dim UserLibrary As DDSPalette = SelectedUserLibrary()
+            If UserLibrary Is Nothing OrElse ActiveMap Is Nothing Then Exit Sub
+            For Each MapNode As Node In ActiveMap.Diagram.Controller.SelectionList
+                If UserLibrary.IsNodeInPalette(MapNode.Name) Then Continue For
+                Dim Symbol As Node = CType(MapNode.Clone(), Node)
+                Symbol.Tag = Nothing
+                UserLibrary.SelectedPalette.AppendChild(Symbol)
+            Next
+            UserLibrary.SelectedPalette.UpdateIcons()
+            PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Client.Refresh()
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     Private Sub biSaveLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biSaveLibrary.Click
-        Dim UserLibrary As DDSPalette = SelectedUserLibrary()
-        If UserLibrary Is Nothing Then Exit Sub
-        If UserLibrary.SaveSelectedPalette() Then
-            PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Text = UserLibrary.SelectedPalette.Name
-            FillLibrariesList()
-        End If
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            Dim UserLibrary As DDSPalette = SelectedUserLibrary()
+            If UserLibrary Is Nothing Then Exit Sub
+            If UserLibrary.SaveSelectedPalette() Then
+                PaletteGroupBar1.GroupBarItems(PaletteGroupBar1.SelectedItem).Text = UserLibrary.SelectedPalette.Name
+                FillLibrariesList()
+            End If
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     Private Sub biCloseLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biCloseLibrary.Click
-        If SelectedUserLibrary() Is Nothing Then Exit Sub
-        PaletteGroupBar1.GroupBarItems.RemoveAt(PaletteGroupBar1.SelectedItem)
-        PaletteGroupBar1.SelectedItem = 0
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If SelectedUserLibrary() Is Nothing Then Exit Sub
+            PaletteGroupBar1.GroupBarItems.RemoveAt(PaletteGroupBar1.SelectedItem)
+            PaletteGroupBar1.SelectedItem = 0
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 
     ''' <summary>One item under "Open user library" for each saved library that is not a system one.</summary>
@@ -412,9 +471,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub biLibrary_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        If DDSPalette.LoadPalette(CType(sender, BarItem).Text, PaletteGroupBar1, False) IsNot Nothing Then
-            PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
-        End If
+        Try
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            If DDSPalette.LoadPalette(CType(sender, BarItem).Text, PaletteGroupBar1, False) IsNot Nothing Then
+                PaletteGroupBar1.SelectedItem = PaletteGroupBar1.GroupBarItems.Count - 1
+            End If
+        Catch ex As Exception
+            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
+        End Try
     End Sub
 #End Region
 

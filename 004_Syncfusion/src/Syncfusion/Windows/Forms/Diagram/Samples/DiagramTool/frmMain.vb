@@ -48,12 +48,24 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Private Sub InitializeComponent()
             Me.mainFrameBarManager1 = New MainFrameBarManager(Me)
             Me.barSymbols = New Bar(Me.mainFrameBarManager1, "Symbols")
-            Me.biOpenSymbol = New BarItem With {.Text = "Open", .ID = "Open"}
-            Me.biNewSymbol = New BarItem With {.Text = "New", .ID = "New"}
-            Me.biRenameSymbol = New BarItem With {.Text = "Rename", .ID = "Rename"}
-            Me.biSavePalette = New BarItem With {.Text = "Save", .ID = "Save"}
-            Me.biRemoveSymbol = New BarItem With {.Text = "Remove", .ID = "Remove"}
-            Me.biSwitchOpenClose = New BarItem With {.Text = "Open/Close", .ID = "OpenClose"}
+            Me.biOpenSymbol = New BarItem
+            Me.biOpenSymbol.Text = "Open"
+            Me.biOpenSymbol.ID = "Open"
+            Me.biNewSymbol = New BarItem
+            Me.biNewSymbol.Text = "New"
+            Me.biNewSymbol.ID = "New"
+            Me.biRenameSymbol = New BarItem
+            Me.biRenameSymbol.Text = "Rename"
+            Me.biRenameSymbol.ID = "Rename"
+            Me.biSavePalette = New BarItem
+            Me.biSavePalette.Text = "Save"
+            Me.biSavePalette.ID = "Save"
+            Me.biRemoveSymbol = New BarItem
+            Me.biRemoveSymbol.Text = "Remove"
+            Me.biRemoveSymbol.ID = "Remove"
+            Me.biSwitchOpenClose = New BarItem
+            Me.biSwitchOpenClose.Text = "Open/Close"
+            Me.biSwitchOpenClose.ID = "OpenClose"
             Me.barSymbols.BarName = "Symbols"
             Me.barSymbols.Caption = "Symbols"
             Me.barSymbols.BarStyle = BarStyle.Visible Or BarStyle.DrawDragBorder
@@ -63,10 +75,17 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
             Me.mainFrameBarManager1.Items.AddRange(Me.barSymbols.Items)
             Me.mainFrameBarManager1.Form = Me
 
-            Me.PaletteGroupBar1 = New PaletteGroupBar With {.Dock = DockStyle.Left, .Width = 220}
-            Me.trvaAnimations = New TreeViewAdv With {.Dock = DockStyle.Top, .Height = 320}
-            Me.prvPropertyEditor = New PropertyEditor With {.Dock = DockStyle.Fill}
-            Me.pnlRight = New Panel With {.Dock = DockStyle.Right, .Width = 240}
+            Me.PaletteGroupBar1 = New PaletteGroupBar
+            Me.PaletteGroupBar1.Dock = DockStyle.Left
+            Me.PaletteGroupBar1.Width = 220
+            Me.trvaAnimations = New TreeViewAdv
+            Me.trvaAnimations.Dock = DockStyle.Top
+            Me.trvaAnimations.Height = 320
+            Me.prvPropertyEditor = New PropertyEditor
+            Me.prvPropertyEditor.Dock = DockStyle.Fill
+            Me.pnlRight = New Panel
+            Me.pnlRight.Dock = DockStyle.Right
+            Me.pnlRight.Width = 240
             Me.pnlRight.Controls.Add(Me.prvPropertyEditor)
             Me.pnlRight.Controls.Add(Me.trvaAnimations)
 
@@ -89,7 +108,9 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 #Region " Start"
 
         Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            ' A rejected command line ends the program before anything is shown.
+            ' A second start of the program ends here, and a rejected command line ends the program
+            ' before anything is shown.
+            Call New WELDAVIKUser32().ValidateUniqueInstance()
             If Not StartBuilder(Command()) Then
                 End
             End If
@@ -267,12 +288,14 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 objSymbol.Name = dlgRename.NewName
                 Dim UpdatedSymbolID As Long
                 If objSymbol.Tag <> 0 Then objSymbol.UpdateSymbolInDB(UpdatedSymbolID)
-                ' The palette nodes of the symbol (both variants of an open/close pair) take the name.
+                ' The palette nodes of the symbol (both variants of a stored open/close pair) take the
+                ' name, and the palette file follows; a new symbol has no node yet.
                 For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
-                    If PaletteNode.Name = OldName OrElse (objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(OldName & "_")) Then
+                    If PaletteNode Is objSymbol.SelectedNode OrElse (objSymbol.Tag <> 0 AndAlso objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(OldName & "_")) Then
                         PaletteNode.Name = objSymbol.Name & PaletteNode.Name.Substring(OldName.Length)
                     End If
                 Next
+                objPalette.WriteSelectedPaletteToDisk()
                 If activeSymbolForm IsNot Nothing Then activeSymbolForm.FileName = objSymbol.Name
                 PaletteGroupBar1.Invalidate(True)
             Catch ex As Exception
@@ -382,9 +405,9 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 
         ''' <summary>
         ''' Choosing a state in the animation tree previews the open symbol in the states optioned:
-        ''' its nodes are locked (Preview), the open or close variant is shown and the overlays of
-        ''' the Attachments palette are appended, sized from it; a relay turned on pulses in size
-        ''' and an alarm frame blinks.
+        ''' its nodes are locked (Preview), the open or close variant (a copy of the palette's) is
+        ''' shown and the overlays of the Attachments palette are appended, sized from it; a relay
+        ''' turned on pulses in size and an alarm frame blinks.
         ''' </summary>
         Private Sub trvaAnimations_NodeMouseClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles trvaAnimations.NodeMouseClick
             Try
@@ -395,13 +418,18 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 objSymbol.State = DDSSymbol.SymbolStates.Preview
                 Dim objAttachmentPalette As New DDSPalette(objPalette.GetPaletteByName(DDSPalette.ATTACHMENTS, PaletteGroupBar1))
                 Dim SymbolNode As Node = activeSymbolForm.Diagram.Model.Nodes(0)
+                ' The preview moves, hides and locks the variants it shows: the palette keeps its own.
+                Dim PreviewPalette As New SymbolPalette
+                For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
+                    PreviewPalette.AppendChild(CType(PaletteNode.Clone(), Node))
+                Next
                 Select Case objPalette.Name
                     Case DDSPalette.DOORS
-                        objAppendSymbol = New DDSDoorAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, objAnimationGroup.RelayState, objAnimationGroup.AlarmState, objAttachmentPalette, objPalette)
+                        objAppendSymbol = New DDSDoorAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, objAnimationGroup.RelayState, objAnimationGroup.AlarmState, objAttachmentPalette, New DDSPalette(PreviewPalette))
                     Case DDSPalette.INPUTS
-                        objAppendSymbol = New DDSInputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, objAnimationGroup.AlarmState, objAttachmentPalette, objPalette)
+                        objAppendSymbol = New DDSInputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, objAnimationGroup.AlarmState, objAttachmentPalette, New DDSPalette(PreviewPalette))
                     Case Else
-                        objAppendSymbol = New DDSOutputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, DDSDoorAppendSymbol.ArmedAnimationStates.NoArm, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, DDSDoorAppendSymbol.AlarmAnimationStates.NoAlarm, objAttachmentPalette, objPalette)
+                        objAppendSymbol = New DDSOutputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, DDSDoorAppendSymbol.ArmedAnimationStates.NoArm, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, DDSDoorAppendSymbol.AlarmAnimationStates.NoAlarm, objAttachmentPalette, New DDSPalette(PreviewPalette))
                 End Select
                 objAppendSymbol.PrepareAttachSymbolForAnimationState()
                 objAppendSymbol.AnimateByAppending()
