@@ -2,14 +2,16 @@
 # Starts the alarm monitor on the sample site under the current display ($DISPLAY): the messaging
 # daemon, the host stand-in serving alarms.xml / io.xml / modes.xml, then ActiveAlarms as operator 5
 # (read-write, every right) with the command line AUTH,LANG,USERID,USERNAME. Stops the two helpers
-# when the program ends. Builds first when ActiveAlarms.exe is missing. SPREAD_PORT (default 4803,
-# as Site.ini says) moves the daemon elsewhere, through the client library's TSPD_DAEMON.
+# when the program ends. Builds first when ActiveAlarms.exe is missing. The sample site is laid
+# (setup.sh) in the program's folder only when it is not there yet; the map designer uses it too.
+# SPREAD_PORT (default 4803, as Site.ini says) moves the daemon elsewhere, through the client
+# library's TSPD_DAEMON.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
 exe=$root/001_CollectionBase/src/bin/Debug
 [ -f "$exe/ActiveAlarms.exe" ] || bash "$root/build.sh" --no-test
-bash "$here/setup.sh" "$exe"
+[ -f "$exe/Site.mdb" ] || bash "$here/setup.sh" "$exe"
 port=${SPREAD_PORT:-4803}
 export MONO_IOMAP=all LANG=C.UTF-8 TSPD_DAEMON=$port@127.0.0.1
 mkdir -p "$root/out"

@@ -3,14 +3,17 @@
 # of ActiveAlarms.exe, which its Site.ini takes as DbsFolder:
 #   Site.mdb   the schema 001_CollectionBase/src/Database/Site.sql, site-data.sql and this machine's PC row
 #   Param.mdb  the schema Param.sql and param-data.sql
-#   Media/     palettes, map pictures and map diagrams, written by MakeSite with the stand-in's classes
+#   Media/     palettes, map pictures, map diagrams and Media/Icons, written by MakeSite with the stand-in's classes
+#   AME/       the folder of the alarm monitor's log (PleaseWiteToLandeVelLogFile.txt switches it on)
+# The start scripts (run-001.sh, 003_Syncfusion/start.sh) lay it only when the folder holds no Site.mdb;
+# run this to lay it anew.
 # Usage: bash stubs/SampleSite/setup.sh [folder]
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
 dest=${1:-$root/001_CollectionBase/src/bin/Debug}
 schema=$root/001_CollectionBase/src/Database
-mkdir -p "$dest"
+mkdir -p "$dest/AME"
 rm -f "$dest/Site.mdb" "$dest/Param.mdb"
 sqlite3 "$dest/Site.mdb" < "$schema/Site.sql"
 sqlite3 "$dest/Site.mdb" < "$here/site-data.sql"

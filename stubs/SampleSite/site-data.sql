@@ -52,20 +52,22 @@ INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name,
   (7, 'MapLink', 'N', 'Maps', 1, 10);
 
 -- symbols placed on the maps; MakeSite draws a node for each row, named Symbol_Positioned_Name and
--- tagged with Symbol_Position_Tag_ID (the components' names come from their tables)
+-- tagged with Symbol_Position_Tag_ID (the components' names come from their tables); rows are numbered from
+-- 101, so that no row's ID is a palette symbol's Symbol_Tag_ID (the designer takes a dropped symbol,
+-- whose Tag is its Symbol_Tag_ID, for the positioned symbol of that row)
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (1, 1, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#1)'),
-  (2, 1, 2, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#2)'),
-  (3, 2, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#3)'),
-  (4, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#4)'),
-  (5, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Output_CLOSE(#5)'),
-  (6, 4, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Controller 1'),
-  (7, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Camera(#7)'),
-  (8, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Action(#8)'),
-  (9, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'MapLink(#9)'),
-  (10, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#10)'),
-  (12, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Action(#12)');
+  (101, 1, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#101)'),
+  (102, 1, 2, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Door_CLOSE(#102)'),
+  (103, 2, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#103)'),
+  (104, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Input_CLOSE(#104)'),
+  (105, 3, 3, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Output_CLOSE(#105)'),
+  (106, 4, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'Controller(#106)'),
+  (107, 5, 1, 1, 0, 2000, 'CAMERA', 1, 1, 1, 'Camera(#107)'),
+  (108, 6, 0, 1, 0, 2000, 'ACTION', 1, 1, 1, 'Action(#108)'),
+  (109, 7, 2, 1, 0, 2000, 'MAP', 2, 1, 1, 'MapLink(#109)'),
+  (110, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#110)'),
+  (112, 6, 0, 1, 0, 2000, 'PROCESS', 1, 1, 1, 'Action(#112)');
 
 -- operators 16 and 17 (same rights as 5) with a view saved at their last exit: 16 last used the
 -- default map at 150 % with the inputs layer hidden; 17 last used the first floor at 150 %
@@ -80,12 +82,11 @@ INSERT INTO USERS_PROFILE (User_ID, Is_Networks_Layer_Visible, Is_Controllers_La
 -- a camera on the first floor drawn only between 50 % and 200 %
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (11, 5, 1, 0, 50, 200, 'CAMERA', 1, 2, 1, 'Camera(#11)');
+  (111, 5, 1, 0, 50, 200, 'CAMERA', 1, 2, 1, 'Camera(#111)');
 
--- the map designer (003): the networks map's controller symbol, and the date it reads with each placed symbol
+-- the map designer (003): the networks map's controller symbol
 INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, SOC, Symbol_Type_ID) VALUES
   (251, 'GreenController', 'N', 'Controllers', 1, 6);
-UPDATE SYMBOL_POSITION_PROPERTY SET Diagram_Update_Date_Time = '2024-12-15 10:30:00' WHERE Diagram_Update_Date_Time IS NULL;
 
 -- the actions gate (screen 24 = the alarm monitor): operator 21's level has no AllScreen but screen 24
 -- read-write, operator 22's level another screen only; operator 23 (level 1) has site 1 read-only (Mode 2)
@@ -97,7 +98,7 @@ INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (21, 1, 1), (22, 1, 1), (23, 
 -- a second symbol of the input "Window office" on the first floor (the search lists it as "Window office(#)")
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (31, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#31)');
+  (131, 2, 4, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 2, 1, 'Input_CLOSE(#131)');
 
 -- the alarm monitor (001): operator 6 watches two sites
 INSERT INTO SOC (ID, Name, ManagedBy) VALUES (2, 'Second site', 1);
@@ -113,7 +114,7 @@ INSERT INTO SYMBOL_PROPERTY (Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name,
   (8, 'InputsGroup', 'N', 'InputsGroup', 1, 9);
 INSERT INTO SYMBOL_POSITION_PROPERTY (Symbol_Position_Tag_ID, Symbol_Tag_ID, Component_ID, Is_Display_Always,
     Zoom_Level_From, Zoom_Level_To, Execute_Type, Executed_Obj_ID, Map_ID, SOC, Symbol_Positioned_Name) VALUES
-  (32, 8, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'InputsGroup(#32)');
+  (132, 8, 1, 1, 0, 2000, 'OPEN_PROPERTIES', 0, 1, 1, 'InputsGroup(#132)');
 
 -- multi-site (MultiSite=1): site 3 is managed by PC 2, whose messaging group is its name server2;
 -- operator 7 watches sites 1 (managed by this machine, PC 1) and 3
@@ -121,3 +122,6 @@ INSERT INTO SOC (ID, Name, ManagedBy) VALUES (3, 'Third site', 2);
 INSERT INTO PC (ID, PC_Name, SOC) VALUES (2, 'server2', 3);
 INSERT INTO "USER" (ID, "Level") VALUES (7, 1);
 INSERT INTO USERSOC (USER_ID, SOC_ID, Mode) VALUES (7, 1, 1), (7, 3, 1);
+
+-- the map designer (003) reads a date with each placed symbol
+UPDATE SYMBOL_POSITION_PROPERTY SET Diagram_Update_Date_Time = '2024-12-15 10:30:00' WHERE Diagram_Update_Date_Time IS NULL;

@@ -92,7 +92,7 @@ Public Class LiveDataTests
         s.Report("j1.counters=" & Counters(s))
         s.Report("j1.grid=" & Grid(s))
         s.Report("j1.confirmAll=" & s.UI(Function() CStr(s.Call("biConfirmAll").Enabled)))
-        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "MapLink(#9)"}
+        For Each name In {"Input(#103)", "Input(#104)", "Door(#101)", "MapLink(#109)"}
             s.Report("j2." & name & "=" & State(s, name))
         Next
         s.Report("j2.layer0=" & s.UI(Function() String.Join(",", CType(s.Call("diagram1"), Controls.Diagram).Model.Layers(0).Nodes.Cast(Of Node)().Select(Function(n) n.Name).Distinct())))
@@ -109,25 +109,25 @@ Public Class LiveDataTests
         Push(s, "io", IoXml("0011", "101"))
         Scenario.WaitUntil(Function() Text(s, "txtBarItemLastRefreshTime") <> before, 20)
         s.Report("j3.time=" & (Text(s, "txtBarItemLastRefreshTime") <> before))
-        For Each name In {"Input(#4)", "Door(#1)", "Door(#2)", "Output(#5)"}
+        For Each name In {"Input(#104)", "Door(#101)", "Door(#102)", "Output(#105)"}
             s.Report("j3." & name & "=" & State(s, name))
         Next
-        s.Report("j3.openImage=" & s.UI(Function() Node(s, "Input(#4)").IsOpenOrCloseSymbolVisible()))
+        s.Report("j3.openImage=" & s.UI(Function() Node(s, "Input(#104)").IsOpenOrCloseSymbolVisible()))
 
         ' J4: front door lock always open, back door lock and siren always closed.
         Push(s, "am", "<am><out1 mode=""6""/><out2 mode=""7""/><out3 mode=""7""/></am>")
-        Scenario.WaitUntil(Function() State(s, "Output(#5)").Contains("relay=4"), 20)
-        For Each name In {"Door(#1)", "Door(#2)", "Output(#5)"}
+        Scenario.WaitUntil(Function() State(s, "Output(#105)").Contains("relay=4"), 20)
+        For Each name In {"Door(#101)", "Door(#102)", "Output(#105)"}
             s.Report("j4." & name & "=" & State(s, name))
         Next
         ' rule: a mode the code doesn't know is taken as normal.
         Push(s, "am", "<am><out3 mode=""5""/></am>")
-        Scenario.WaitUntil(Function() Not State(s, "Output(#5)").Contains("relay=4"), 20)
-        s.Report("rule.unknownMode=" & State(s, "Output(#5)"))
+        Scenario.WaitUntil(Function() Not State(s, "Output(#105)").Contains("relay=4"), 20)
+        s.Report("rule.unknownMode=" & State(s, "Output(#105)"))
 
         ' J7: tooltips (input 4 gets a week program whose only window is one second after midnight).
         Sql("INSERT INTO DLYPRG VALUES (2, '00:00:00', '00:00:01', '00:00:00', '00:00:00', '00:00:00', '00:00:00', '00:00:00', '00:00:00'); INSERT INTO WP (ID, DLP1, DLP2, DLP3, DLP4, DLP5, DLP6, DLP7, DLP8) VALUES (2, 2, 2, 2, 2, 2, 2, 2, 2); UPDATE Alarm SET WP = 2 WHERE Input = 4;")
-        For Each name In {"Input(#3)", "Input(#4)", "Door(#1)", "Output(#5)", "MapLink(#9)", "Action(#8)"}
+        For Each name In {"Input(#103)", "Input(#104)", "Door(#101)", "Output(#105)", "MapLink(#109)", "Action(#108)"}
             s.Report("j7." & name & "=" & Tip(s, name))
         Next
 
@@ -135,9 +135,9 @@ Public Class LiveDataTests
         ' "set" of group 2 on controller 1, whose group is set; the map is loaded again.
         Sql("UPDATE Controller SET PollingOK = 0; UPDATE Action SET Type = 45, Des1 = '1', Des2 = '2', Des4 = '1' WHERE ID = 1; INSERT INTO externalGroupStatus VALUES (1, 2, 1, 1, '2024-12-15 10:00:00');")
         s.Call("RefreshMap")
-        s.Report("j5.Controller 1=" & State(s, "Controller 1"))
+        s.Report("j5.Controller(#106)=" & State(s, "Controller(#106)"))
         Dim galaxy = Function()
-                         Dim n = Node(s, "Action(#8)")
+                         Dim n = Node(s, "Action(#108)")
                          Return String.Format("galaxy={0} arm={1} alarm={2}", n.IsGalaxy, CInt(n.GalaxyGroupArmAnimationState), CInt(n.GalaxyGroupAlarmAnimationState))
                      End Function
         Dim loaded = galaxy()
@@ -160,7 +160,7 @@ Public Class LiveDataTests
         Threading.Thread.Sleep(1100)
         Push(s, "io", "<io><ctr1 io=""0000""/></io>")
         Threading.Thread.Sleep(3000)
-        s.Report("rule.shortIo=" & (Text(s, "txtBarItemLastRefreshTime") = before) & " " & State(s, "Input(#4)"))
+        s.Report("rule.shortIo=" & (Text(s, "txtBarItemLastRefreshTime") = before) & " " & State(s, "Input(#104)"))
 
         ' J9: the title and the log file the marker files switch on.
         s.Report("j9.title=" & s.UI(Function() s.Form.Text))
@@ -223,10 +223,10 @@ Public Class LiveDataTests
     <Fact>
     Public Sub J2_AlarmedSymbolsGetTheirBadgesBlinkingAndTheMapLinkTheWorstState()
         ' AlarmAnimationStates: 1 Forced, 3 Acknowledged, 4 Confirmed.
-        Assert.Contains("aa=1", R("j2.Input(#3)"))
-        Assert.Contains("aa=3", R("j2.Input(#4)"))
-        Assert.Contains("aa=4", R("j2.Door(#1)"))
-        Assert.Contains("aa=3", R("j2.MapLink(#9)"))
+        Assert.Contains("aa=1", R("j2.Input(#103)"))
+        Assert.Contains("aa=3", R("j2.Input(#104)"))
+        Assert.Contains("aa=4", R("j2.Door(#101)"))
+        Assert.Contains("aa=3", R("j2.MapLink(#109)"))
         Assert.Contains("Forced3", R("j2.layer0"))
         Assert.Equal("True", R("j2.blinks"))
     End Sub
@@ -235,24 +235,24 @@ Public Class LiveDataTests
     Public Sub J3_IoRefreshSwitchesContactsAndRelaysAndTheRefreshTime()
         ' OpenCloseStates 1 Open, 2 Close; RelayAnimationStates 1 On, 2 Off.
         Assert.Equal("True", R("j3.time"))
-        Assert.StartsWith("oc=1 ", R("j3.Input(#4)"))
+        Assert.StartsWith("oc=1 ", R("j3.Input(#104)"))
         Assert.Equal("True", R("j3.openImage"))
-        Assert.Matches("^oc=2 .* relay=1 ", R("j3.Door(#1)"))
-        Assert.Matches("^oc=2 .* relay=2 ", R("j3.Door(#2)"))
-        Assert.StartsWith("oc=1 ", R("j3.Output(#5)"))
+        Assert.Matches("^oc=2 .* relay=1 ", R("j3.Door(#101)"))
+        Assert.Matches("^oc=2 .* relay=2 ", R("j3.Door(#102)"))
+        Assert.StartsWith("oc=1 ", R("j3.Output(#105)"))
     End Sub
 
     <Fact>
     Public Sub J4_ConstantModesShowOnOutputsAndOnDoorsThroughTheirFirstRelay()
         ' RelayAnimationStates 3 RelayAlwaysOpen, 4 RelayAlwaysClosed.
-        Assert.Contains("relay=3", R("j4.Door(#1)"))
-        Assert.Contains("relay=4", R("j4.Door(#2)"))
-        Assert.Contains("relay=4", R("j4.Output(#5)"))
+        Assert.Contains("relay=3", R("j4.Door(#101)"))
+        Assert.Contains("relay=4", R("j4.Door(#102)"))
+        Assert.Contains("relay=4", R("j4.Output(#105)"))
     End Sub
 
     <Fact>
     Public Sub J5_ControllerCommunicationStateAtMapLoad()
-        Assert.Contains("comm=-1", R("j5.Controller 1"))
+        Assert.Contains("comm=-1", R("j5.Controller(#106)"))
     End Sub
 
     <Fact>
@@ -264,12 +264,12 @@ Public Class LiveDataTests
 
     <Fact>
     Public Sub J7_TooltipsNameTheSymbolAndItsState()
-        Assert.Equal("PIR hall (Armed)", R("j7.Input(#3)"))
-        Assert.Equal("Window office (Not armed)", R("j7.Input(#4)"))
-        Assert.Equal("Front door (Armed)", R("j7.Door(#1)"))
-        Assert.Equal("Siren (OK)", R("j7.Output(#5)"))
-        Assert.Equal("First floor", R("j7.MapLink(#9)"))
-        Assert.Equal("Lights on", R("j7.Action(#8)"))
+        Assert.Equal("PIR hall (Armed)", R("j7.Input(#103)"))
+        Assert.Equal("Window office (Not armed)", R("j7.Input(#104)"))
+        Assert.Equal("Front door (Armed)", R("j7.Door(#101)"))
+        Assert.Equal("Siren (OK)", R("j7.Output(#105)"))
+        Assert.Equal("First floor", R("j7.MapLink(#109)"))
+        Assert.Equal("Lights on", R("j7.Action(#108)"))
     End Sub
 
     <Fact>

@@ -20,7 +20,7 @@ Public Class MapViewTests
         Threading.Thread.Sleep(1500)
     End Sub
 
-    ''' <summary>The map, the zoom (box/diagram/trackbar) and the symbols drawn (badges aside), e.g. "Ground floor 100%/100/100 Door(#2) Input(#4)".</summary>
+    ''' <summary>The map, the zoom (box/diagram/trackbar) and the symbols drawn (badges aside), e.g. "Ground floor 100%/100/100 Door(#102) Input(#104)".</summary>
     Private Shared Function Shown(s As Scenario) As String
         Return s.UI(Function()
                         Dim d = F(Of DiagramControl)(s, "diagram1")
@@ -121,7 +121,7 @@ Public Class MapViewTests
         Ready(s)
         Pick(s, s.Form.cboMagnification, "150%")
         ' the map link's menu: right-click the link, "Open map"
-        Mouse(s, "diagram1", Symbol("MapLink(#9)"), "click 3")
+        Mouse(s, "diagram1", Symbol("MapLink(#109)"), "click 3")
         s.UI(Sub() s.Form.miMapOpen.PerformClick())
         s.UI(Sub() s.Form.MapContextMenuStrip.Close())
         s.Report(Shown(s))
@@ -131,16 +131,16 @@ Public Class MapViewTests
         s.Report(Shown(s))
         s.Report("badges " & s.UI(Function() CType(s.Call("weldavikModel"), DDSModel).ddsNodes.Cast(Of WELDAVIKNode)().Count(Function(n) n.Name.StartsWith("Forced"))) & " actions " & CStr(s.Call("prvShouldEnableActions")))
         ' a double-click on the map link
-        Mouse(s, "diagram1", Symbol("MapLink(#9)"), "click --repeat 2 --delay 80 1")
+        Mouse(s, "diagram1", Symbol("MapLink(#109)"), "click --repeat 2 --delay 80 1")
         s.Report(Shown(s))
     End Sub
 
     <Fact>
     Public Sub SwitchMapsFromTheLinkMenuTheComboAndADoubleClick()
         Dim r = Run("MapViewTests.SwitchMapsSteps").Split(vbLf(0))
-        Assert.Equal("First floor 100%/100/100 Input(#10) Camera(#11) Input(#31)", r(0))
+        Assert.Equal("First floor 100%/100/100 Input(#110) Camera(#111) Input(#131)", r(0))
         Assert.Equal("Map 1 saved 150", r(1))
-        Assert.Equal("Ground floor 150%/150/150 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(2))
+        Assert.Equal("Ground floor 150%/150/150 Door(#102) Input(#104) Output(#105) Controller(#106) Camera(#107) Action(#108) MapLink(#109) Action(#112) InputsGroup(#132)", r(2))
         Assert.Equal("badges 5 actions True", r(3))
         Assert.Equal(r(0), r(4))
     End Sub
@@ -176,9 +176,9 @@ Public Class MapViewTests
         Dim r = Run("MapViewTests.NavigateSteps").Split(vbLf(0))
         Assert.Equal({"biSelect SelectTool", "biZoom ZoomTool", "biPan PanTool"}, r.Take(3))
         ' the camera is drawn only from 50 % to 200 %
-        Assert.Equal("First floor 300%/300/300 Input(#10) Input(#31)", r(3))
-        Assert.Equal("First floor 100%/100/100 Input(#10) Camera(#11) Input(#31)", r(4))
-        Assert.Equal("First floor 75%/75/75 Input(#10) Camera(#11) Input(#31)", r(5))
+        Assert.Equal("First floor 300%/300/300 Input(#110) Input(#131)", r(3))
+        Assert.Equal("First floor 100%/100/100 Input(#110) Camera(#111) Input(#131)", r(4))
+        Assert.Equal("First floor 75%/75/75 Input(#110) Camera(#111) Input(#131)", r(5))
         Assert.Equal("layers False table False map True overview False", r(6))
         Assert.Equal("layers True table True map True overview True", r(7))
     End Sub
@@ -198,8 +198,8 @@ Public Class MapViewTests
     Public Sub LayerListHidesAndShowsDoorsInputsOutputsAndCameras()
         Dim r = Run("MapViewTests.LayerSteps").Split(vbLf(0))
         ' the alarmed front door and PIR hall stay, as the code wants for alarmed symbols
-        Assert.Equal("Ground floor 100%/100/100 Controller 1 Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
-        Assert.Equal("Ground floor 100%/100/100 Input(#4) Controller 1 Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(1))
+        Assert.Equal("Ground floor 100%/100/100 Controller(#106) Action(#108) MapLink(#109) Action(#112) InputsGroup(#132)", r(0))
+        Assert.Equal("Ground floor 100%/100/100 Input(#104) Controller(#106) Action(#108) MapLink(#109) Action(#112) InputsGroup(#132)", r(1))
     End Sub
 
     Public Shared Sub LocateSteps(s As Scenario)
@@ -223,8 +223,8 @@ Public Class MapViewTests
     <Fact>
     Public Sub GridRowLocatesItsSymbolAndTheNewestAlarmIsFollowedUntilASort()
         Dim r = Run("MapViewTests.LocateSteps").Split(vbLf(0))
-        Assert.Equal("Ground floor Input_CLOSE(#3)", r(0))
-        Assert.Equal("Ground floor Input_CLOSE(#4)", r(1))
+        Assert.Equal("Ground floor Input_CLOSE(#103)", r(0))
+        Assert.Equal("Ground floor Input_CLOSE(#104)", r(1))
         Assert.Equal({"sorted 1", "auto False False"}, r.Skip(2).Take(2))
     End Sub
 
@@ -254,9 +254,9 @@ Public Class MapViewTests
         Dim r = Run("MapViewTests.SearchSteps").Split(vbLf(0))
         ' two characters: no filter, no search
         Assert.Equal("'wi' False [Front door,Back door,PIR hall,Window office,Siren,Hall camera,Hall sensors,First floor] ", r(0))
-        Assert.Equal("'Window office' True [Window office] Input_CLOSE(#4)", r(1))
+        Assert.Equal("'Window office' True [Window office] Input_CLOSE(#104)", r(1))
         Assert.StartsWith("100%/", r(2))
-        Assert.EndsWith(" Input_CLOSE(#4)", r(2))
+        Assert.EndsWith(" Input_CLOSE(#104)", r(2))
         Assert.Equal("Duplicate symbol name! Search cannot be done.", r(3))
     End Sub
 
@@ -273,7 +273,7 @@ Public Class MapViewTests
     Public Sub F5AndTheRefreshButtonRebuildTheIndexReloadTheMapAndAskTheHostAgain()
         Dim host As String = Nothing
         Dim r = Run("MapViewTests.RefreshSteps", host:=host).Split(vbLf(0))
-        Assert.Equal("index rebuilt True Ground floor 100%/100/100 Door(#2) Input(#4) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
+        Assert.Equal("index rebuilt True Ground floor 100%/100/100 Door(#102) Input(#104) Output(#105) Controller(#106) Camera(#107) Action(#108) MapLink(#109) Action(#112) InputsGroup(#132)", r(0))
         For Each request In {"Get_aaXML", "Get_ioXML", "Get_ActualMode_XML"}
             Assert.Equal(3, host.Split({"<cmd>" & request & "</cmd>"}, StringSplitOptions.None).Length - 1)
         Next
@@ -295,7 +295,7 @@ Public Class MapViewTests
     <Fact>
     Public Sub ExitUpdatesTheOperatorsProfileWhichTheNextStartRestores()
         Dim r = Run("MapViewTests.ProfileSteps", "1111111111111,EN,16,operator16").Split(vbLf(0))
-        Assert.Equal("Ground floor 150%/150/150 Door(#2) Output(#5) Controller 1 Camera(#7) Action(#8) MapLink(#9) Action(#12) InputsGroup(#32)", r(0))
+        Assert.Equal("Ground floor 150%/150/150 Door(#102) Output(#105) Controller(#106) Camera(#107) Action(#108) MapLink(#109) Action(#112) InputsGroup(#132)", r(0))
         Assert.Equal("closed in time", r(1))
         Assert.Equal("1|0|1|0|200|2", r(2))
     End Sub
@@ -356,7 +356,7 @@ Public Class MapViewTests
         Assert.Equal("First floor 100%/100/100 ", r(0))
         Assert.Equal("MapDiagram = 'first' Not yet initilized, use Position Screen to Initialize the map.", r(1))
         ' the ground floor stays on screen and in the program's map fields (the combo keeps the name picked)
-        Assert.StartsWith("First floor 100%/100/100 Door(#2) Input(#4)", r(2))
+        Assert.StartsWith("First floor 100%/100/100 Door(#102) Input(#104)", r(2))
         Assert.EndsWith("| Ground floor", r(2))
     End Sub
 

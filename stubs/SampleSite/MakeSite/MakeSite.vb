@@ -1,6 +1,7 @@
 ' Sample-site tool (stands in for the map designer's output): writes under <site>/Media the palettes
 ' Attachments, Doors, Inputs and Outputs (.edp), the map pictures and the map diagrams <MapID>.edd whose
-' nodes are named and tagged as the site database's SYMBOL_POSITION_PROPERTY rows.
+' nodes are named and tagged as the site database's SYMBOL_POSITION_PROPERTY rows, and in Media/Icons
+' (where the designer's image tool opens) one blank image.
 '   mono MakeSite.exe <site folder> <Site.mdb>
 Imports System.Drawing.Imaging
 Imports System.Runtime.Serialization.Formatters.Binary
@@ -61,6 +62,10 @@ Module MakeSite
 
         SavePicture(Path.Combine(maps, "ground.png"), Color.Beige, 800, 600)
         SavePicture(Path.Combine(maps, "first.png"), Color.Lavender, 800, 600)
+        Using icon As New Bitmap(32, 32), g = Graphics.FromImage(icon)
+            g.Clear(Color.White)
+            icon.Save(Path.Combine(Directory.CreateDirectory(Path.Combine(site, "Media", "Icons")).FullName, "Blank.bmp"), ImageFormat.Bmp)
+        End Using
 
         ' One node per placed symbol: the palette symbol's look, the position row's name and tag.
         Dim look As New Dictionary(Of String, Node)
