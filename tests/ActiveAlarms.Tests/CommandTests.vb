@@ -28,7 +28,7 @@ Public Class CommandTests
     ' ---- 1. acknowledge ----
     Public Shared Sub Acknowledge(s As Scenario)
         Ready(s)
-        Click(s, 1, s.Form.miDoorAcknowledge)
+        Click(s, 101, s.Form.miDoorAcknowledge)
         GridRow(s, 3, s.Form.miGridAcknowledge)
         Settle()
     End Sub
@@ -44,7 +44,7 @@ Public Class CommandTests
     ' ---- 2. confirm with a comment ----
     Public Shared Sub Confirm(s As Scenario)
         Ready(s) : Acknowledged(s)
-        s.Report(Answer(s, Sub() Click(s, 4, s.Form.miInputConfirm), DialogResult.OK, "Window shut"))
+        s.Report(Answer(s, Sub() Click(s, 104, s.Form.miInputConfirm), DialogResult.OK, "Window shut"))
         Settle()
     End Sub
 
@@ -104,8 +104,8 @@ Public Class CommandTests
     ' ---- 4. deactivate an input, return it to normal ----
     Public Shared Sub InputActions(s As Scenario)
         Ready(s)
-        Click(s, 4, s.Form.miInputDeactivation)
-        Click(s, 2, s.Form.miDoorReturnInputToNormalMode)
+        Click(s, 104, s.Form.miInputDeactivation)
+        Click(s, 102, s.Form.miDoorReturnInputToNormalMode)
         GridRow(s, 3, s.Form.miGridReturnToNormalMode)
         Settle()
     End Sub
@@ -122,10 +122,10 @@ Public Class CommandTests
     ' ---- 5. drive a relay ----
     Public Shared Sub Relays(s As Scenario)
         Ready(s)
-        Click(s, 5, s.Form.miOutputActivateDuring)
-        Click(s, 1, s.Form.miDoorActivateOutputContinuously)
-        Click(s, 1, s.Form.miDoorDeactivateOutputContinuously)
-        Click(s, 1, s.Form.miDoorReturnOutputToNormalMode)
+        Click(s, 105, s.Form.miOutputActivateDuring)
+        Click(s, 101, s.Form.miDoorActivateOutputContinuously)
+        Click(s, 101, s.Form.miDoorDeactivateOutputContinuously)
+        Click(s, 101, s.Form.miDoorReturnOutputToNormalMode)
         Settle()
     End Sub
 
@@ -143,11 +143,11 @@ Public Class CommandTests
     ' ---- 6. property screens ----
     Public Shared Sub Screens(s As Scenario)
         Ready(s)
-        Click(s, 1, s.Form.miDoorOpenReaderProperty)
-        Click(s, 3, s.Form.miInputOpenProperties)
-        Click(s, 5, s.Form.miOutputOpenProperties)
-        Click(s, 7, s.Form.miCameraOpenProperties)
-        Click(s, 9, s.Form.miMapOpenProperties)
+        Click(s, 101, s.Form.miDoorOpenReaderProperty)
+        Click(s, 103, s.Form.miInputOpenProperties)
+        Click(s, 105, s.Form.miOutputOpenProperties)
+        Click(s, 107, s.Form.miCameraOpenProperties)
+        Click(s, 109, s.Form.miMapOpenProperties)
         GridRow(s, 1, s.Form.miGridOpenInputProperty)
         Settle()
     End Sub
@@ -165,7 +165,7 @@ Public Class CommandTests
     ' ---- 7. camera preview ----
     Public Shared Sub Camera(s As Scenario)
         Ready(s)
-        Click(s, 7, s.Form.miCameraActivate)
+        Click(s, 107, s.Form.miCameraActivate)
         Settle()
     End Sub
 
@@ -179,7 +179,7 @@ Public Class CommandTests
     ' ---- 8. a symbol's double-click action ----
     Public Shared Sub DoubleClicks(s As Scenario)
         Ready(s)
-        For Each tag In {8, 12, 7, 6, 1, 9}
+        For Each tag In {108, 112, 107, 106, 101, 109}
             Click(s, tag, Nothing, MouseButtons.Left, 2)
         Next
         s.Report("map " & CType(s.Call("objMapDiagram"), DDSMapDiagram).MapID)
@@ -207,7 +207,7 @@ Public Class CommandTests
                                  f.miDoorOpenReaderProperty, f.miInputOpenProperties, f.miOutputOpenProperties, f.miMapOpenProperties,
                                  f.miNetworkOpenProperties, f.miControllerOpenProperties, f.miInputsGroupOpenProperties, f.miCameraOpenProperties}
         s.Report(String.Concat(items.Select(Function(i) If(s.UI(Function() CBool(CallByName(i, "Enabled", CallType.Get))), "1", "0"))))
-        Click(s, 1, f.miDoorAcknowledge)
+        Click(s, 101, f.miDoorAcknowledge)
         Settle()
     End Sub
 

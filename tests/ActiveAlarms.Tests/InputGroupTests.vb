@@ -11,7 +11,7 @@ Public Class InputGroupTests
     ''' <summary>The group's alarm state and the colours it is drawn with.</summary>
     Private Shared Function Group(s As Scenario) As String
         Return s.UI(Function()
-                        Dim n = CType(s.Call("weldavikModel"), DDSModel).ddsNodes.Cast(Of WELDAVIKNode)().First(Function(x) CLng(x.node.Tag) = 32)
+                        Dim n = CType(s.Call("weldavikModel"), DDSModel).ddsNodes.Cast(Of WELDAVIKNode)().First(Function(x) CLng(x.node.Tag) = 132)
                         Dim shape = CType(n.node, FilledShape)
                         Return String.Format("aa={0} fill={1} line={2} {3}", CInt(n.AlarmAnimationState), shape.FillStyle.Color.Name, shape.LineStyle.LineColor.Name, shape.LineStyle.LineWidth)
                     End Function)

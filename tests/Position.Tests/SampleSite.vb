@@ -45,11 +45,15 @@ INSERT INTO Multilang VALUES ('biFillColor', 'EN', 'frmPosition', 'Fill Color'),
 
     Public Sub New()
         daemon = StartDaemon()
+        WriteSettings()
+        Reset()
+    End Sub
 
+    ''' <summary>Site.nam, Site.ini (DbsFolder) and Param.mdb in the program folder, as first made.</summary>
+    Public Sub WriteSettings()
         files.Write("Site.nam", "")
         files.Write("Site.ini", "DbsFolder=" & DbsFolder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
         files.CreateDatabase(Path.Combine(AppFolder, "Param.mdb"), "Param.sql", PARAM_ROWS)
-        Reset()
     End Sub
 
     ''' <summary>The site database, map images, palettes and map 42's diagram as first made (for a test that changes them).</summary>
