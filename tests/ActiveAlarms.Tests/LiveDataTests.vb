@@ -227,7 +227,7 @@ Public Class LiveDataTests
         Assert.Contains("aa=3", R("j2.Input(#104)"))
         Assert.Contains("aa=4", R("j2.Door(#101)"))
         Assert.Contains("aa=3", R("j2.MapLink(#109)"))
-        Assert.Contains("Forced3", R("j2.layer0"))
+        Assert.Contains("Forced103", R("j2.layer0"))
         Assert.Equal("True", R("j2.blinks"))
     End Sub
 
