@@ -24,3 +24,5 @@ sqlite3 "$dest/Param.mdb" < "$here/param-data.sql"
 tool=$here/MakeSite/bin/Debug/MakeSite.exe
 [ -f "$tool" ] || dotnet build "$here/MakeSite/MakeSite.vbproj" -nologo -v q -clp:ErrorsOnly
 mono "$tool" "$dest" "$dest/Site.mdb"
+# The designer's image tool opens <DbsFolder>\media\Icons: the lower-case spelling names Media too.
+ln -sfn Media "$dest/media"
