@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Diagram
 Imports Syncfusion.Windows.Forms.Tools
 
