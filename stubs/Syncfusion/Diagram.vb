@@ -39,6 +39,12 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Public Shared Sub Bump()
             Threading.Interlocked.Increment(_value)
         End Sub
+        ''' <summary>Raised when a node is shown or hidden, so that the diagram controls repaint at the next DoEvents.</summary>
+        Friend Shared Event VisibleChanged As EventHandler
+        Friend Shared Sub BumpVisible()
+            Bump()
+            RaiseEvent VisibleChanged(Nothing, EventArgs.Empty)
+        End Sub
     End Class
 
     <Serializable>
@@ -272,7 +278,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
                 Return _visible
             End Get
             Set(value As Boolean)
-                If _visible <> value Then _visible = value : ChangeStamp.Bump()
+                If _visible <> value Then _visible = value : ChangeStamp.BumpVisible()
             End Set
         End Property
         Public Property Size As SizeF
@@ -388,6 +394,13 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Public ReadOnly Property Parent As Node
             Get
                 Return _parent
+            End Get
+        End Property
+        ''' <summary>The name with the names of the groups that hold the node before it, dot-separated.</summary>
+        Public ReadOnly Property FullName As String
+            Get
+                If _parent Is Nothing Then Return Name
+                Return _parent.FullName & "." & Name
             End Get
         End Property
         Public Sub SetPinPoint(pt As PointF, units As MeasureUnits) Implements IUnitIndependent.SetPinPoint
@@ -537,7 +550,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
     <Serializable>
     Public Class RectangleShape
         Inherits FilledShape
-        Public Property CornerRadius As Single
+        Friend Property CornerRadius As Single
         Protected Friend Overrides Sub PaintLocal(g As Graphics, ls As LineStyle)
             Using path = MakePath(), b = FillStyle.CreateBrush(), p = ls.CreatePen(1)
                 g.FillPath(b, path)
@@ -595,7 +608,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Protected FillStyleValue As FillStyle
         Private _points As PointF()
         Private _natural As SizeF
-        Public Property Kind As PathKind
+        Private Property Kind As PathKind
         Public Sub New()
         End Sub
         ''' <summary>Makes the shape from points in parent coordinates.</summary>
@@ -607,7 +620,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             Size = r.Size
             PinPoint = New PointF(r.X + r.Width / 2, r.Y + r.Height / 2)
         End Sub
-        Public ReadOnly Property IsClosed As Boolean
+        Private ReadOnly Property IsClosed As Boolean
             Get
                 Return Kind = PathKind.Polygon OrElse Kind = PathKind.ClosedCurve
             End Get
@@ -903,6 +916,12 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Private _ownerRef As Object
         ''' <summary>Called after each change (the diagram uses it to report selection changes).</summary>
         <NonSerialized> Friend Notify As Action(Of CollectionExChangeType, Node)
+        ''' <summary>The nodes of the list, as a snapshot.</summary>
+        Public ReadOnly Property Members As IEnumerable
+            Get
+                Return New ArrayList(InnerList)
+            End Get
+        End Property
         Public Sub New()
         End Sub
         ''' <summary>owner: the Model, Group or SymbolPalette whose children these are, or a Layer.</summary>
@@ -1220,7 +1239,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Public Property SizeToContent As Boolean
 
         ''' <summary>Bounds of the drawing: background picture, document size and nodes.</summary>
-        Public Function GetExtent() As RectangleF
+        Friend Function GetExtent() As RectangleF
             Dim r As New RectangleF(0, 0, Math.Max(DocumentSize.Width, MinimumSize.Width), Math.Max(DocumentSize.Height, MinimumSize.Height))
             If _background.Type = FillStyleType.Texture AndAlso _background.Texture IsNot Nothing Then
                 r = RectangleF.Union(r, New RectangleF(PointF.Empty, _background.Texture.Size))
@@ -1318,16 +1337,6 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Friend Sub Clear()
             _undo.Clear() : _redo.Clear()
         End Sub
-        Public ReadOnly Property CanUndo As Boolean
-            Get
-                Return _undo.Count > 0
-            End Get
-        End Property
-        Public ReadOnly Property CanRedo As Boolean
-            Get
-                Return _redo.Count > 0
-            End Get
-        End Property
         Public Sub Undo()
             If _undo.Count = 0 Then Return
             Dim cur = Snapshot()

@@ -40,6 +40,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             AddHandler _hbar.Scroll, Sub(s, e) OnBarScroll()
             AddHandler _vbar.Scroll, Sub(s, e) OnBarScroll()
             AddHandler _timer.Tick, AddressOf OnTimerTick
+            AddHandler ChangeStamp.VisibleChanged, AddressOf OnNodeVisibleChanged
             _view.SelectionList.Notify = AddressOf OnSelectionChanged
             Model = New Model()
         End Sub
@@ -129,7 +130,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             _timer.Start()
         End Sub
         Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing Then _timer.Dispose()
+            If disposing Then _timer.Dispose() : RemoveHandler ChangeStamp.VisibleChanged, AddressOf OnNodeVisibleChanged
             MyBase.Dispose(disposing)
         End Sub
         ''' <summary>Repaints when any node or style changed (changes may come from any thread).</summary>
@@ -142,13 +143,17 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             Invalidate()
         End Sub
 
+        Private Sub OnNodeVisibleChanged(sender As Object, e As EventArgs)
+            If IsHandleCreated AndAlso Not InvokeRequired AndAlso _updateDepth = 0 Then Invalidate()
+        End Sub
+
         ' ---- coordinates, zoom and scrolling ----
         Private ReadOnly Property Scale As Single
             Get
                 Return _view.Magnification / 100.0F
             End Get
         End Property
-        Public Function ClientToModel(p As PointF) As PointF
+        Friend Function ClientToModel(p As PointF) As PointF
             Return New PointF(_origin.X + p.X / Scale, _origin.Y + p.Y / Scale)
         End Function
         Public Function ModelToClient(p As PointF) As PointF
@@ -165,7 +170,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             End Get
         End Property
         ''' <summary>The part of the model shown, in model coordinates.</summary>
-        Public Property VisibleModelBounds As RectangleF
+        Friend Property VisibleModelBounds As RectangleF
             Get
                 Dim s = ViewSize
                 Return New RectangleF(_origin, New SizeF(s.Width / Scale, s.Height / Scale))
@@ -341,7 +346,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             End Get
         End Property
         Private Sub TrackMouse(location As Point)
-            _controller.MouseLocation = location
+            _controller.MouseLocation = Point.Round(ClientToModel(location))
             _controller.NodesHit.Clear()
             For Each n As Node In _controller.GetNodesAtPoint(location)
                 _controller.NodesHit.Add(n)
@@ -376,7 +381,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             MyBase.OnMouseUp(e)
         End Sub
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
-            If CurrentTool IsNot Nothing Then CurrentTool.OnDoubleClick(ClientToModel(_controller.MouseLocation))
+            If CurrentTool IsNot Nothing Then CurrentTool.OnDoubleClick(_controller.MouseLocation)
             MyBase.OnDoubleClick(e)
         End Sub
         Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
@@ -403,7 +408,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             e.Handled = True
         End Sub
         ''' <summary>Deletes the selected nodes (Delete key).</summary>
-        Public Sub DeleteSelection()
+        Private Sub DeleteSelection()
             Dim sel = _view.SelectionList.ToArray().Where(Function(n) n.EditStyle.Enabled).ToList()
             If sel.Count = 0 OrElse _model Is Nothing Then Return
             _model.HistoryManager.Record()
@@ -918,16 +923,22 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
             Me.New()
             If container IsNot Nothing Then container.Add(Me)
         End Sub
-        ''' <summary>Shows the properties of the diagram's selected node.</summary>
+        ''' <summary>Shows the properties of the diagram's selected node, as the selection changes.</summary>
         Public Property Diagram As Diagram
             Get
                 Return _diagram
             End Get
             Set(value As Diagram)
+                If _diagram IsNot Nothing Then RemoveHandler _diagram.EventSink.NodeCollectionChanged, AddressOf ShowSelection
                 _diagram = value
-                _grid.SelectedObject = If(value Is Nothing OrElse value.View.SelectionList.Count = 0, Nothing, value.View.SelectionList(0))
+                If value IsNot Nothing Then AddHandler value.EventSink.NodeCollectionChanged, AddressOf ShowSelection
+                ShowSelection(Nothing)
             End Set
         End Property
+        Private Sub ShowSelection(e As CollectionExEventArgs)
+            Dim n = If(_diagram Is Nothing OrElse _diagram.View.SelectionList.Count = 0, Nothing, _diagram.View.SelectionList(0))
+            If _grid.SelectedObject IsNot n Then _grid.SelectedObject = n
+        End Sub
     End Class
 
     ''' <summary>A small dialog with the arrange commands of a diagram.</summary>

@@ -245,7 +245,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
         End Property
         ''' <summary>Top-level nodes under the mouse, topmost first (updated on every mouse event).</summary>
         Public ReadOnly Property NodesHit As New NodeCollection
-        ''' <summary>Last mouse position in the diagram control's client coordinates.</summary>
+        ''' <summary>Last mouse position in model coordinates.</summary>
         Public Property MouseLocation As Point
         Public Property PasteOffset As SizeF
         Public ReadOnly Property TextEditor As TextEditor
@@ -265,7 +265,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             _tools.RemoveAll(Function(x) x.Name = t.Name)
             _tools.Add(t)
         End Sub
-        Public Function GetTool(toolName As String) As Tool
+        Friend Function GetTool(toolName As String) As Tool
             Return _tools.FirstOrDefault(Function(t) String.Equals(t.Name, toolName, StringComparison.OrdinalIgnoreCase))
         End Function
         ''' <summary>Activates a registered tool by name; unknown names are ignored.</summary>
@@ -292,9 +292,9 @@ Namespace Syncfusion.Windows.Forms.Diagram
             End Set
         End Property
 
-        ' ---- hit testing (points in the diagram's client coordinates) ----
+        ' ---- hit testing (GetNodeAtPoint: a point in model coordinates; GetNodesAtPoint: in the diagram's client coordinates) ----
         Public Function GetNodeAtPoint(pt As PointF) As Node
-            Dim l = GetNodesAtPoint(pt)
+            Dim l = If(_diagram Is Nothing, New NodeCollection, GetNodesAtPoint(_diagram.ModelToClient(pt)))
             Return If(l.Count > 0, l(0), Nothing)
         End Function
         Public Function GetNodesAtPoint(pt As PointF) As NodeCollection
@@ -749,7 +749,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
             Dim sel = Controller.SelectionList
             _start = pt : _last = pt : _current = pt : _recorded = False
             If e.Button <> MouseButtons.Left Then
-                Dim hitR = Controller.GetNodeAtPoint(e.Location)
+                Dim hitR = Controller.GetNodeAtPoint(pt)
                 If hitR IsNot Nothing AndAlso hitR.EditStyle.AllowSelect AndAlso Not sel.Contains(hitR) Then sel.Clear() : sel.Add(hitR)
                 Return
             End If
@@ -760,7 +760,7 @@ Namespace Syncfusion.Windows.Forms.Diagram
                     Return
                 End If
             End If
-            Dim hit = Controller.GetNodeAtPoint(e.Location)
+            Dim hit = Controller.GetNodeAtPoint(pt)
             If hit IsNot Nothing AndAlso Not hit.EditStyle.AllowSelect Then hit = Nothing
             If hit Is Nothing Then
                 If (Control.ModifierKeys And Keys.Control) = 0 Then sel.Clear()

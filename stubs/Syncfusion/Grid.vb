@@ -158,11 +158,9 @@ Namespace Syncfusion.Windows.Forms.Grid
         End Sub
         Public Sub New(style As GridBorderStyle, color As Color, weight As GridBorderWeight)
             Me.New(style, color)
-            Me.Weight = weight
         End Sub
         Public ReadOnly Property Style As GridBorderStyle
         Public ReadOnly Property Color As Color
-        Public ReadOnly Property Weight As GridBorderWeight
     End Class
     Public Class GridFontInfo
         Public Property Facename As String
@@ -207,10 +205,9 @@ Namespace Syncfusion.Windows.Forms.Grid
     Public Class GridFindReplaceEventArgs
         Inherits EventArgs
         Public Sub New(text As String, replaceText As String, options As GridFindTextOptions, range As Object)
-            Me.Text = text : Me.ReplaceText = replaceText : Me.Options = options : Me.Range = range
+            Me.Text = text : Me.Options = options : Me.Range = range
         End Sub
         Public ReadOnly Property Text As String
-        Public ReadOnly Property ReplaceText As String
         Public ReadOnly Property Options As GridFindTextOptions
         Public ReadOnly Property Range As Object
     End Class

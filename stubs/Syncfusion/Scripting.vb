@@ -12,7 +12,6 @@ Namespace Syncfusion.Scripting
     Public Class Script
         Public Property Language As ScriptLanguages
         Public Property Code As String = ""
-        Public Property SourcePath As String
     End Class
     Public Class ScriptingManager
         Private ReadOnly _site As Object
@@ -47,7 +46,6 @@ Namespace Syncfusion.Scripting
         End Property
         ''' <summary>Reads the script source from a file (a missing file leaves the script empty).</summary>
         Public Sub LoadScript(path As String)
-            _script.SourcePath = path
             _script.Code = If(Not String.IsNullOrEmpty(path) AndAlso IO.File.Exists(path), IO.File.ReadAllText(path), "")
             _compiled = Nothing
         End Sub

@@ -45,6 +45,11 @@ Namespace Syncfusion.Windows.Forms.Tools
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
+        ''' <summary>Picking an item of the list raises TextChanged, as .NET's ComboBox does (Mono's does not).</summary>
+        Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
+            MyBase.OnSelectedIndexChanged(e)
+            If DropDownStyle = ComboBoxStyle.DropDownList Then OnTextChanged(EventArgs.Empty)
+        End Sub
         Friend Shared Sub SelectText(c As ComboBox, value As String)
             Dim i = If(value Is Nothing, -1, c.FindStringExact(value))
             If i >= 0 Then
@@ -180,7 +185,7 @@ Namespace Syncfusion.Windows.Forms.Tools
 
     ''' <summary>Paints a control's background from a BrushInfo (plain colour or two-colour gradient).</summary>
     Friend Module BrushPainter
-        Public Function PaintBrushInfo(g As Graphics, r As Rectangle, b As Syncfusion.Drawing.BrushInfo) As Boolean
+        Friend Function PaintBrushInfo(g As Graphics, r As Rectangle, b As Syncfusion.Drawing.BrushInfo) As Boolean
             If b Is Nothing OrElse r.Width <= 0 OrElse r.Height <= 0 Then Return False
             If b.Style = Syncfusion.Drawing.GradientStyle.None OrElse b.BackColor = b.ForeColor Then
                 Using br As New SolidBrush(b.BackColor)
@@ -239,6 +244,21 @@ Namespace Syncfusion.Windows.Forms.Tools
         Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
             If Not PaintBrushInfo(e.Graphics, ClientRectangle, _background) Then MyBase.OnPaintBackground(e)
         End Sub
+        Private _border3D As Border3DStyle = Border3DStyle.Flat
+        ''' <summary>The label's border is a 3D border, drawn on the sides BorderSides names (all when none).</summary>
+        Public Shadows Property BorderStyle As Border3DStyle
+            Get
+                Return _border3D
+            End Get
+            Set(value As Border3DStyle)
+                _border3D = value
+                Invalidate()
+            End Set
+        End Property
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            ControlPaint.DrawBorder3D(e.Graphics, ClientRectangle, _border3D, If(BorderSides = 0, Border3DSide.All, BorderSides))
+        End Sub
     End Class
     Public Class SplitterPanelAdv
         Inherits GradientPanel
@@ -255,6 +275,15 @@ Namespace Syncfusion.Windows.Forms.Tools
             MyBase.Panel1.Controls.Add(_panel1)
             MyBase.Panel2.Controls.Add(_panel2)
         End Sub
+        ''' <summary>Horizontal (the default) puts Panel1 left of Panel2, Vertical above it: the opposite of SplitContainer.</summary>
+        Public Shadows Property Orientation As Orientation
+            Get
+                Return If(MyBase.Orientation = Orientation.Vertical, Orientation.Horizontal, Orientation.Vertical)
+            End Get
+            Set(value As Orientation)
+                MyBase.Orientation = If(value = Orientation.Vertical, Orientation.Horizontal, Orientation.Vertical)
+            End Set
+        End Property
         Public Shadows ReadOnly Property Panel1 As SplitterPanelAdv
             Get
                 Return _panel1
@@ -448,7 +477,7 @@ Namespace Syncfusion.Windows.Forms.Tools
         Public Property ShowCollapseButton As Boolean = True
         Public Property DrawFocusRect As Boolean
         Public Property FocusOnClick As Boolean
-        Public Property Collapsed As Boolean
+        Private Property Collapsed As Boolean
             Get
                 Return _collapsed
             End Get

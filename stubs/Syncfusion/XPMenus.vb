@@ -234,7 +234,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         End Property
         Friend Overrides Function CreateView(inMenu As Boolean) As ToolStripItem
             Dim t As New ToolStripTextBox() With {.Text = _value}
-            If MinWidth > 0 Then t.Width = MinWidth
+            If MinWidth > 0 Then t.Width = MinWidth : t.AutoSize = False ' a status strip would size it to its text
             AddHandler t.KeyDown, Sub(s, e)
                                       If e.KeyCode = Keys.Enter Then
                                           _value = t.Text
@@ -250,7 +250,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         End Function
     End Class
 
-    ''' <summary>A drop-down list on a tool bar: items from ChoiceList (or the ListBox the code gives it).</summary>
+    ''' <summary>A drop-down list on a tool bar: items from ChoiceList (or the ListBox the code gives it); typing only when Editable.</summary>
     Public Class ComboBoxBarItem
         Inherits TextBoxBarItem
         Implements ISupportInitialize
@@ -276,17 +276,13 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             Return ChoiceList.Cast(Of Object)().ToArray()
         End Function
         Private _filling As Boolean
-        ' Lists the choices in a box and shows the value (selecting it when it is one of them).
+        ' Lists the choices in a box and shows the value, also one that is not among them.
         Private Sub Fill(c As ToolStripComboBox)
             _filling = True
             Try
                 c.Items.Clear()
                 c.Items.AddRange(Choices())
-                If c.DropDownStyle = ComboBoxStyle.DropDownList Then
-                    c.SelectedIndex = c.Items.IndexOf(If(TextBoxValue, ""))
-                Else
-                    c.Text = TextBoxValue
-                End If
+                c.Text = TextBoxValue
             Finally
                 _filling = False
             End Try
@@ -298,7 +294,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         End Sub
         Friend Overrides Function CreateView(inMenu As Boolean) As ToolStripItem
             Dim c As New ToolStripComboBox()
-            c.DropDownStyle = If(Editable, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList)
+            AddHandler c.KeyPress, Sub(s, e) e.Handled = Not Editable
             If MinWidth > 0 Then c.Width = MinWidth
             If MaxDropDownItems > 0 Then c.MaxDropDownItems = MaxDropDownItems
             Fill(c)
@@ -317,7 +313,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
                                       End If
                                   End Sub
             Dim v = Attach(c)
-            If c.DropDownStyle <> ComboBoxStyle.DropDownList Then v.Text = TextBoxValue
+            v.Text = TextBoxValue
             Return v
         End Function
         ''' <summary>The user picked or typed a value.</summary>
@@ -348,7 +344,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         Public Event BeforePopup(sender As Object, e As Syncfusion.Windows.Forms.CancelMouseEventArgs)
         Public Property ParentBarItem As ParentBarItem
         ''' <summary>Raises BeforePopup and, unless cancelled, shows the menu at a point of a control.</summary>
-        Public Sub ShowPopup(target As Control, location As Point)
+        Friend Sub ShowPopup(target As Control, location As Point)
             Dim e As New Syncfusion.Windows.Forms.CancelMouseEventArgs(New MouseEventArgs(MouseButtons.Right, 1, location.X, location.Y, 0))
             RaiseEvent BeforePopup(Me, e)
             If e.Cancel OrElse ParentBarItem Is Nothing Then Return
@@ -451,6 +447,33 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             End Get
         End Property
         Private _detachedMain As MainFrameBarManager
+        ''' <summary>A key pressed in the form that is the Shortcut of one of the manager's items clicks that item.</summary>
+        Private Sub HandleShortcuts(form As Form)
+            Application.AddMessageFilter(New ShortcutFilter(Me, form))
+        End Sub
+
+        Private NotInheritable Class ShortcutFilter
+            Implements IMessageFilter
+            Private ReadOnly _manager As BarManager
+            Private ReadOnly _form As Form
+            Public Sub New(manager As BarManager, form As Form)
+                _manager = manager
+                _form = form
+            End Sub
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If m.Msg <> &H100 AndAlso m.Msg <> &H104 Then Return False ' WM_KEYDOWN, WM_SYSKEYDOWN
+                Dim target = Control.FromHandle(m.HWnd)
+                If target Is Nothing OrElse target.FindForm() IsNot _form Then Return False
+                Dim keys = CType(m.WParam.ToInt32(), Keys) Or Control.ModifierKeys
+                For Each item In _manager.Items.OfType(Of BarItem)()
+                    If item.Shortcut <> Shortcut.None AndAlso CType(item.Shortcut, Keys) = keys AndAlso item.Enabled Then
+                        item.PerformClick()
+                        Return True
+                    End If
+                Next
+                Return False
+            End Function
+        End Class
         ''' <summary>The strips made for the bars (menu bar first).</summary>
         Public ReadOnly Property Strips As IList(Of ToolStrip)
             Get

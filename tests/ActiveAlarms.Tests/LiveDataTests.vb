@@ -54,7 +54,7 @@ Public Class LiveDataTests
         Return "<io><ctr1 io=""" & inputs.PadRight(16, "0"c) & relays.PadRight(64, "0"c) & "00000000""/></io>"
     End Function
 
-    ''' <summary>The tooltip after the mouse rests on the symbol.</summary>
+    ''' <summary>The tooltip after the mouse rests on the symbol ("inactive: " before it when it is not shown).</summary>
     Private Shared Function Tip(s As Scenario, name As String) As String
         Dim n = Node(s, name)
         Return s.UI(Function()
@@ -62,7 +62,8 @@ Public Class LiveDataTests
                         Dim b = n.node.BoundingRectangle
                         Dim p = Point.Round(d.ModelToClient(New PointF(b.X + b.Width / 2, b.Y + b.Height / 2)))
                         GetType(Control).GetMethod("OnMouseMove", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0)})
-                        Return CType(s.Call("ToolTip1"), ToolTip).GetToolTip(d)
+                        Dim t = CType(s.Call("ToolTip1"), ToolTip)
+                        Return If(t.Active, "", "inactive: ") & t.GetToolTip(d)
                     End Function)
     End Function
 

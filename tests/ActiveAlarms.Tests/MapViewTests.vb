@@ -243,6 +243,11 @@ Public Class MapViewTests
         s.UI(Sub() F(Of Syncfusion.Windows.Forms.Diagram.Controls.Diagram)(s, "diagram1").View.SelectionList.Clear())
         s.UI(Sub() F(Of Button)(s, "btnSearch").PerformClick())
         s.Report(Shown(s).Split(" "c)(2) & " " & Selected(s))
+        ' the search type Outputs lists the siren alone, which is then searched
+        s.UI(Sub() F(Of Syncfusion.Windows.Forms.Diagram.Controls.Diagram)(s, "diagram1").View.SelectionList.Clear())
+        s.UI(Sub() F(Of ComboBox)(s, "cboSearchType").SelectedIndex = 3)
+        s.Report(s.UI(Function() F(Of ComboBox)(s, "cboSearchName").Text) & " " & Selected(s))
+        s.UI(Sub() F(Of ComboBox)(s, "cboSearchType").SelectedIndex = 0)
         ' two symbols of one input on the first floor
         Pick(s, s.Form.biComboMaps, "First floor")
         s.Form.BeginInvoke(Sub() F(Of ComboBox)(s, "cboSearchName").Text = "Window office(#)")
@@ -257,7 +262,8 @@ Public Class MapViewTests
         Assert.Equal("'Window office' True [Window office] Input_CLOSE(#4)", r(1))
         Assert.StartsWith("100%/", r(2))
         Assert.EndsWith(" Input_CLOSE(#4)", r(2))
-        Assert.Equal("Duplicate symbol name! Search cannot be done.", r(3))
+        Assert.Equal("Siren Output_CLOSE(#5)", r(3))
+        Assert.Equal("Duplicate symbol name! Search cannot be done.", r(4))
     End Sub
 
     Public Shared Sub RefreshSteps(s As Scenario)

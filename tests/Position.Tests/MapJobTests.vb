@@ -70,6 +70,7 @@ Public Class MapJobTests
     Public Sub SymbolPropertiesTieTheSymbolAndSaveTheMap()
         Dim door = DropSymbol(main, "Doors", "Gate_CLOSE", diagram, New PointF(300, 200))
         SelectNode(diagram, door)
+        Assert.Same(door, main.PropertyEditor.Controls.OfType(Of PropertyGrid)().Single().SelectedObject)
         Dim offered As String() = Nothing
         WhenShown(Function(f) TypeOf f Is TabSheetsWithComboDropDown.frmSymbolProperty,
                   Sub(dialog)
@@ -125,6 +126,9 @@ Public Class MapJobTests
         diagram.Controller.SelectionList.Clear()
         Mouse(diagram, "Move", door.PinPoint)
         Assert.Equal(frmMain.ObjTranslation.UNALLOCATED_SYMBOL, map.ToolTip1.GetToolTip(diagram))
+        diagram.Magnification = 150
+        Mouse(diagram, "Move", NodeNamed("Door3").PinPoint)
+        Assert.Equal("Main entrance", map.ToolTip1.GetToolTip(diagram))
     End Sub
 
     ''' <summary>An unsaved symbol and a positioned one deleted together: one confirmation, only the position row goes.</summary>
