@@ -144,6 +144,8 @@ Namespace Syncfusion.Windows.Forms.Tools
         End Property
         Public Shadows Property ParentForm As Control
         Public Property UpdateComboSelectionProperties As Boolean
+        ''' <summary>Kept, not applied: as in .NET (DrawMode Normal) the rows take the font's height; Mono would draw lower rows without their text.</summary>
+        Public Shadows Property ItemHeight As Integer
         Public Property AllowNewText As Boolean = True
         Friend Sub FillFrom(source As Object)
             Dim keep = Text

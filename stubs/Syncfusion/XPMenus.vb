@@ -234,7 +234,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         End Property
         Friend Overrides Function CreateView(inMenu As Boolean) As ToolStripItem
             Dim t As New ToolStripTextBox() With {.Text = _value}
-            If MinWidth > 0 Then t.Width = MinWidth : t.AutoSize = False ' a status strip would size it to its text
+            t.Width = Math.Max(t.Width, MinWidth) : t.TextBox.MinimumSize = New Size(t.Width, 0) ' at least MinWidth wide, also in a status strip (which sizes by the text)
             AddHandler t.KeyDown, Sub(s, e)
                                       If e.KeyCode = Keys.Enter Then
                                           _value = t.Text
