@@ -51,6 +51,7 @@ Public Class MapViewTests
 
     Private Shared Sub Mouse(s As Scenario, control As Func(Of Control), at As Func(Of Control, PointF), actions As String)
         Dim pt = s.UI(Function()
+                          s.Form.Bounds = Screen.PrimaryScreen.WorkingArea ' maximized, as designed (without a window manager Xvfb leaves it centred, its left part off the screen)
                           Dim c = control()
                           Return c.PointToScreen(Point.Round(at(c)))
                       End Function)
