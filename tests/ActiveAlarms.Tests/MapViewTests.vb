@@ -49,6 +49,7 @@ Public Class MapViewTests
 
     Private Shared Sub Mouse(s As Scenario, control As Func(Of Control), at As Func(Of Control, PointF), actions As String)
         Dim pt = s.UI(Function()
+                          s.Form.Bounds = Screen.PrimaryScreen.WorkingArea ' maximized, as designed (without a window manager Xvfb leaves it centred, its left part off the screen)
                           Dim c = control()
                           Return c.PointToScreen(Point.Round(at(c)))
                       End Function)
@@ -241,6 +242,11 @@ Public Class MapViewTests
         s.UI(Sub() F(Of Syncfusion.Windows.Forms.Diagram.Controls.Diagram)(s, "diagram1").View.SelectionList.Clear())
         s.UI(Sub() F(Of Button)(s, "btnSearch").PerformClick())
         s.Report(Shown(s).Split(" "c)(2) & " " & Selected(s))
+        ' the search type Outputs lists the siren alone, which is then searched
+        s.UI(Sub() F(Of Syncfusion.Windows.Forms.Diagram.Controls.Diagram)(s, "diagram1").View.SelectionList.Clear())
+        s.UI(Sub() F(Of ComboBox)(s, "cboSearchType").SelectedIndex = 3)
+        s.Report(s.UI(Function() F(Of ComboBox)(s, "cboSearchName").Text) & " " & Selected(s))
+        s.UI(Sub() F(Of ComboBox)(s, "cboSearchType").SelectedIndex = 0)
         ' two symbols of one input on the first floor
         Pick(s, s.Form.biComboMaps, "First floor")
         s.Form.BeginInvoke(Sub() F(Of ComboBox)(s, "cboSearchName").Text = "Window office(#)")
@@ -255,7 +261,8 @@ Public Class MapViewTests
         Assert.Equal("'Window office' True [Window office] Input_CLOSE(#104)", r(1))
         Assert.StartsWith("100%/", r(2))
         Assert.EndsWith(" Input_CLOSE(#104)", r(2))
-        Assert.Equal("Duplicate symbol name! Search cannot be done.", r(3))
+        Assert.Equal("Siren Output_CLOSE(#105)", r(3))
+        Assert.Equal("Duplicate symbol name! Search cannot be done.", r(4))
     End Sub
 
     Public Shared Sub RefreshSteps(s As Scenario)
