@@ -294,13 +294,16 @@ Namespace Syncfusion.Windows.Forms.Diagram
 
         ' ---- hit testing (GetNodeAtPoint: a point in model coordinates; GetNodesAtPoint: in the diagram's client coordinates) ----
         Public Function GetNodeAtPoint(pt As PointF) As Node
-            Dim l = If(_diagram Is Nothing, New NodeCollection, GetNodesAtPoint(_diagram.ModelToClient(pt)))
+            Dim l = NodesAtModelPoint(pt)
             Return If(l.Count > 0, l(0), Nothing)
         End Function
         Public Function GetNodesAtPoint(pt As PointF) As NodeCollection
+            Return If(_diagram Is Nothing, New NodeCollection, NodesAtModelPoint(_diagram.ClientToModel(pt)))
+        End Function
+        ''' <summary>Top-level nodes at a point in model coordinates, topmost first.</summary>
+        Private Function NodesAtModelPoint(mp As PointF) As NodeCollection
             Dim result As New NodeCollection
             If _diagram Is Nothing OrElse _diagram.Model Is Nothing Then Return result
-            Dim mp = _diagram.ClientToModel(pt)
             Dim tol = _diagram.HitTolerance
             Dim nodes = _diagram.Model.Nodes
             For i = nodes.Count - 1 To 0 Step -1

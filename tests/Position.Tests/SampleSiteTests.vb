@@ -14,9 +14,7 @@ Public Class SampleSiteTests
 
     Public Sub New(site As SampleSite)
         Me.site = site
-        Dim root = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until File.Exists(Path.Combine(root.FullName, "All.sln")) : root = root.Parent : Loop
-        Using setup = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(root.FullName, "stubs", "SampleSite", "setup.sh") & """ """ & folder & """") With {.UseShellExecute = False})
+        Using setup = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(StubBin, "..", "SampleSite", "setup.sh") & """ """ & folder & """") With {.UseShellExecute = False})
             setup.WaitForExit()
         End Using
         File.WriteAllText(Path.Combine(site.AppFolder, "Site.ini"), "DbsFolder=" & folder & vbCrLf & "DBType=1" & vbCrLf & "Language=EN" & vbCrLf & "MultiSite=0" & vbCrLf)
