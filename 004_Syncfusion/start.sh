@@ -4,7 +4,7 @@
 # The site folder (default /tmp/symbol-builder-site) is made anew: the site database, Media\Palettes
 # with the palettes of stubs/SymbolBuilderSite, and beside the program Site.nam, Site.ini and Param.mdb. The
 # command line is the one the site's programs take, "<application>,<language>,<user ID>,<user name>"
-# (default 1,EN,5,operator1). A messaging daemon (stubs/bin) is started unless one runs.
+# (default 1,EN,5,operator1). A messaging daemon (stubs/bin) is started unless one runs (and stopped with the program).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
@@ -24,7 +24,9 @@ mono stubs/SymbolBuilderSite/bin/Debug/SampleSite.exe "$site/Media/Palettes"
 printf 'DbsFolder=%s\r\nDBType=1\r\nLanguage=EN\r\nMultiSite=0\r\nFontName=DejaVu Sans\r\nCharSet=0\r\n' "$site" > "$app/Site.ini"
 
 if ! (exec 3<>/dev/tcp/127.0.0.1/4803) 2>/dev/null; then
-    stubs/bin/spread-daemon > "$site/spread-daemon.log" &
+    mkdir -p out
+    stubs/bin/spread-daemon > out/004-spread-daemon.log 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
     sleep 0.3
 fi
-exec mono "$app/SymbolBuilder.exe" "${2:-1,EN,5,operator1}"
+mono "$app/SymbolBuilder.exe" "${2:-1,EN,5,operator1}"

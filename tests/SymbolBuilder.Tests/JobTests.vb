@@ -150,6 +150,7 @@ Partial Public Class StartTests
         Assert.True(symbolForm.Diagram.Model.Nodes(0).PinPoint.X > before)
     End Sub
 
+    ''' <summary>Removing it then takes its two variants, not the symbols whose names only begin with its own.</summary>
     <Fact>
     Public Sub ANewDoorIsStoredAsAnOpenRowThenACloseRow()
         Dim main As frmMain = StartOn("Doors", -1)
@@ -162,16 +163,21 @@ Partial Public Class StartTests
         Click(main, "biSavePalette")
         Assert.Equal("10001|Door2|O|Doors|3|0" & vbLf & "10002|Door2|C|Doors|3|0", Rows("select Symbol_Tag_ID, Name, Open_Close_Type, Palette_Name, Symbol_Type_ID, IS_System_Symbol from SYMBOL_PROPERTY where Name = 'Door2' order by Symbol_Tag_ID"))
         Assert.Equal({"Door1_OPEN", "Door1_CLOSE", "Door2_OPEN", "Door2_CLOSE"}, PaletteFile("Doors"))
+        Member(Of DDSPalette)(main, "objPalette").SelectedPalette.AppendChild(New RectangleShape With {.Name = "Door2_b_OPEN"})
+        Click(main, "biRemoveSymbol")
+        Assert.Equal("", Rows("select * from SYMBOL_PROPERTY where Name = 'Door2'"))
+        Assert.Equal({"Door1_OPEN", "Door1_CLOSE", "Door2_b_OPEN"}, PaletteFile("Doors"))
     End Sub
 
     <Fact>
     Public Sub RenamingAStoredDoorRenamesBothRowsAndBothPaletteSymbols()
         Dim main As frmMain = Open("Doors", 0)
+        Dim bar As PaletteGroupBar = Member(Of PaletteGroupBar)(main, "PaletteGroupBar1")
+        bar.GetPalette(bar.SelectedItem).AppendChild(New RectangleShape With {.Name = "Door1_b_OPEN"})
         Answer(Of DialogUtility.RenameDialog)("Gate")
         Click(main, "biRenameSymbol")
         Assert.Equal("1|Gate" & vbLf & "2|Gate", Rows("select Symbol_Tag_ID, Name from SYMBOL_PROPERTY where Symbol_Tag_ID in (1, 2)"))
-        Dim bar As PaletteGroupBar = Member(Of PaletteGroupBar)(main, "PaletteGroupBar1")
-        Assert.Equal({"Gate_OPEN", "Gate_CLOSE"}, bar.GetPalette(bar.SelectedItem).Nodes.ToArray().Select(Function(n) n.Name).ToArray())
+        Assert.Equal({"Gate_OPEN", "Gate_CLOSE", "Door1_b_OPEN"}, bar.GetPalette(bar.SelectedItem).Nodes.ToArray().Select(Function(n) n.Name).ToArray())
     End Sub
 
     <Fact>
@@ -214,12 +220,13 @@ Partial Public Class StartTests
         Assert.Equal(New SizeF(70, 90), model.Nodes("Forced").Size)
         Assert.True(model.Nodes("Forced").Visible)
 
-        ' Relay off takes the overlay away, and the palette's overlay keeps its own size.
+        ' Relay off takes the overlay away, and the palette's overlays keep their own size and place.
         Choose(main, "Relay off")
         Assert.Null(model.Nodes("RelayAlwaysClosed"))
         Dim bar As PaletteGroupBar = Member(Of PaletteGroupBar)(main, "PaletteGroupBar1")
-        Dim attachments As SymbolPalette = New DDSPalette(bar.GetPalette(0)).GetPaletteByName("Attachments", bar)
-        Assert.Equal(New SizeF(50, 70), attachments.Nodes.ToArray().First(Function(n) n.Name = "RelayAlwaysClosed").Size)
+        For Each overlay As Node In New DDSPalette(bar.GetPalette(0)).GetPaletteByName("Attachments", bar).Nodes
+            Assert.Equal(New RectangleF(0, 0, 50, 70), New RectangleF(overlay.PinPoint - New SizeF(25, 35), overlay.Size))
+        Next
         Assert.DoesNotContain("Fatal Error", Reports())
     End Sub
 
@@ -295,20 +302,28 @@ Partial Public Class StartTests
         Assert.Equal({"Pump", "New Symbol", "Tap"}, PaletteFile("Miscellaneous"))
     End Sub
 
-    ''' <summary>The preview shows the palette's close door locked; a palette saved afterwards holds it as it was.</summary>
+    ''' <summary>The preview shows the palette's close door locked; saved while shown, the palette holds the doors as drawn.</summary>
     <Fact>
-    Public Sub APaletteSavedAfterAPreviewHoldsItsSymbolsUnlocked()
+    Public Sub APaletteSavedDuringAPreviewHoldsItsSymbolsAsDrawnAndUnlocked()
         Dim main As frmMain = Open("Doors", 0)
-        Choose(main, "Closed")
-        Application.RaiseIdle(EventArgs.Empty)
-        Click(main, "biNewSymbol")
-        FormOf(main).Diagram.Model.AppendChild(New RectangleShape With {.Size = New SizeF(40, 60), .PinPoint = New PointF(20, 30)})
-        Answer(Of DialogUtility.RenameDialog)("Door2")
-        Click(main, "biRenameSymbol")
+        For Each caption As String In {"Closed", "Relay on", "Forced"}
+            Choose(main, caption)
+            Application.RaiseIdle(EventArgs.Empty)
+        Next
         Answer(Of DialogUtility2.SavePaletteDialog)("Doors")
         Click(main, "biSavePalette")
-        Dim door As Node = New PaletteGroupBar().LoadPalette(Path.Combine(dbsFolder, "Media", "Palettes", "Doors.edp")).Palette.Nodes("Door1_CLOSE")
-        Assert.True(door.EditStyle.AllowSelect)
-        Assert.True(door.EditStyle.Enabled)
+        Dim doors As SymbolPalette = New PaletteGroupBar().LoadPalette(Path.Combine(dbsFolder, "Media", "Palettes", "Doors.edp")).Palette
+        For Each door As Node In doors.Nodes
+            Assert.Equal(2, CType(door, Group).Nodes.Count)
+            Assert.True(door.Visible AndAlso door.EditStyle.AllowSelect AndAlso door.EditStyle.Enabled)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ASymbolWithoutARowSavedFromItsPaletteReplacesItsNode()
+        Dim main As frmMain = Open("Miscellaneous", 0)
+        Answer(Of DialogUtility2.SavePaletteDialog)("Miscellaneous")
+        Click(main, "biSavePalette")
+        Assert.Equal({"Pump"}, PaletteFile("Miscellaneous"))
     End Sub
 End Class

@@ -31,6 +31,9 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Private objSymbol As DDSSymbol
         Private objAnimationGroup As DDSDoorAnimationGroup
         Private objAppendSymbol As DDSDoorAppendSymbol
+        ' While the open symbol is previewed: its nodes as drawn, and the overlays the preview shows.
+        Private previewDrawnNodes As Node()
+        Private objPreviewAttachmentPalette As DDSPalette
         Private activeSymbolForm As SymbolForm
 
         Friend WithEvents mainFrameBarManager1 As MainFrameBarManager
@@ -291,7 +294,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 ' The palette nodes of the symbol (both variants of a stored open/close pair) take the
                 ' name, and the palette file follows; a new symbol has no node yet.
                 For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
-                    If PaletteNode Is objSymbol.SelectedNode OrElse (objSymbol.Tag <> 0 AndAlso objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(OldName & "_")) Then
+                    If PaletteNode Is objSymbol.SelectedNode OrElse (objSymbol.Tag <> 0 AndAlso objPalette.HasOpenCloseNodes AndAlso {OldName & DDSSymbol.OPEN_SUFFIX, OldName & DDSSymbol.CLOSE_SUFFIX}.Contains(PaletteNode.Name)) Then
                         PaletteNode.Name = objSymbol.Name & PaletteNode.Name.Substring(OldName.Length)
                     End If
                 Next
@@ -324,10 +327,10 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                     objSymbol.UpdateSymbolInDB(FirstSymbolID)
                 End If
 
-                ' The drawing becomes one palette node: the single node, or a group of them all.
+                ' The drawing (not the preview) becomes one palette node: the single node, or a group of them all.
                 Dim SymbolNode As Node
-                Dim DrawnNodes As NodeCollection = activeSymbolForm.Diagram.Model.Nodes
-                If DrawnNodes.Count = 1 Then
+                Dim DrawnNodes As Node() = If(previewDrawnNodes, activeSymbolForm.Diagram.Model.Nodes.ToArray())
+                If DrawnNodes.Length = 1 Then
                     SymbolNode = CType(DrawnNodes(0).Clone(), Node)
                 Else
                     Dim SymbolGroup As New Group
@@ -339,7 +342,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 SymbolNode.Name = objSymbol.GetFullName()
                 SymbolNode.Tag = objSymbol.Tag
                 Dim Palette As SymbolPalette = objPalette.SelectedPalette
-                If Not IsNewSymbol AndAlso objSymbol.SelectedNode IsNot Nothing Then
+                If objSymbol.SelectedNode IsNot Nothing Then
                     Palette.RemoveChild(objSymbol.SelectedNode)
                 End If
                 Palette.AppendChild(SymbolNode)
@@ -369,7 +372,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 If objSymbol.Tag <> 0 AndAlso Not objSymbol.RemoveFromDB() Then Exit Sub
                 Dim Palette As SymbolPalette = objPalette.SelectedPalette
                 For Each PaletteNode As Node In Palette.Nodes.ToArray()
-                    If PaletteNode Is objSymbol.SelectedNode OrElse (objPalette.HasOpenCloseNodes AndAlso PaletteNode.Name.StartsWith(objSymbol.Name & "_")) Then
+                    If PaletteNode Is objSymbol.SelectedNode OrElse (objPalette.HasOpenCloseNodes AndAlso {objSymbol.Name & DDSSymbol.OPEN_SUFFIX, objSymbol.Name & DDSSymbol.CLOSE_SUFFIX}.Contains(PaletteNode.Name)) Then
                         Palette.RemoveChild(PaletteNode)
                     End If
                 Next
@@ -415,21 +418,20 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 If objAnimationGroup Is Nothing OrElse activeSymbolForm Is Nothing Then Exit Sub
                 objAnimationGroup.ValidateOptions()
                 RestoreAttachmentSizes()
+                If previewDrawnNodes Is Nothing Then
+                    previewDrawnNodes = activeSymbolForm.Diagram.Model.Nodes.ToArray().Select(Function(DrawnNode) CType(DrawnNode.Clone(), Node)).ToArray()
+                    objPreviewAttachmentPalette = CopyOfPalette(objPalette.GetPaletteByName(DDSPalette.ATTACHMENTS, PaletteGroupBar1))
+                End If
                 objSymbol.State = DDSSymbol.SymbolStates.Preview
-                Dim objAttachmentPalette As New DDSPalette(objPalette.GetPaletteByName(DDSPalette.ATTACHMENTS, PaletteGroupBar1))
                 Dim SymbolNode As Node = activeSymbolForm.Diagram.Model.Nodes(0)
-                ' The preview moves, hides and locks the variants it shows: the palette keeps its own.
-                Dim PreviewPalette As New SymbolPalette
-                For Each PaletteNode As Node In objPalette.SelectedPalette.Nodes
-                    PreviewPalette.AppendChild(CType(PaletteNode.Clone(), Node))
-                Next
+                Dim PreviewPalette As DDSPalette = CopyOfPalette(objPalette.SelectedPalette)
                 Select Case objPalette.Name
                     Case DDSPalette.DOORS
-                        objAppendSymbol = New DDSDoorAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, objAnimationGroup.RelayState, objAnimationGroup.AlarmState, objAttachmentPalette, New DDSPalette(PreviewPalette))
+                        objAppendSymbol = New DDSDoorAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, objAnimationGroup.RelayState, objAnimationGroup.AlarmState, objPreviewAttachmentPalette, PreviewPalette)
                     Case DDSPalette.INPUTS
-                        objAppendSymbol = New DDSInputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, objAnimationGroup.AlarmState, objAttachmentPalette, New DDSPalette(PreviewPalette))
+                        objAppendSymbol = New DDSInputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, objAnimationGroup.ArmedState, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, objAnimationGroup.AlarmState, objPreviewAttachmentPalette, PreviewPalette)
                     Case Else
-                        objAppendSymbol = New DDSOutputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, DDSDoorAppendSymbol.ArmedAnimationStates.NoArm, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, DDSDoorAppendSymbol.AlarmAnimationStates.NoAlarm, objAttachmentPalette, New DDSPalette(PreviewPalette))
+                        objAppendSymbol = New DDSOutputAppendSymbol(activeSymbolForm.Diagram, SymbolNode, objAnimationGroup.OpenCloseState, DDSDoorAppendSymbol.ArmedAnimationStates.NoArm, DDSDoorAppendSymbol.RelayAnimationStates.NoRelay, DDSDoorAppendSymbol.AlarmAnimationStates.NoAlarm, objPreviewAttachmentPalette, PreviewPalette)
                 End Select
                 objAppendSymbol.PrepareAttachSymbolForAnimationState()
                 objAppendSymbol.AnimateByAppending()
@@ -445,7 +447,19 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         End Sub
 
         ''' <summary>
-        ''' The relay overlay of the last preview (a node of the Attachments palette) gets back the
+        ''' The preview moves, hides and locks the nodes it shows: it works on copies, and the
+        ''' palettes keep their own.
+        ''' </summary>
+        Private Shared Function CopyOfPalette(ByVal Palette As SymbolPalette) As DDSPalette
+            Dim PaletteCopy As New SymbolPalette
+            For Each PaletteNode As Node In Palette.Nodes
+                PaletteCopy.AppendChild(CType(PaletteNode.Clone(), Node))
+            Next
+            Return New DDSPalette(PaletteCopy)
+        End Function
+
+        ''' <summary>
+        ''' The relay overlay of the last preview (a copy of the Attachments palette's) gets back the
         ''' size it has in the palette.
         ''' </summary>
         Private Sub RestoreAttachmentSizes()
@@ -466,6 +480,8 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
             RestoreAttachmentSizes()
             trvaAnimations.Nodes.Clear()
             objAnimationGroup = Nothing
+            previewDrawnNodes = Nothing
+            objPreviewAttachmentPalette = Nothing
             If objSymbol IsNot Nothing AndAlso objSymbol.State = DDSSymbol.SymbolStates.Preview Then objSymbol.State = DDSSymbol.SymbolStates.IdleNodeSelected
             If sender Is activeSymbolForm Then activeSymbolForm = Nothing
         End Sub
