@@ -4,7 +4,8 @@
 # The site is the alarm monitor's (001_CollectionBase/src/bin/Debug, which its Site.ini takes as
 # DbsFolder), laid by stubs/SampleSite/setup.sh only when it is not there yet; Param.mdb is copied
 # from it beside the program. The command line is the one the site's programs take,
-# "<application>,<language>,<user ID>,<user name>" (default 1,EN,5,operator1: read-write on site 1).
+# "<application>,<language>,<user ID>,<user name>" (when none is given 1,EN,5,operator1: read-write on
+# site 1; an empty one is passed on).
 # A messaging daemon (stubs/bin) is started unless one runs (and stopped with the program); error
 # reports go to it.
 set -euo pipefail
@@ -26,4 +27,4 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/4803) 2>/dev/null; then
     trap "kill $! 2>/dev/null" EXIT
     sleep 0.3
 fi
-mono "$app/Position.exe" "${1:-1,EN,5,operator1}"
+mono "$app/Position.exe" "${1-1,EN,5,operator1}"

@@ -1097,8 +1097,8 @@ Partial Public Class frmMain
         '
         Me.SplitContainerAdv3.Panel2.BackgroundColor = New Syncfusion.Drawing.BrushInfo(Syncfusion.Drawing.GradientStyle.BackwardDiagonal, System.Drawing.Color.FromArgb(CType(CType(179, Byte), Integer), CType(CType(209, Byte), Integer), CType(CType(252, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(231, Byte), Integer), CType(CType(242, Byte), Integer), CType(CType(255, Byte), Integer)))
         Me.SplitContainerAdv3.Panel2.Controls.Add(Me.PaletteGroupBar1)
-        Me.SplitContainerAdv3.Panel2.Controls.Add(Me.glblInstruction)
         Me.SplitContainerAdv3.Panel2.Controls.Add(Me.rtxtInstruction)
+        Me.SplitContainerAdv3.Panel2.Controls.Add(Me.glblInstruction)
         Me.SplitContainerAdv3.Size = New System.Drawing.Size(1028, 174)
         Me.SplitContainerAdv3.SplitterDistance = 134
         Me.SplitContainerAdv3.Style = Syncfusion.Windows.Forms.Tools.Enums.Style.OneNote2007

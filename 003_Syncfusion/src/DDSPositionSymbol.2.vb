@@ -235,7 +235,7 @@ Public MustInherit Class DDSPositionSymbol
             DiagramUpdateDateTime = CDate(row("Diagram_Update_Date_Time"))
             SOC = CInt(row("SOC"))
             ' Site names are read only in multi-site mode (DDSDB.GetUserSocsAndModes), as the other callers test.
-            If New DotNetTools.Ini().MultiSite Then SiteName = DDSMapDiagram.GetSiteNameBySOC(SOC)
+            If Not objComOper.objIni Is Nothing AndAlso objComOper.objIni.MultiSite Then SiteName = DDSMapDiagram.GetSiteNameBySOC(SOC)
             Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name

@@ -45,7 +45,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             End Get
             Set(value As String)
                 _text = value
-                For Each v In Views : v.Text = DisplayText() : Next
+                For Each v In Views : ShowCaption(v) : Next
             End Set
         End Property
         Public Property Tooltip As String
@@ -115,9 +115,10 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         Protected Sub RaiseBeforePopupItemPaint()
             RaiseEvent BeforePopupItemPaint(Me, New PopupItemPaintEventArgs())
         End Sub
-        Friend Function DisplayText() As String
-            Return If(_text, "")
-        End Function
+        ' A box shows its value: the caption goes on menu items, buttons and labels only.
+        Private Sub ShowCaption(v As ToolStripItem)
+            If Not TypeOf v Is ToolStripControlHost Then v.Text = If(_text, "")
+        End Sub
         Friend Function ItemImage() As Image
             Try
                 If ImageList IsNot Nothing AndAlso ImageIndex >= 0 AndAlso ImageIndex < ImageList.Images.Count Then Return ImageList.Images(ImageIndex)
@@ -142,7 +143,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             Return Attach(v)
         End Function
         Friend Function Attach(v As ToolStripItem) As ToolStripItem
-            v.Text = DisplayText()
+            ShowCaption(v)
             v.ToolTipText = _tooltip
             v.Visible = _visible
             v.Enabled = _enabled
@@ -244,9 +245,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
                                   End Sub
             AddHandler t.TextChanged, Sub(s, e) _value = t.Text
             AddHandler t.GotFocus, Sub(s, e) RaiseBeforePopupItemPaint()
-            Dim v = Attach(t)
-            v.Text = _value
-            Return v
+            Return Attach(t)
         End Function
     End Class
 
@@ -312,9 +311,7 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
                                           Choose(-1, c.Text)
                                       End If
                                   End Sub
-            Dim v = Attach(c)
-            v.Text = TextBoxValue
-            Return v
+            Return Attach(c)
         End Function
         ''' <summary>The user picked or typed a value.</summary>
         Private Sub Choose(index As Integer, value As String)

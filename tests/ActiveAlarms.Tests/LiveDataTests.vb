@@ -104,6 +104,7 @@ Public Class LiveDataTests
 
         ' J3: input 4 opens, the front door contact (input 1) closes, relay 3 (the siren) goes on; relay 1 stays on.
         Dim before = Text(s, "txtBarItemLastRefreshTime")
+        s.Report("j3.loadTime=" & IsDate(before))
         Threading.Thread.Sleep(1100)
         Push(s, "io", IoXml("0011", "101"))
         Scenario.WaitUntil(Function() Text(s, "txtBarItemLastRefreshTime") <> before, 20)
@@ -233,6 +234,7 @@ Public Class LiveDataTests
     <Fact>
     Public Sub J3_IoRefreshSwitchesContactsAndRelaysAndTheRefreshTime()
         ' OpenCloseStates 1 Open, 2 Close; RelayAnimationStates 1 On, 2 Off.
+        Assert.Equal("True", R("j3.loadTime"))
         Assert.Equal("True", R("j3.time"))
         Assert.StartsWith("oc=1 ", R("j3.Input(#104)"))
         Assert.Equal("True", R("j3.openImage"))

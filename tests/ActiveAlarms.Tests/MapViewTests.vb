@@ -309,6 +309,7 @@ Public Class MapViewTests
         Ready(s)
         Mouse(s, GridTable(s), Row("PIR hall"), "click 1")
         s.Report(s.UI(Function() F(Of RichTextBox)(s, "rtxtInstruction").Text))
+        s.Report("under the title: " & s.UI(Function() F(Of RichTextBox)(s, "rtxtInstruction").Top >= F(Of Control)(s, "glblInstruction").Bottom))
         ' each alarm refresh clears the panel; the newest alarm is then selected
         Dim newer = IO.Path.GetFullPath("alarms2.xml")
         IO.File.WriteAllText(newer, "<aa server=""op1""><al soc=""1"" id=""3"" name=""PIR hall"" aa=""0"" date=""15/12/2024 10:00:00"" prio=""1"" atype=""10""/><al soc=""1"" id=""4"" name=""Window office"" aa=""0"" date=""15/12/2024 10:09:00"" prio=""1"" atype=""10""/></aa>")
@@ -321,7 +322,7 @@ Public Class MapViewTests
     <Fact>
     Public Sub TheSelectedAlarmsInstructionIsShown()
         Dim r = Run("MapViewTests.InstructionSteps").Split(vbLf(0))
-        Assert.Equal({"Send the guard to the hall", "Close the office window"}, r.Take(2))
+        Assert.Equal({"Send the guard to the hall", "under the title: True", "Close the office window"}, r.Take(3))
     End Sub
 #End Region
 
