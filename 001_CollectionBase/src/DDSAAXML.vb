@@ -215,9 +215,9 @@ Public Class DDSAAXML
                 alarmDate = AANodeAttsCollection.GetNamedItem("date").Value
                 Try
                     tmpDate = Nothing
-                    ' A Nothing provider means the current culture. Text that does not match this
+                    ' The invariant culture keeps "/" as the separator. Text that does not match this
                     ' pattern is treated as an OLE Automation day number.
-                    tmpDate = Date.ParseExact(alarmDate, "dd/MM/yyyy HH:mm:ss", Nothing)
+                    tmpDate = Date.ParseExact(alarmDate, "dd/MM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                     ' The date is passed on as text in the current culture's format, whatever
                     ' format the server sent.
                     alarmDate = tmpDate.ToString
@@ -265,11 +265,12 @@ Public Class DDSAAXML
     Public Function Refresh_aaXML(ByVal sXML As String, ByVal appUserSoc As Integer, _
                                       ByRef outNbRed As Integer, ByRef outNbGreen As Integer) As Boolean
         Try
-            ' The new document is assigned before LoadXml. On malformed XML the previous alarms
-            ' are therefore lost, and a later ParseAAXML returns an empty list.
-            WS_aaXMLDotNet = New XmlDocument
-            WS_aaXMLDotNet.XmlResolver = Nothing
-            WS_aaXMLDotNet.LoadXml(sXML)
+            ' The new document is assigned only after LoadXml succeeds. On malformed XML the
+            ' previous alarms are kept.
+            Dim newAADoc As New XmlDocument
+            newAADoc.XmlResolver = Nothing
+            newAADoc.LoadXml(sXML)
+            WS_aaXMLDotNet = newAADoc
             If Not GetAlarmCounters(appUserSoc, outNbRed, outNbGreen) Then
                 Return False
             End If
@@ -289,7 +290,7 @@ Public Class DDSAAXML
     Public Function SetAAXML(ByVal sXML As String, ByVal appUserSoc As Integer, _
                                       ByRef outNbRed As Integer, ByRef outNbGreen As Integer) As Boolean
         Try
-            ' Same steps and failure behaviour as Refresh_aaXML.
+            ' Same steps as Refresh_aaXML, except the new document is assigned before LoadXml.
             WS_aaXMLDotNet = New XmlDocument
             WS_aaXMLDotNet.XmlResolver = Nothing
             WS_aaXMLDotNet.LoadXml(sXML)
@@ -309,9 +310,11 @@ Public Class DDSAAXML
         Dim ServerAALastCollection2 As Hashtable, ServerName As String
         Dim i As Integer
         Try
-            ' Only a non-empty table is stored for this server.
+            ' Only a non-empty table is stored for this server. An empty one removes its entry.
             If Not (AALastCollection Is Nothing OrElse AALastCollection.Count <= 0) Then
                 objUtils.AddToCollection(MultiSiteAALastCollection, lastSpreadServerName, AALastCollection)
+            Else
+                objUtils.RemoveFromCollection(MultiSiteAALastCollection, lastSpreadServerName)
             End If
             ServerAALastCollection2 = New Hashtable
             CheckedServernames = New ArrayList
@@ -422,7 +425,7 @@ Public Class DDSAAXML
     End Function
 
     ''' <summary>
-    ''' Reads the "server" attribute of the document's first child node. Any failure gives Nothing,
+    ''' Reads the "server" attribute of the document's root element. Any failure gives Nothing,
     ''' and the field is cleared as a side effect.
     ''' </summary>
     Private Function GetLastSpreadServerName() As String
@@ -433,7 +436,7 @@ Public Class DDSAAXML
                 MsgBox("server name is empty!")
                 Return Nothing
             End If
-            Return WS_aaXMLDotNet.ChildNodes(0).Attributes("server").Value
+            Return WS_aaXMLDotNet.DocumentElement.Attributes("server").Value
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
