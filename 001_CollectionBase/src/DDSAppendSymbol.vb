@@ -100,7 +100,8 @@ Public Class DDSAppendSymbol
         Try
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
             Dim oPoint As PointF = frnSelectedNode.PinPoint
-            outAttachSymbol = objAttachments.GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, AttachName).Clone
+            outAttachSymbol = objAttachments.GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, AttachName)
+            If outAttachSymbol IsNot Nothing Then outAttachSymbol = outAttachSymbol.Clone
             If outAttachSymbol Is Nothing Then
                 Call objComOper.SendErrorToAm5("0", "Attachment symbol = '" & AttachName & "' is nothing!", ddsErrContext)
                 Exit Sub
@@ -127,7 +128,8 @@ Public Class DDSAppendSymbol
 
         Try
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
-            outAttachSymbol = objAttachments.GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, AttachName).Clone
+            outAttachSymbol = objAttachments.GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, AttachName)
+            If outAttachSymbol IsNot Nothing Then outAttachSymbol = outAttachSymbol.Clone
             If outAttachSymbol Is Nothing Then
                 Call objComOper.SendErrorToAm5("0", "Attachment symbol = '" & AttachName & "' is nothing!", ddsErrContext)
                 Exit Sub
