@@ -315,6 +315,10 @@ Public Class DDSAttachments
                     Return GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, DDSAttachments.RELAY_ALWAYS_OPEN)
                 Case DDSAttachments.AttachSymbolTypes.RelayOn
                     Return GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, DDSAttachments.RELAY_ON)
+                Case DDSAttachments.AttachSymbolTypes.CommError
+                    Return GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, DDSAttachments.COMMUNICATION_ERROR)
+                Case DDSAttachments.AttachSymbolTypes.NotActive
+                    Return GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, DDSAttachments.NOT_ACTIVE)
                 Case Else
                     objComOper.SendErrorToAm5("0", "Wrong attach symbol type!", ddsErrContext)
                     Return Nothing
