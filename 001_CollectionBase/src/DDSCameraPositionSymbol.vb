@@ -42,6 +42,7 @@ Public Class DDSCameraPositionSymbol
             ' Finds the camera name for the given ID in the Camera table. A failed lookup returns
             ' False.
             If Not SetComponentNameFromID(SYMBOL_COMPONENT, inComponentID) Then Return False
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
@@ -53,6 +54,7 @@ Public Class DDSCameraPositionSymbol
             ' Finds the camera ID for the given name in the Camera table. A failed lookup returns
             ' False.
             If Not SetComponentIDFromName(SYMBOL_COMPONENT, inComponentName) Then Return False
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
