@@ -744,7 +744,7 @@ Public Class DDSComOper
             ddsErrContext = (messageDDSErrContext _
                 & System.Reflection.MethodBase.GetCurrentMethod.Name)
 
-            Me.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error:" & ex.Message, ddsErrContext)
+            OutputDebugString(ddsErrContext & " " & Marshal.GetHRForException(ex).ToString() & " Fatal Error:" & ex.Message)
         End Try
     End Sub
 
