@@ -64,7 +64,7 @@ Public Class DDSCommandLineAndAuthorization
             Dim sCmndLTextWrk As String = CommandLineText
             iFirstCommaPos = sCmndLTextWrk.IndexOf(",")
             sFirstArg = sCmndLTextWrk.Substring(0, iFirstCommaPos).Trim
-            iSecondCommaPos = sCmndLTextWrk.IndexOf(",", sFirstArg.Length + 1)
+            iSecondCommaPos = sCmndLTextWrk.IndexOf(",", iFirstCommaPos + 1)
             sSecondArg = sCmndLTextWrk.Substring(iFirstCommaPos + 1, iSecondCommaPos - iFirstCommaPos - 1).Trim 'This is the Language
             iThirdCommaPos = sCmndLTextWrk.IndexOf(",", iSecondCommaPos + 1)
             sThirdArg = sCmndLTextWrk.Substring(iSecondCommaPos + 1, iThirdCommaPos - iSecondCommaPos - 1).Trim 'This is the AFSUserID
