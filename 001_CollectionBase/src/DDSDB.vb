@@ -159,7 +159,7 @@ Public Class DDSDB
                 " ( " & _
                 "(format([date],'dd/MM/yy') = """ & Format(MyDate, "dd/MM/yy") & """) " & _
                 "OR " & _
-                "( Abs(Each_year) =1 AND format([date],'dd/MM') = #" & Format(MyDate, "dd/MM") & "#) " & _
+                "( Abs(Each_year) =1 AND format([date],'dd/MM') = """ & Format(MyDate, "dd/MM") & """) " & _
                 ") AND (" & GetMultisiteClause() & ")"
                 '====================================================
             ElseIf Ini.DBType = SQL_SERVER_DB Then
@@ -264,6 +264,7 @@ Public Class DDSDB
         Dim currPCServerID As Integer
         Dim strFieldValue As String
         Dim strItem As String
+        Dim strSiteName As String
 
         Try
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -292,10 +293,9 @@ Public Class DDSDB
             For i = 0 To SOCsArrList.Count - 1
                 dt = GetByKey("SOC", "ID", "Integer", SOCsArrList(i).ToString, 1, False, Nothing, True)
                 If Not IsDataTableEmpty(dt) Then
-                    ' The key joins the SOC's ManagedBy value and the site name at the same index.
-                    ' SitesArrList must therefore line up index for index with SOCsArrList, as
-                    ' filled by GetUserSitesName.
-                    strFieldValue = dt.Rows(0).Item("ManagedBy") & "_" & SitesArrList(i).ToString
+                    ' The key joins the SOC's ManagedBy value and the site name read from the
+                    ' same SOC row.
+                    strFieldValue = dt.Rows(0).Item("ManagedBy") & "_" & dt.Rows(0).Item("Name").ToString
                     If SocsManagedByArrList.Contains(strFieldValue) Then
                         objComOper.SendErrorToAm5("0", "Managedby soc duplicated!", weldavikErrContext)
                     Else
@@ -304,13 +304,14 @@ Public Class DDSDB
                 End If
             Next
             For i = 0 To SocsManagedByArrList.Count - 1
-                ' Entries have the form "<ManagedBy>_<site name>", so removing "_<site name>"
-                ' leaves the PC ID. Example: "3_North" with site "North" gives 3, which then
-                ' selects the PC row.
-                currPCServerID = CInt(SocsManagedByArrList(i).ToString.Replace("_" & SitesArrList(i).ToString, ""))
+                ' Entries have the form "<ManagedBy>_<site name>", so the text before the first
+                ' "_" is the PC ID and the rest is the site name. Example: "3_North" gives 3,
+                ' which then selects the PC row.
+                strSiteName = SocsManagedByArrList(i).ToString.Substring(SocsManagedByArrList(i).ToString.IndexOf("_") + 1)
+                currPCServerID = CInt(SocsManagedByArrList(i).ToString.Substring(0, SocsManagedByArrList(i).ToString.IndexOf("_")))
                 dt = GetByKey("PC", "ID", "Integer", currPCServerID.ToString, 1, False, Nothing, True)
                 If Not IsDataTableEmpty(dt) Then
-                    strItem = dt.Rows(0).Item("PC_Name") & "_" & SitesArrList(i).ToString
+                    strItem = dt.Rows(0).Item("PC_Name") & "_" & strSiteName
                     ' Server entries have the form "<PC_Name>_<site name>" and are stored once
                     ' each.
                     If Not ServersArrList.Contains(strItem) Then
