@@ -249,9 +249,8 @@ Public Class DDSGalaxy
             ActionExternalCollectionKeyStructure.groupID = ActionGroupID
 
             ' With an empty collection both states stay NotYetKnown and the function returns True.
-            ' With a non-empty collection and no matching key, the codes stay 0 and map to
-            ' ArmUnset and Normal instead.
-            If GalaxyControllersGroupsCollection.Count > 0 Then
+            ' With a non-empty collection and no matching key, both states also stay NotYetKnown.
+            If GalaxyControllersGroupsCollection.Count > 0 AndAlso GalaxyControllersGroupsCollection.Contains(ActionExternalCollectionKeyStructure) Then
                 If GalaxyControllersGroupsCollection.Contains(ActionExternalCollectionKeyStructure) Then
                     ExternalCollectionValueStructureObject = GalaxyControllersGroupsCollection.Item(ActionExternalCollectionKeyStructure)
                     ActionExternalCollectionValueStructure = CType(ExternalCollectionValueStructureObject, ExternalCollectionValueStructure)
