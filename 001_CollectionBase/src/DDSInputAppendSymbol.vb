@@ -411,6 +411,7 @@ Public Class DDSInputAppendSymbol
          ddsErrContext = messageDDSErrContext & MethodBase.GetCurrentMethod.Name
          'Take from the Galaxy references the specific symbol / defined new one '
          'for every animation according to list of relations design'
+         outAttachSymbol = Nothing
          outAttachSymbol = objAttachments.GetSymbolByName(DDSPositionSymbol.SymbolTypes.Attachments, AttachName).Clone
          If outAttachSymbol Is Nothing Then
             objComOper.SendErrorToAm5("0", "frame attachment symbol is nothing or not found!", ddsErrContext)
