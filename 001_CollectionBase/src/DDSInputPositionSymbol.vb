@@ -48,6 +48,7 @@ Public Class DDSInputPositionSymbol
         Try
             If Not (SetComponentNameFromID(SYMBOL_COMPONENT, inComponentID)) Then : Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
@@ -59,6 +60,7 @@ Public Class DDSInputPositionSymbol
             ' Returns False when the name matches no component.
             If Not (SetComponentIDFromName(SYMBOL_COMPONENT, inComponentName)) Then : Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
