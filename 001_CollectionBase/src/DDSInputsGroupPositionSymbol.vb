@@ -52,6 +52,7 @@ Public Class DDSInputsGroupPositionSymbol
         Try
             If Not (SetComponentNameFromID(INPUTS_GROUP_TABLE, inComponentID)) Then : Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
@@ -63,6 +64,7 @@ Public Class DDSInputsGroupPositionSymbol
             ' Returns False when the name matches no group.
             If Not (SetComponentIDFromName(INPUTS_GROUP_TABLE, inComponentName)) Then : Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
