@@ -165,6 +165,14 @@ Public Class DDSLayer
                     Return LayerTypes.Cameras
                 Case NETWORKS_LAYER
                     Return LayerTypes.Networks
+                Case INPUTS_GROUP_LAYER
+                    Return LayerTypes.InputsGroup
+                Case ACTIONS_LAYER
+                    Return LayerTypes.Actions
+                Case PROCESSES_LAYER
+                    Return LayerTypes.Processes
+                Case MAPS_LAYER
+                    Return LayerTypes.Maps
 
                 Case Else            'no translation
                     objComOper.SendErrorToAm5("0", "Layer type Error!", ddsErrContext)
@@ -201,6 +209,8 @@ Public Class DDSLayer
                 ' ALL_TYPES gives AnyType, which is 99.
                 Case objTranslation.ALL_TYPES
                     Return LayerTypes.AnyType
+                Case Else            'no translation
+                    Return LayerTypes.NotALayer
             End Select
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & Reflection.MethodInfo.GetCurrentMethod.Name
