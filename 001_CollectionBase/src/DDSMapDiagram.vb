@@ -571,12 +571,11 @@ Public Class DDSMapDiagram
     Public Function GetDiagramFileShortName() As String
         Try
             If (Me.prvShortDiagramName Is Nothing) OrElse _
-               (Me.prvShortDiagramName = "") OrElse _
-               (Not Me.prvShortDiagramName.Contains(DDSMapDiagram.MapFolderPath)) Then
+               (Me.prvShortDiagramName = "") Then
                 Return Nothing
             End If
 
-            Return Me.prvShortDiagramName.Remove(0, DDSMapDiagram.MapFolderPath.Length)
+            Return Me.prvShortDiagramName
         Catch ex As Exception
             DDSMapDiagram.ddsErrContext = DDSMapDiagram.messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             DDSMapDiagram.objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error:" + ex.Message, ddsErrContext)
@@ -628,7 +627,7 @@ Public Class DDSMapDiagram
         Try
             Dim Idx As Integer = Me.prvArrListMapNames.IndexOf(ShortMapName)
 
-            Return GetModeBySOC(CByte(Me.prvArrListMapModes.Item(Idx)))
+            Return CType(CInt(Me.prvArrListMapModes.Item(Idx)), ModeTypes)
         Catch ex As Exception
             DDSMapDiagram.ddsErrContext = DDSMapDiagram.messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             DDSMapDiagram.objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error:" + ex.Message, ddsErrContext)
