@@ -63,6 +63,7 @@ Public Class DDSMapPositionSymbol : Inherits DDSConnectedPositionSymbol
             If Not (SetComponentNameFromID(MAP_TABLE, inComponentID)) Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
@@ -74,6 +75,7 @@ Public Class DDSMapPositionSymbol : Inherits DDSConnectedPositionSymbol
             If Not (SetComponentIDFromName(MAP_TABLE, inComponentName)) Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
@@ -198,22 +200,22 @@ Public Class DDSModel : Inherits Syncfusion.Windows.Forms.Diagram.Model
                                     If .ComponentID > 0 Then
                                         If Not (objDB.GetDoorIOInfo(Nothing, .ComponentID, .DoorInputID, _
                                                .DoorOutput1ID, .DoorInputSeqNum, .DoorOutput1SeqNum)) Then
-                                            ' A failed lookup leaves the whole constructor here.
-                                            ' Later nodes are never added, and the Galaxy reload
-                                            ' flag below is not reset.
-                                            Exit Sub
+                                            ' A failed lookup skips this node only; later nodes
+                                            ' are still processed and the Galaxy reload flag
+                                            ' below is still reset.
+                                            Continue For
                                         End If
                                     End If
                                 Case DDSPositionSymbol.SymbolTypes.InputsGroup
                                     If .ComponentID > 0 Then
                                         If Not (objDB.GetInputsGroupInputsInfo(Nothing, .ComponentID, .InputsGroupInputsArrList)) Then
-                                            Exit Sub
+                                            Continue For
                                         End If
                                     End If
                                 Case DDSPositionSymbol.SymbolTypes.Map
                                     If .ComponentID > 0 Then
                                         If Not (objDB.GetMapInputsInfo(Nothing, .ComponentID, .MapInputsArrList)) Then
-                                            Exit Sub
+                                            Continue For
                                         End If
                                     End If
                                 ' Controllers get their animation object here during loading, with
