@@ -61,6 +61,7 @@ Public Class DDSNetworkPositionSymbol
             If Not SetComponentNameFromID(DDSNetworkPositionSymbol.NETWORK_TABLE, inComponentID) Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, _
@@ -77,6 +78,7 @@ Public Class DDSNetworkPositionSymbol
             If Not SetComponentIDFromName(DDSNetworkPositionSymbol.NETWORK_TABLE, inComponentName) Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, _
