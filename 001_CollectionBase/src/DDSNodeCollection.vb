@@ -31,7 +31,7 @@ Public Class DDSNodeCollection
 
         Try
 
-            MyBase.Add((ddsNode))
+            Add = MyBase.Add((ddsNode))
 
             ' Strips "_CLOSE" so the open and close forms share one name, e.g. "Valve_CLOSE" ->
             ' "Valve". "_OPEN" is not stripped here.
