@@ -123,6 +123,8 @@ Public Class DDSOpenCloseSymbol
                 If prvState = SymbolStates.AnotherSymbolSelected Then
                     Exit Property
                 ElseIf value IsNot Nothing Then
+                    MyBase.prvSelectedNode = value
+
                     ' Name is stripped using the type held before this call. The type is read from
                     ' the node name only afterwards.
                     Name = value.Name
