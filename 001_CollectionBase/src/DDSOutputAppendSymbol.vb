@@ -194,7 +194,7 @@ Public Class DDSOutputAppendSymbol
                 Exit Sub
             End If
             If Me.frnOpenSymbol Is Nothing Then
-                Me.objComOper.SendErrorToAm5("0", "'" & Me.frnOpenSymbol.Name & "' open symbol not be loaded!", ddsErrContext)
+                Me.objComOper.SendErrorToAm5("0", "'" & Me.frnCloseSymbol?.Name & "' open symbol not be loaded!", ddsErrContext)
                 Exit Sub
             End If
             Dim frnOpenSymbol As Syncfusion.Windows.Forms.Diagram.Node = Me.frnOpenSymbol
