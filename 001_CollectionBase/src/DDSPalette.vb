@@ -170,6 +170,7 @@ Public Class DDSPalette
                 Return Nothing
             End If
         Catch excpt As Exception
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(excpt).ToString, "Fatal Error: " & excpt.Message, ddsErrContext)
             Return Nothing
         End Try
@@ -271,6 +272,7 @@ Public Class DDSPalette
     Public Function WriteSelectedPaletteToDisk() As Boolean
         Dim objBinStream As FileStream = Nothing
         Try
+            If PaletteFolderPath Is Nothing Then SetPaletteFolderPath()
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
             If prvSelectedPalette Is Nothing Then
                 ' "0" is sent as the error code when nothing is selected.
@@ -278,10 +280,10 @@ Public Class DDSPalette
                 Return False
             End If
             ' PaletteFolderPath is joined with no separator, so it must end with one.
-            ' PaletteFolderPath is set only by the SymbolPalette constructor.
+            ' PaletteFolderPath is set by the SymbolPalette constructor, or above when still unset.
             Dim PaletteFullPath As String = PaletteFolderPath & prvSelectedPalette.Name & ".edp"
 
-            objBinStream = New FileStream(PaletteFullPath, FileMode.OpenOrCreate, FileAccess.Write)
+            objBinStream = New FileStream(PaletteFullPath, FileMode.Create, FileAccess.Write)
             Dim objBinFormatter As New BinaryFormatter
             objBinFormatter.Serialize(objBinStream, prvSelectedPalette) 'serialize
             Return True
