@@ -437,7 +437,7 @@ Public MustInherit Class DDSPositionSymbol
             FieldVarTypeList.Add("String")
 
             FieldValueList.Add(ComponentID)
-            FieldValueList.Add(IsDisplayAlways)
+            FieldValueList.Add(CByte(If(IsDisplayAlways = 0, 1, 0)))
             FieldValueList.Add(ZoomLevelFrom)
             FieldValueList.Add(ZoomLevelTo)
             FieldValueList.Add(DBExecuteType)
