@@ -165,7 +165,7 @@ Public Class DDSSpread
         Dim num_groups As Long ' number of groups the message was sent to
 
         ' Group buffers for incoming messages
-        Dim groups(MAX_GROUP_NAME) As Byte, sender(MAX_GROUP_NAME) As Byte ' always of size MAX_GROUP_NAME
+        Dim groups(2 * MAX_GROUP_NAME) As Byte, sender(MAX_GROUP_NAME) As Byte ' groups holds the 2 names passed as max_groups
         Dim retStr As String = ""
 
         Dim msgStrToReturn As String
@@ -428,6 +428,9 @@ Public Class DDSSpread
             ' replaces mbox.
             If Not ret2 Then
                 'In case of failure it seems as required to rejoin and send again.
+                If myRet <> CONNECTION_CLOSED Then
+                    SP_disconnect(mbox)
+                End If
                 JoinMailboxes(m_socsManagedByArrList, m_sitesArrList, m_isMultiSite)
                 myRet = SP_multicast(mbox, CInt(MAX_GROUP_NAME), SpreadServerName, 0, CInt(uMsgLen), ss)
                 ret2 = ValidateSpreadReturnValue(CInt(myRet), "SP_multicast")
