@@ -489,7 +489,7 @@ Public Class DDSSymbol
 
 
             '1. remove trailing digits of the name(for transparent handling when the author change the name manually, e.g. D01, D02 etc.)
-            While (Asc(inName.Chars(inName.Length - 1)) >= 48 AndAlso Asc(inName.Chars(inName.Length - 1)) <= 57)
+            While inName.Length > 0 AndAlso (Asc(inName.Chars(inName.Length - 1)) >= 48 AndAlso Asc(inName.Chars(inName.Length - 1)) <= 57)
                 boolSymbolNameChanged = True
                 inName = inName.Remove(inName.Length - 1, 1)
             End While
