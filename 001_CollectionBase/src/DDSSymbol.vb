@@ -73,6 +73,7 @@ Public Class DDSFreeSymbol
         End Get
         Set(ByVal value As Syncfusion.Windows.Forms.Diagram.Node)
             Try
+                prvSelectedNode = value
                 If Not value Is Nothing Then
                     ' CLng of a Nothing tag gives 0, so an untagged node also counts as
                     ' on-the-fly. A non-numeric tag throws into the Catch.
