@@ -65,7 +65,7 @@ Public Class DDSTranslation
     Public Sub New()
         Try
 
-            DDSPalette.messageDDSErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & ToString() & "_"
+            messageDDSErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & ToString() & "_"
             objComOper = objComOper
             ' Must run last in the constructor, after the error context is set, so that a failure
             ' inside TranslateMe can be reported.
