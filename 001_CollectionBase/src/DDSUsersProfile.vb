@@ -117,6 +117,8 @@ Public Class DDSUsersProfile
                 End If
             End If
 
+            Return True
+
         Catch ex As Exception
             objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
 
