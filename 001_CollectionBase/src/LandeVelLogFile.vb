@@ -53,6 +53,7 @@ Public Class LandeVelLogFile
 
             End If
         Catch ex As Exception
+            If oWrite Is Nothing Then ShouldWriteToLog = False
             ' The exception may come from building messageDDSErrContext itself, so it can still be
             ' Nothing here.
             ddsErrContext = If(messageDDSErrContext IsNot Nothing, messageDDSErrContext, "") + System.Reflection.MethodBase.GetCurrentMethod().Name
