@@ -54,6 +54,7 @@ Public Class WELDAVIKControllerPositionSymbol
             If SetComponentNameFromID(SYMBOL_COMPONENT, inComponentID) = False Then
                 Return False
             End If
+            Return True
 
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & Reflection.MethodBase.GetCurrentMethod.Name
@@ -66,6 +67,7 @@ Public Class WELDAVIKControllerPositionSymbol
             If SetComponentIDFromName(SYMBOL_COMPONENT, inComponentName) = False Then
                 Return False
             End If
+            Return True
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & Reflection.MethodBase.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error:" & ex.Message, weldavikErrContext)
