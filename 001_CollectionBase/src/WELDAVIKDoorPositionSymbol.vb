@@ -44,6 +44,7 @@ Public Class WELDAVIKDoorPositionSymbol
         Try
             ' Resolves the reader name for the given ID. A failed lookup returns False.
             If Not SetComponentNameFromID(READER_TABLE, inComponentID) Then Return False
+            Return True
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
@@ -54,6 +55,7 @@ Public Class WELDAVIKDoorPositionSymbol
         Try
             ' The reverse lookup, from reader name to ID in the same Reader table.
             If Not SetComponentIDFromName(READER_TABLE, inComponentName) Then Return False
+            Return True
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
