@@ -43,8 +43,8 @@ Public Class WELDAVIKGenericDB
         Try
             messageWELDAVIKErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString() & "_" & Me.ToString() & "_"
 
-            objPublicConstants = New WELDAVIKPublicConstants(objComOper)
             objComOper = frmMain.objComOper 'Initialise the error informing facility!
+            objPublicConstants = New WELDAVIKPublicConstants(objComOper)
             objIni = New Ini
 
         Catch f As Exception
@@ -265,16 +265,17 @@ Public Class WELDAVIKGenericDB
             dtb = New DataTable
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
 
-            Connection = frmMain.DBConnection
+            Dim DbConnection As OleDbConnection = Connection
+            If DbConnection Is Nothing Then DbConnection = frmMain.DBConnection
 
             Try
-                If Connection Is Nothing OrElse Connection.State <> ConnectionState.Open Then
+                If DbConnection Is Nothing OrElse DbConnection.State <> ConnectionState.Open Then
                     objComOper.SendErrorToAm5("0", "The unique connection is nothing or not yet opened!", weldavikErrContext)
                     Return Nothing
                 End If
 
                 dtb = New DataTable
-                Command = Connection.CreateCommand()
+                Command = DbConnection.CreateCommand()
                 Command.CommandText = strCommand
 
                 adp = New OleDbDataAdapter(Command)
@@ -291,6 +292,10 @@ Public Class WELDAVIKGenericDB
             Catch f As Exception
                 objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(f).ToString, "Fatal Error:" + f.Message, weldavikErrContext)
                 Return Nothing
+            Finally
+                If ToCloseConnection AndAlso Connection IsNot Nothing Then
+                    Connection.Close()
+                End If
             End Try
 
         Catch f As Exception
