@@ -10,8 +10,10 @@ Public Class WELDAVIKSearchSymbol
             ' These write the shared fields of WELDAVIKPublicConstants, replacing whatever an
             ' earlier instance stored there.
             WELDAVIKPublicConstants.messageWELDAVIKErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
+            messageWELDAVIKErrContext = WELDAVIKPublicConstants.messageWELDAVIKErrContext
 
             WELDAVIKPublicConstants.objComOper = inObjComOper
+            objComOper = inObjComOper
             objTranslation = inObjTranslation
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
