@@ -154,7 +154,7 @@ Partial Public Class frmMain
             miGridOpenInputProperty.Text = miInputOpenProperties.Text
             biOpenProperties.Text = miInputOpenProperties.Text
             miOutputOpenProperties.Text = res.GetString("ID_OpenOutput", "Field", "", "FrmLOG")
-            biOpenRelayProperties.Text = "Open Relay Properties"
+            biOpenRelayProperties.Text = miOutputOpenProperties.Text
             miMapOpenProperties.Text = res.GetString("ID_OpenMap", "Field", "", "FrmLOG")
             glblInstruction.Text = res.GetString("Label1", "Field", "", "FrmLOG")
 
@@ -432,11 +432,10 @@ Partial Public Class frmMain
                 objComOper.SendErrorToAm5("0", "Map = " & MapName & " not exist!", weldavikErrContext)
                 'return to previous selected map.
                 objMapDiagram.BackPreviousMapFields()
-                If Not SetANewMap(MapName) Then
-                    objComOper.SendErrorToAm5("0", "Map = " & MapName & " not exist!", weldavikErrContext)
+                Dim PreviousMapName As String = objMapDiagram.MapName
+                If Not SetANewMap(PreviousMapName) Then
+                    objComOper.SendErrorToAm5("0", "Map = " & PreviousMapName & " not exist!", weldavikErrContext)
                     Return False 'not expected to failed here.
-                Else
-                    Return True
                 End If
             End If
             If Not LoadDiagramAndSetBackground(False) Then Return False
