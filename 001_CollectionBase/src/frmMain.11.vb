@@ -325,14 +325,14 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' The loop returns during its first pass, so the first node alone decides: any alarm animation
-    ''' state other than Confirmed gives True. An empty layer falls through to False.
+    ''' Any node whose alarm animation state is other than Confirmed gives True. An empty layer, or
+    ''' one where every node is Confirmed, falls through to False.
     ''' </summary>
     Private Function IsLayerHasRowIDSymbol(ByVal aLayer As DDSLayer) As Boolean
         Try
             Dim ddsNode1 As DDSNode
             For Each ddsNode1 In aLayer.ddsNodes
-                Return Not (Me.GetAlarmAnimationState(ddsNode1.ComponentID.ToString) = DDSAttachments.AlarmAnimationStates.Confirmed)
+                If Not (Me.GetAlarmAnimationState(ddsNode1.ComponentID.ToString) = DDSAttachments.AlarmAnimationStates.Confirmed) Then Return True
             Next
             Return False
         Catch ex As Exception
