@@ -135,16 +135,13 @@ Partial Public Class frmMain
             ' Check if current file name is present in DB, otherwise try last MapID again
             If mapID = 0 Then
                 objComOper.SendErrorToAm5("0", "mapID = 0 or empty!", ddsErrContext)
-                ' If the previous map fields give a nonzero MapID, this returns True without
-                ' looking up or loading the alarmed diagram.
+                ' If the previous map fields give a nonzero MapID, the lookup below uses it.
                 objMapDiagram.BackPreviousMapFields()
 
                 mapID = objMapDiagram.MapID
                 If mapID = 0 Then
                     objComOper.SendErrorToAm5("0", "mapID = 0 or empty!", ddsErrContext)
                     Return False
-                Else
-                    Return True
                 End If
             End If
 
@@ -229,7 +226,7 @@ Partial Public Class frmMain
             findReplaceEventArgs = New Syncfusion.Windows.Forms.Grid.GridFindReplaceEventArgs(strInputID, "", optFindOptions, Nothing)
 
             optionFound = findReplaceDialogSink.Find(findReplaceEventArgs)
-            If findReplaceDialogSink.Find(findReplaceEventArgs) Is Nothing Then
+            If optionFound Is Nothing Then
                 Return False
             Else
                 Return True
