@@ -57,10 +57,11 @@ Partial Public Class frmMain
             Dim ua As Color
 
         Catch ex As Exception
-            ' Any exception, including one from InitializeComponent, ends up here with only this
-            ' fixed message and no details. The constructor then returns normally, so the form can
-            ' still be shown with the grid styled only up to the failing line.
+            ' Any exception, including one from InitializeComponent, ends up here and shows this
+            ' fixed message. It is then passed on to the caller with its details, so no partly
+            ' built form is returned.
             MsgBox("Sub Main Failed!")
+            Throw
 
         End Try
     End Sub
