@@ -224,6 +224,7 @@ Partial Public Class frmMain
                 Exit Try
             End If
 
+            alarmState = selectedDDSNode.AlarmAnimationState
             Select Case selectedDDSNode.SymbolType
                 Case DDSPositionSymbol.SymbolTypes.Input, DDSPositionSymbol.SymbolTypes.Door
                     'Launch Context menu : Find only if the symbol is not Allocated 
@@ -258,7 +259,7 @@ Partial Public Class frmMain
             ' Both buttons select the symbol; only the right button opens the context menu. The
             ' hit list is then cleared so the next click starts fresh.
             If e.Button = Windows.Forms.MouseButtons.Right Then
-                ShowNodeContextMenu(e, hasComponentAllocated, selectedDDSNode.AlarmAnimationState, layerType)
+                ShowNodeContextMenu(e, hasComponentAllocated, alarmState, layerType)
                 diagram1.Controller.NodesHit.Clear()
             End If
         Catch ex As Exception
@@ -388,6 +389,7 @@ Partial Public Class frmMain
 
                         Case "Refresh_aaXML"                    'checks from xml the states of symbolsToSend  
                             If prvObjComOper.CmdAAXML IsNot Nothing Then
+                                diagram1.BeginUpdate()
                                 Try
                                     UpdateCounters()
                                     objLogFile.WriteDashLineToTextFile()
@@ -398,7 +400,6 @@ Partial Public Class frmMain
                                     objLogFile.WriteDashLineToTextFile()
 
                                     SetGridAlarmsDataSource()
-                                    diagram1.BeginUpdate()
                                     UpdateSymbolsWithAA()
                                 Catch ex As Exception
                                     objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error RefreshAA:" & ex.Message, ddsErrContext)
