@@ -249,10 +249,12 @@ Partial Public Class frmMain
 
         Catch objex
             ' Errors during load are reported and swallowed, so the form can still appear partly
-            ' set up; without objComOper the only trace is the debug output.
+            ' set up; without objComOper the error is shown in a message box.
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             If Not objComOper Is Nothing Then
                 objComOper.SendErrorToAm5(Marshal.GetHRForException(objex).ToString, "Fatal Error:" & objex.Message, weldavikErrContext)
+            Else
+                MsgBox("Fatal Error:" & objex.Message)
             End If
 
             FormTextStatusBar = "Position: error " & weldavikErrContext & vbCrLf
@@ -388,6 +390,7 @@ Partial Public Class frmMain
     Private Sub InsertSymbolsIntoLayersAndAppendAttachments()
         Dim ShouldUpdateWithIO As Boolean
         Dim ShouldUpdateWithActualMode As Boolean
+        Dim ShouldUpdateNodeWithActualMode As Boolean
         Dim MaxNode As Integer
         Dim weldavikNode As WELDAVIKNode
         Dim ObjName As String
@@ -452,16 +455,15 @@ Partial Public Class frmMain
 
                 If weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Door OrElse weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Input OrElse weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Output Then
 
-                    ' From here on this flag holds only whether the current node has a positive
-                    ' DoorOutput1ID, so the result of ParseActualModeXML above is replaced at the
-                    ' first door, input or output and is not used again in this loop.
-                    ShouldUpdateWithActualMode = weldavikNode.DoorOutput1ID > 0
+                    ' This flag holds whether the modes were parsed and the current node has a
+                    ' positive DoorOutput1ID.
+                    ShouldUpdateNodeWithActualMode = ShouldUpdateWithActualMode AndAlso weldavikNode.DoorOutput1ID > 0
 
-                    UpdateOneSymbolWithIO(ShouldUpdateWithIO, ShouldUpdateWithActualMode, weldavikNodeTemp)
+                    UpdateOneSymbolWithIO(ShouldUpdateWithIO, ShouldUpdateNodeWithActualMode, weldavikNodeTemp)
 
                     ' Constant on/off state applies to doors and outputs only, which matches the
                     ' layers handled in UpdateSymbolsWithActualMode.
-                    If ShouldUpdateWithActualMode AndAlso (weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Door OrElse weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Output) Then
+                    If ShouldUpdateNodeWithActualMode AndAlso (weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Door OrElse weldavikNode.SymbolType = WELDAVIKPositionSymbol.SymbolTypes.Output) Then
                         SetSymbolConstantOnOffState(weldavikNodeTemp, Lastoneupdated)
                     End If
 
@@ -748,7 +750,10 @@ Partial Public Class frmMain
                 ' "SRV1_3" with site 3 gives the server name "SRV1".
                 For ObjectIndex = 0 To UserServersArrList.Count - 1
                     'an object contains (server name, site id) and the method replace the site_id string with a void one to get the spread name (or server name)
-                    SpreadServerName_string = CType(UserServersArrList(ObjectIndex), String).Replace("_" & SitesArrList(ObjectIndex).ToString, "")
+                    SpreadServerName_string = CType(UserServersArrList(ObjectIndex), String)
+                    If SpreadServerName_string.EndsWith("_" & SitesArrList(ObjectIndex).ToString, StringComparison.Ordinal) Then
+                        SpreadServerName_string = SpreadServerName_string.Substring(0, SpreadServerName_string.Length - ("_" & SitesArrList(ObjectIndex).ToString).Length)
+                    End If
                     'If not polled yet, poll it
                     If Not ListOfUniq_array.Contains(SpreadServerName_string) Then
                         RequestXMLs(SpreadServerName_string)
