@@ -118,8 +118,8 @@ Partial Public Class frmMain
     Private Sub HandleUserRecordSelection(ByVal IsRecordClickedByUser As Boolean, Optional ByVal ShouldSetMapPropertiesByDBSavedValues As Boolean = False, Optional ByVal IsCalledFromStartup As Boolean = False)
         Dim AlarmAnimationState As WELDAVIKAttachments.AlarmAnimationStates
         Try
-            If gridAlarms.Table.Records.Count = 0 Then Exit Sub
             diagram1.BeginUpdate()
+            If gridAlarms.Table.Records.Count = 0 Then Exit Sub
 
             ' AndAlso binds tighter than OrElse, so this reads: a single record, or a refresh (not
             ' a click) with AutoSelectLastAlarm set. Either way the first grid record is selected.
@@ -205,6 +205,7 @@ Partial Public Class frmMain
             Dim SearchInputID As String
             Dim SearchAlarmValue As String
             Dim shouldHideInputIDColumn As Boolean
+            Dim shouldHideAlarmValueColumn As Boolean
             Dim findTextOptions As Syncfusion.Windows.Forms.Grid.GridFindTextOptions
             Dim viewRecord As Syncfusion.Grouping.Record
             Dim position As Integer
@@ -228,16 +229,20 @@ Partial Public Class frmMain
             SearchInputID = "dcInputID"
             SearchAlarmValue = "dc" & ACTIVE_ALARM_VALUE
             shouldHideInputIDColumn = False
+            shouldHideAlarmValueColumn = False
 
             ' The grid can only put the current cell in a visible column, so hidden search columns
-            ' are shown for the search. Only the input ID column is removed again afterwards.
+            ' are shown for the search. The columns shown here are removed again afterwards.
             If gridAlarms.TableDescriptor.VisibleColumns.IndexOf(SearchInputID) = -1 Then
                 'Get the original index of the hidden column:
                 index = gridAlarms.TableDescriptor.Columns.IndexOf(SearchInputID)
                 InputIDOrigIndex = gridAlarms.TableDescriptor.Columns.IndexOf(SearchAlarmValue)
 
                 'Show the 'dc' + ACTIVE_ALARM_VALUE column in order to be able to set the current cell in it:
-                gridAlarms.TableDescriptor.VisibleColumns.Insert(InputIDOrigIndex, "dc" & ACTIVE_ALARM_VALUE)
+                If gridAlarms.TableDescriptor.VisibleColumns.IndexOf(SearchAlarmValue) = -1 Then
+                    gridAlarms.TableDescriptor.VisibleColumns.Insert(InputIDOrigIndex, "dc" & ACTIVE_ALARM_VALUE)
+                    shouldHideAlarmValueColumn = True
+                End If
 
                 'Show the hidden column that contains the searced InputID in order to be able to set the current cell in it:
                 gridAlarms.TableDescriptor.VisibleColumns.Insert(index, SearchInputID)
@@ -278,6 +283,7 @@ Partial Public Class frmMain
 
             If result IsNot Nothing Then SetSelectedRowFields()
             If shouldHideInputIDColumn Then gridAlarms.TableDescriptor.VisibleColumns.Remove(SearchInputID)
+            If shouldHideAlarmValueColumn Then gridAlarms.TableDescriptor.VisibleColumns.Remove(SearchAlarmValue)
 
             Return (result IsNot Nothing)
 
@@ -369,6 +375,7 @@ Partial Public Class frmMain
         Dim index As Integer
         Dim hwnd As Long
         Dim result As Long
+        MyBase.OnHandleCreated(e)
         Try
             processes = Process.GetProcessesByName(Process.GetCurrentProcess().ProcessName)
             ' GetUpperBound(0) is 0 when the current process is the only one with this name, so
