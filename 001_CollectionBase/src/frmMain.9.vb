@@ -482,6 +482,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ControlDiagramVisibilityByZoomValue(ByVal Magnification As String)
+        Dim updateBegun As Boolean = False
         Try
             'Prepare a Default message to send the Am5 in case of error
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -496,9 +497,10 @@ Partial Public Class frmMain
             End If
 
             ' Painting is suspended only when shouldSuspendPainting is set; the Finally block
-            ' checks the same flag to end it.
+            ' ends it only when it was begun here.
             If shouldSuspendPainting Then
                 diagram1.BeginUpdate()
+                updateBegun = True
             End If
 
             ' "150%" gives 150. Text that is not numeric throws before the loop, so no node
@@ -516,7 +518,7 @@ Partial Public Class frmMain
             objComOper.SendErrorToAm5(hr.ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
         Finally
             Try
-                If shouldSuspendPainting Then
+                If updateBegun Then
                     diagram1.EndUpdate()
                 End If
 
