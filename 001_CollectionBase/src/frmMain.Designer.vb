@@ -646,7 +646,7 @@ Partial Public Class frmMain
         '
         'biComboMaps
         '
-        Me.biComboMaps.CategoryIndex = 15
+        Me.biComboMaps.CategoryIndex = 0
         Me.biComboMaps.Customizable = False
         Me.biComboMaps.CustomTextFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.biComboMaps.Editable = False
