@@ -373,7 +373,7 @@ Partial Public Class frmMain
     Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
         Dim processes() As Process
         Dim index As Integer
-        Dim hwnd As Long
+        Dim hwnd As IntPtr
         Dim result As Long
         MyBase.OnHandleCreated(e)
         Try
@@ -384,8 +384,8 @@ Partial Public Class frmMain
             If processes.GetUpperBound(0) <= 0 Then Exit Sub
 
             For index = 0 To processes.GetUpperBound(0)
-                hwnd = processes(index).MainWindowHandle.ToInt32()
-                If hwnd <> 0 Then
+                hwnd = processes(index).MainWindowHandle
+                If hwnd <> IntPtr.Zero Then
                     result = OpenIcon(hwnd)
                     result = SetForegroundWindow(hwnd)
                 End If

@@ -269,13 +269,13 @@ Partial Public Class frmMain
     ''' A nonzero result means the minimised window was restored. Restoring does not by itself give
     ''' the window focus, which is why SetForegroundWindow is declared alongside.
     ''' </summary>
-    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
     ''' <summary>
     ''' Windows may refuse to bring a window forward when the calling process is not in the
     ''' foreground, and may flash its taskbar button instead. A zero result means the request was
     ''' refused.
     ''' </summary>
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
     ''' <summary>
     ''' The A alias makes the string marshal as ANSI. Characters outside the system code page are
     ''' replaced before they reach the debugger output.
