@@ -336,7 +336,8 @@ Partial Public Class frmMain
             If symbolName.Contains("(#)") Then
                 Dim modifiedName As String
                 modifiedName = symbolName.Replace("(#)", "")
-                If CType(cboSearchName.AutoCompleteControl.DataSource, ArrayList).Contains(modifiedName) Then
+                Dim namesList As ArrayList = CType(cboSearchName.AutoCompleteControl.DataSource, ArrayList)
+                If namesList IsNot Nothing AndAlso namesList.Contains(modifiedName) Then
                     MsgBox("Duplicate symbol name! Search cannot be done.")
                     Exit Sub
                 End If
