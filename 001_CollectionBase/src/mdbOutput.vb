@@ -42,6 +42,7 @@ Public Class DDSOutputPositionSymbol
 			' False is returned when the lookup fails or throws. The lookup is done by the
 			' "Output" component kind.
 			If SetComponentNameFromID(SYMBOL_COMPONENT, inComponentID) = False Then Return False
+			Return True
 		Catch excep As Exception
 			ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
 			objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(excep).ToString, "Fatal Error:" & excep.Message, ddsErrContext)
@@ -52,6 +53,7 @@ Public Class DDSOutputPositionSymbol
     Public Overloads Overrides Function UpdateComponentIDFromName(ByVal inComponentName As String) As Boolean
 		Try
 			If SetComponentIDFromName(SYMBOL_COMPONENT, inComponentName) = False Then Return False
+			Return True
 		Catch excep As Exception
 			ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
 			objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(excep).ToString, "Fatal Error:" & excep.Message, ddsErrContext)
