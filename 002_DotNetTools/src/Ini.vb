@@ -70,7 +70,7 @@ Public Class Ini
         SQL_Connect = ""
         SQL_Connect_Backup = ""
         AutoFailover = False
-        SQLServerDateFormatNet = "yyyy\-MM\-dd hh\:mm\:ss"
+        SQLServerDateFormatNet = "yyyy\-MM\-dd HH\:mm\:ss"
         isWS = False
         myServerName = ""
         ServerRedundancyName = ""
