@@ -44,14 +44,15 @@ Public Class Translation
                 command.Parameters.AddWithValue("@screen", screen)
             End If
             Dim str As String = ""
-            Dim dataReader = command.ExecuteReader
-            If dataReader.Read Then
-                ' A null caption makes CStr throw, and the method then returns "".
-                Dim strTmp As String = CStr(dataReader("Caption"))
-                ' Replaces every "<AppName>" regardless of case, so "<appname>" is replaced too.
-                strTmp = Replace(strTmp, "<AppName>", prvApplicationName, 1, -1, CompareMethod.Text)
-                str = strTmp
-            End If
+            Using dataReader = command.ExecuteReader
+                If dataReader.Read Then
+                    ' A null caption makes CStr throw, and the method then returns "".
+                    Dim strTmp As String = CStr(dataReader("Caption"))
+                    ' Replaces every "<AppName>" regardless of case, so "<appname>" is replaced too.
+                    strTmp = Replace(strTmp, "<AppName>", prvApplicationName, 1, -1, CompareMethod.Text)
+                    str = strTmp
+                End If
+            End Using
             Return str
         Catch ex As Exception
             Return ""

@@ -1,6 +1,7 @@
 ' Stands in for System.Data.OleDb.OleDbDataReader: walks the rows that ExecuteReader read.
 Namespace System.Data.OleDb
     Public Class OleDbDataReader
+        Implements IDisposable
         Private ReadOnly table As DataTable
         Private row As Integer = -1
 
@@ -18,5 +19,9 @@ Namespace System.Data.OleDb
                 Return table.Rows(row)(name)
             End Get
         End Property
+
+        ' The rows were read whole by ExecuteReader: nothing is held open.
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 End Namespace
