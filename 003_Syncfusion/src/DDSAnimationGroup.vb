@@ -90,7 +90,8 @@ Public Class DDSAnimationGroup
             outAnimationGroupID = CLng(DBTable.Rows(0).Item("ID"))
             Return True
         Catch ex As Exception
-            objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, ddsErrContext)
+            If objComOper Is Nothing Then objComOper = frmMain.objComOper
+            If Not objComOper Is Nothing Then objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, ddsErrContext)
         End Try
     End Function
 
@@ -183,6 +184,9 @@ Public Class DDSAnimationGroup
                     SelectedSymbolDiagram.Size = sizeDiagramDefault
                 Next
             Next
+            sizeDiagramDefault.Width = CInt(width)
+            sizeDiagramDefault.Height = CInt(height)
+            SelectedSymbolDiagram.Size = sizeDiagramDefault
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, ddsErrContext)
@@ -228,7 +232,12 @@ Public Class DDSAnimationGroup
                         treeNodeStateName.Text = GetStateNameMemory(state)
                         If treeNodeStateName.Text Is Nothing Then
                             treeNodeStateName.Text = DdsDb.GetStateNameDB(state, nullconnection, False)
-                            Me.arrListAnimationStates.Add(treeNodeStateName.Text)
+                            If CInt(state) > 0 Then
+                                Do While Me.arrListAnimationStates.Count < CInt(state)
+                                    Me.arrListAnimationStates.Add(Nothing)
+                                Loop
+                                Me.arrListAnimationStates.Item(CInt(state) - 1) = treeNodeStateName.Text
+                            End If
                         End If
                         treenodeGroup.Nodes.Add(treeNodeStateName)
                     End If
@@ -269,9 +278,9 @@ Public Class DDSAnimationGroup
                 objComOper.SendErrorToAm5("0", "State ID can not be found!", ddsErrContext)
                 Return Nothing
             End If
-            ' The entry for state N sits at index N-1 only if states 1 to N-1 were added before
-            ' it. A list shorter than the id returns Nothing, so the caller falls back to the
-            ' database and appends that name.
+            ' The entry for state N sits at index N-1, and slots not yet filled hold Nothing. A
+            ' list shorter than the id, or an empty slot, returns Nothing, so the caller falls
+            ' back to the database and stores that name at its slot.
             If arrListAnimationStates.Count < stateID Then Return Nothing
             Return (CStr(arrListAnimationStates.Item(stateID - 1)))
         Catch ex As Exception
