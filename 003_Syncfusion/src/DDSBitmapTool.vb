@@ -48,7 +48,7 @@ Friend Class DDSBitmapTool
         Try
             Dim objNode As Syncfusion.Windows.Forms.Diagram.Node = Nothing
 
-            Dim DDSOpenFileDialog As New OpenFileDialog()
+            Using DDSOpenFileDialog As New OpenFileDialog()
             Dim objIni As New DotNetTools.Ini
             DDSOpenFileDialog.InitialDirectory = objIni.DbsFolder & "\media\Icons"
             DDSOpenFileDialog.Filter = "Windows Bitmaps (*.bmp)|*.bmp|JPEG files (*.jpg)|*.jpg|Graphics Interchange Format files (*.gif)|*.gif|Portable Network Graphics files (*.png)|*.png|Enhanced Metafiles (*.emf)|*.emf|All files (*.*)|*.*"
@@ -63,6 +63,7 @@ Friend Class DDSBitmapTool
                     objNode = CreateNode(objBitmap, rectBounding)
                 End If
             End If
+            End Using
 
             Return objNode
 
