@@ -72,7 +72,7 @@ Public Class DDSCommandLineAndAuthorization
             Dim strTemp As String = CommandLineText
             Dim FirstComma As Integer = strTemp.IndexOf(",")
             DBApplication = strTemp.Substring(0, FirstComma).Trim
-            Dim SecondComma As Integer = strTemp.IndexOf(",", DBApplication.Length + 1)
+            Dim SecondComma As Integer = strTemp.IndexOf(",", FirstComma + 1)
             DBLanguage = strTemp.Substring(FirstComma + 1, SecondComma - FirstComma - 1).Trim
             Dim ThirdComma As Integer = strTemp.IndexOf(",", SecondComma + 1)
             DBUserSOC = strTemp.Substring(SecondComma + 1, ThirdComma - SecondComma - 1).Trim
@@ -107,6 +107,7 @@ Public Class DDSCommandLineAndAuthorization
             AppUserName = DBUserID
 
         Catch objException As Exception
+            UserAuthorization = UserAuthorizationTypes.ReadOnlyAuthorization
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(objException).ToString, "Fatal Error:" & objException.Message, ddsErrContext)
             Return False
         End Try
