@@ -245,7 +245,7 @@ Public Class DDSDB
 
     Public Function NumberOfRecordsByKey(ByVal strTable As String, ByVal WhereFieldName As String, ByVal WhereFieldType As String, ByVal WhereFieldValue As String, Optional ByVal AtLeastOneRecordExpected As Boolean = True) As Integer
         Try
-            Dim dtb As DataTable = GetByStartsWithString(SYMBOL_PROPERTY_TABLE, WhereFieldName, WhereFieldType, WhereFieldValue, 1, False)
+            Dim dtb As DataTable = GetByStartsWithString(strTable, WhereFieldName, WhereFieldType, WhereFieldValue, 1, False)
             If dtb Is Nothing OrElse dtb.Rows Is Nothing OrElse (AtLeastOneRecordExpected AndAlso dtb.Rows.Count = 0) Then
                 Return -1
             End If
@@ -547,6 +547,7 @@ Public Class DDSDB
             If dtb Is Nothing OrElse dtb.Rows Is Nothing Then
                 weldavikErrContext = messageWELDAVIKErrContext & MethodBase.GetCurrentMethod().Name
                 objComOper.SendErrorToAm5("0", strSQL & " Error!", weldavikErrContext)
+                Return False
             ElseIf dtb.Rows.Count = 0 OrElse IsDBNull(dtb.Rows(0)(0)) Then
                 NewSymbolTagID = 10000
             ElseIf CLng(dtb.Rows(0)(0)) < 10000 Then
@@ -967,7 +968,7 @@ Public Class DDSDB
                     strWhere = strWhere & " AND (" & strSubstringFunction & " (" & SecondWhereFieldName & ", 1, " & CStr(SecondWhereFieldValue.Length) & ")='" & SecondWhereFieldValue & "')"
                 End If
             Else
-                strWhere = ""
+                ' Second key not given: keep the first key condition.
             End If
             If SQLCommandType = "Delete" Then
                 Return SQLCommandType & " From [" & strTable & "]" & strWhere
