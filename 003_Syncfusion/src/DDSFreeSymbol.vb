@@ -50,6 +50,7 @@ Public Class DDSFreeSymbol
         End Get
         Set(ByVal value As Node)
             Try
+                prvSelectedNode = value
                 ' A node whose Tag converts to 0 renames the symbol. A Tag that CLng cannot
                 ' convert throws and is reported below.
                 If (Not value Is Nothing) AndAlso CLng(value.Tag) = FREE_ID Then
