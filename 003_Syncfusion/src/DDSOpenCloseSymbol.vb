@@ -104,9 +104,9 @@ Public Class DDSOpenCloseSymbol
                 If prvState = SymbolStates.AnotherSymbolSelected Then Exit Property
 
                 If Not value Is Nothing Then
-                    ' Name is assigned before the type is read from this node. The suffix is
-                    ' therefore stripped according to the type held before this call.
-                    Name = value.Name
+                    prvSelectedNode = value
+                    ' Name is assigned after the type is read from this node. The suffix is
+                    ' therefore stripped according to the type derived from this node.
                     ' In NewOrEdit the type is not derived from the node name, so it keeps the
                     ' value set for new symbols.
                     If prvState <> SymbolStates.NewOrEdit Then
@@ -123,6 +123,7 @@ Public Class DDSOpenCloseSymbol
                             objComOper.SendErrorToAm5("0", "Symbol name does not contain open/close indication!", ddsErrContext)
                         End If
                     End If
+                    Name = value.Name
                 End If
             Catch ex As Exception
                 ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
