@@ -256,6 +256,7 @@ Public Class DDSPalette
                 End If
                 ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
                 objComOper.SendErrorToAm5("0", "Cannot open Palette = '" & PaletteName & "'", ddsErrContext)
+                Return Nothing
             Else
                 ' "_OPEN" symbols are hidden only when the caller asks for it and the name is an
                 ' open/close library. InvisiblePaletteOpenNodes then re-checks the palette's own
@@ -308,12 +309,16 @@ Public Class DDSPalette
                 Exit Sub
             End If
 
+            Dim OpenNodes As New System.Collections.Generic.List(Of Node)
             For Each XNode As Node In outPgv.Palette.Nodes
                 ' This is a case-sensitive substring match, so "_OPEN" anywhere in the name
                 ' removes the node.
                 If XNode.Name.Contains("_OPEN") Then
-                    outPgv.Palette.RemoveChild(XNode)
+                    OpenNodes.Add(XNode)
                 End If
+            Next
+            For Each XNode As Node In OpenNodes
+                outPgv.Palette.RemoveChild(XNode)
             Next
             outPgv.Palette.UpdateIcons()
             outPgv.Refresh()
@@ -400,12 +405,13 @@ Public Class DDSPalette
                 objComOper.SendErrorToAm5("0", "No Library selected to be save!", ddsErrContext)
                 Return False
             End If
-            Dim SavePalForm As New DialogUtility2.SavePaletteDialog(Me.SelectedPalette)
-            Dim ans As DialogResult = SavePalForm.ShowDialog()
-            If ans <> DialogResult.OK Then
-                Return False
-            End If
-            prvSelectedPalette.Name = SavePalForm.txtPaletteName.Text
+            Using SavePalForm As New DialogUtility2.SavePaletteDialog(Me.SelectedPalette)
+                Dim ans As DialogResult = SavePalForm.ShowDialog()
+                If ans <> DialogResult.OK Then
+                    Return False
+                End If
+                prvSelectedPalette.Name = SavePalForm.txtPaletteName.Text
+            End Using
             Return WriteSelectedPaletteToDisk()
         Catch ex As Exception
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString(), _
@@ -466,7 +472,7 @@ Public Class DDSPalette
             ' reloads under its palette name.
             Dim PalettePath As String = Me.PaletteFolderPath & prvSelectedPalette.Name & ".edp"
             Try
-                fs = New System.IO.FileStream(PalettePath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+                fs = New System.IO.FileStream(PalettePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 Dim formatter1 As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 formatter1.Serialize(fs, prvSelectedPalette)
                 Return True
