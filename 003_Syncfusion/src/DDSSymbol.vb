@@ -347,6 +347,8 @@ Public Class DDSSymbol
                                       FirstInsertedSymbolID) Then
                 'Enforce unique symbol tag
                 Me.Tag = FirstInsertedSymbolID
+            Else
+                Return False
             End If
 
             ' The stored name now equals Name, and UpdateSymbolInDB searches by OldName whenever
@@ -911,10 +913,11 @@ Public Class DDSSymbol
             End If
 
             'Symbol Name is always the same once database name's been updated
-            Me.OldName = Nothing
+            If ret Then
+                Me.OldName = Nothing
+            End If
 
-            ' OldName is already cleared even when ret is False, so a retry searches under the new
-            ' Name.
+            ' OldName is kept when ret is False, so a retry searches under the stored name.
             Return ret
 
         Catch ex As Exception
@@ -983,8 +986,7 @@ Public Class DDSSymbol
                         ' Rows are told apart by their stored sign, and a single row with another
                         ' sign changes nothing.
                         If dt.Rows(0).Item("Open_Close_Type").ToString = GetShortOpenCloseType(OpenCloseType) Then
-                            ' SetAttributesFromDBRow does not assign Tag, so after a match Tag
-                            ' keeps its current value.
+                            ' SetAttributesFromDBRow also assigns Tag from the matched row.
                             Me.SetAttributesFromDBRow(dt.Rows(0))
                         End If
                     ElseIf dt.Rows.Count = 2 Then
@@ -1170,6 +1172,7 @@ Public Class DDSSymbol
             prvPaletteName = row("Palette_Name").ToString
 
             TypeID = CLng(row("Symbol_Type_ID"))
+            Tag = CLng(row("Symbol_Tag_ID"))
         Catch ex As Exception
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.[Name]
             objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
