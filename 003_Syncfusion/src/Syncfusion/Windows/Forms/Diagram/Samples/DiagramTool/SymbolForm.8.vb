@@ -21,8 +21,11 @@ Partial Public Class SymbolForm
             ' The model removes items without its usual checks while UnGroup runs, and the flag is
             ' lowered straight after so later removals are checked again.
             objModel.ShouldRemoveWithoutChecking = True
-            CType(diagram2.Controller, Controller).UnGroup()
-            objModel.ShouldRemoveWithoutChecking = False
+            Try
+                CType(diagram2.Controller, Controller).UnGroup()
+            Finally
+                objModel.ShouldRemoveWithoutChecking = False
+            End Try
         Catch ex As Exception
             'Set error context object
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -201,9 +204,11 @@ Partial Public Class SymbolForm
             ' resumed when it returns.
             frmMain.IsApplicationIdleSuspend = True
 
-            OpenSymbolProperty()
-
-            frmMain.IsApplicationIdleSuspend = False
+            Try
+                OpenSymbolProperty()
+            Finally
+                frmMain.IsApplicationIdleSuspend = False
+            End Try
         Catch ex As Exception
             'Set error context object
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -647,7 +652,7 @@ Partial Public Class SymbolForm
 
                 If selectedNode IsNot Nothing Then
                     ' The line width is limited to 20.
-                    If CLng(txtBarLineWidth.TextBoxValue) > 20 Then
+                    If Val(txtBarLineWidth.TextBoxValue) > 20 Then
                         txtBarLineWidth.TextBoxValue = "20"
                     End If
                     selectedNode.LineStyle.LineWidth = Val(txtBarLineWidth.TextBoxValue)
