@@ -8,8 +8,8 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 ''' forward. This process then ends, except on the machine named below.
 ''' </summary>
 Public Class WELDAVIKUser32
-    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
-    Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
+    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     ' --------------------------------- Validate Single Application
     Public Sub ValidateUniqueInstance()
@@ -18,11 +18,11 @@ Public Class WELDAVIKUser32
 
             ' The list includes this process, so an upper bound above 0 means at least two.
             If currentProcess.GetUpperBound(0) > 0 Then
-                Dim myHWND As Long
+                Dim myHWND As IntPtr
 
                 For i As Integer = 0 To currentProcess.GetUpperBound(0)
-                    myHWND = currentProcess(i).MainWindowHandle().ToInt32()
-                    If myHWND <> 0 Then
+                    myHWND = currentProcess(i).MainWindowHandle()
+                    If myHWND <> IntPtr.Zero Then
                         Dim R As Long
                         R = OpenIcon(myHWND)            ' RESTORE the APPLICATION
                         R = SetForegroundWindow(myHWND) ' BRING TO FRONT the APPLICATION
