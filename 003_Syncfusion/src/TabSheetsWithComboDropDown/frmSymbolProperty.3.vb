@@ -83,7 +83,7 @@ Partial Public Class frmSymbolProperty
                 If .SymbolPositionTagID = 0 Then 'it is 0
                     ' outNodeName is filled with the node name, extended when needed, and it is
                     ' the name written with the position row.
-                    Call MakeNodeNameUnique(outNodeName)
+                    If Not MakeNodeNameUnique(outNodeName) Then Exit Sub
                     If Not (.SavePositionPropertiesInDB(True, PropertyTableTagID, outNodeName, objMapDiagram.MapSOC)) Then Exit Sub
                     ObjPositionSymbol3.ObjSymbol.SelectedNode.Tag = PropertyTableTagID
                     ObjPositionSymbol3.SymbolPositionTagID = PropertyTableTagID
