@@ -125,7 +125,7 @@ Partial Public Class frmSymbolProperty
             cboAdvZoomLevelFrom.Enabled = optZoomLevel.Checked
             ' The To level needs a From level first; an empty or Nothing From text leaves To
             ' disabled.
-            cboAdvZoomLevelTo.Enabled = (cboAdvZoomLevelFrom.Text IsNot Nothing AndAlso cboAdvZoomLevelFrom.Text <> "")
+            cboAdvZoomLevelTo.Enabled = optZoomLevel.Checked AndAlso (cboAdvZoomLevelFrom.Text IsNot Nothing AndAlso cboAdvZoomLevelFrom.Text <> "")
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, _
