@@ -276,6 +276,8 @@ Partial Public Class frmSymbolProperty
             Me.IsBtnOkEnabled = Me.btnOK.Enabled
             'each time reopens this dialog this list would be empty
             zoomValuesCollections = DDSPublicConstants.GetZoomValuesCollection()
+            Me.cboAdvZoomLevelFrom.Items.Clear()
+            Me.cboAdvZoomLevelTo.Items.Clear()
             Dim indEl As Integer
             For indEl = 0 To zoomValuesCollections.Count - 1
                 Me.cboAdvZoomLevelFrom.Items.Add(zoomValuesCollections(indEl).ToString & "%")
