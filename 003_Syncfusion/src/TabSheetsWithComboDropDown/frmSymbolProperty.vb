@@ -78,15 +78,14 @@ Partial Public Class frmSymbolProperty
             Me.userID = outUserID
             Me.symbolFormDiagram = outDiagram
 
-            ' On this early return InitializeComponent never runs, so the form has no controls.
-            ' ObjIni, ObjPositionSymbol3 and outDiagramSelectedNode also stay Nothing. The caller
-            ' still receives a constructed form.
+            ' Without a symbol InitializeComponent never runs, so construction fails with an
+            ' exception and the caller receives no form.
             If outObjPositionSymbol Is Nothing OrElse outObjPositionSymbol.ObjSymbol Is Nothing Then
                 ' In a constructor GetCurrentMethod().Name is ".ctor", so the context ends in
                 ' "_.ctor".
                 weldavikErrContext = messageWELDAVIKErrContext & Reflection.MethodBase.GetCurrentMethod().Name
                 objComOper.SendErrorToAm5("0", "ObjPositionSymbol or objSymbol is nothing!", weldavikErrContext)
-                Return
+                Throw New System.ArgumentException("ObjPositionSymbol or objSymbol is nothing!", "outObjPositionSymbol")
             End If
 
             ' These fields are assigned only after the symbol check passes, so they are set
@@ -97,15 +96,13 @@ Partial Public Class frmSymbolProperty
             InitializeComponent()
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & Reflection.MethodBase.GetCurrentMethod().Name
-            ' When a reporter exists the exception is logged and swallowed, and construction
-            ' completes with whatever was set before the failure. It is rethrown only when there
-            ' is no reporter.
+            ' When a reporter exists the exception is logged first. It is always rethrown, so
+            ' construction does not complete.
             If Not (Me.objComOper Is Nothing) Then
                 ' The HRESULT derived from the exception is sent as the error code text.
                 Me.objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString(), "Fatal Error:" & ex.Message, weldavikErrContext)
-            Else
-                Throw
             End If
+            Throw
         End Try
     End Sub
 
