@@ -92,7 +92,9 @@ Public Class WELDAVIKControllersComm
             Return CTRLCommDtb
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
-            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            If Not objComOper Is Nothing Then
+                objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            End If
             Return Nothing
         End Try
 
@@ -113,7 +115,9 @@ Public Class WELDAVIKControllersComm
             Return prvNetworksNameDtb
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
-            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            If Not objComOper Is Nothing Then
+                objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            End If
             Return Nothing
         End Try
     End Function
