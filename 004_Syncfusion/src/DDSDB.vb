@@ -203,7 +203,11 @@ Public Class DDSDB
             SelectCommandStr = BuildSQLCommand("Select", strTable, WhereFieldName, WhereFieldType, WhereFieldValue, Nothing, Nothing, Nothing)
             If ShouldValidate Then ''' test only if it should need to...
                 Return (UpdateTable(strCommand, SelectCommandStr, ExpectedNumberOfResultRows) IsNot Nothing)
-            Else : Return True
+            Else
+                Command = frmMain.DBConnection.CreateCommand
+                Command.CommandText = strCommand
+                Command.ExecuteNonQuery()
+                Return True
             End If
 
         Catch ex As Exception
@@ -226,6 +230,7 @@ Public Class DDSDB
             ReturnDataTable = GetDataTableResult(SQLCaommand, Nothing, False)
             If (ReturnDataTable Is Nothing) OrElse (ReturnDataTable.Rows Is Nothing) Then
                 objComOper.SendErrorToAm5("0", SQLCaommand + " Error!", ddsErrContext)
+                Return False
             ElseIf ReturnDataTable.Rows.Count = 0 OrElse IsDBNull(ReturnDataTable.Rows(0).Item(0)) Then
                 Symbol_Tag_ID_FieldValue = 10000
             Else
@@ -379,6 +384,7 @@ Public Class DDSDB
             If SQLCommandType = "Update" Then
                 ''' preparing the set parameters for the update part (each with his own type needed)
                 NumberOfParameters = arrListFieldsNameToBeUpdated.Count
+                arrListNewValues = New ArrayList(arrListNewValues)
                 For i As Integer = 0 To NumberOfParameters - 1
                     If arrListFieldsType.Item(i).ToString = "String" Then
                         If (arrListNewValues(i).ToString.Contains("'")) Then
