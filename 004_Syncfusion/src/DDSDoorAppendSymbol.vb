@@ -109,7 +109,7 @@ Public Class DDSInputAppendSymbol
 
     ''' <summary>
     ''' Removes armed and alarm indicators that don't match the current states, then appends the
-    ''' alarm indicator for the current state.
+    ''' armed indicator when armed and the alarm indicator for the current state.
     ''' </summary>
     Public Overrides Function AnimateByAppending() As Boolean
         On Error Resume Next
@@ -117,6 +117,7 @@ Public Class DDSInputAppendSymbol
 
         If ArmedAnimationState = ArmedAnimationStates.Armed Then
             DiagramModelRemoveChild(prvArmedAttachSymbol.Name)
+            prvOutDiagram.Model.AppendChild(prvArmedAttachSymbol)
         Else
             ' When not armed, an armed indicator left from an earlier state is looked up by the
             ' ARMED name and removed only if it is present.
