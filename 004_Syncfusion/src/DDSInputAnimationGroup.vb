@@ -48,6 +48,9 @@ Public Class DDSInputAnimationGroup
                 SetAlarmDefaultStates()
             End If
         Catch excp As Exception
+            ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod.Name
+
+            objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(excp).ToString, "Fatal Error:" & excp.Message, ddsErrContext)
         End Try
     End Sub
 
