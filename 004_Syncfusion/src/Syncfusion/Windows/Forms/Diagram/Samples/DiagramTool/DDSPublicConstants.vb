@@ -20,14 +20,14 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 Dim objIni As New DotNetTools.Ini
                 AppPath = objIni.DbsFolder
 
+                ' Both paths end with a backslash, so callers can append a file name directly.
+                PaletteFolderPath = AppPath & "\Media\Palettes\"
+                MapFolderPath = AppPath & "\Media\Maps\"
+
                 ' CreateDirectory also creates a missing Media folder.
                 If Not My.Computer.FileSystem.DirectoryExists(AppPath & "\Media\Palettes") Then
                     My.Computer.FileSystem.CreateDirectory(AppPath & "\Media\Palettes")
                 End If
-
-                ' Both paths end with a backslash, so callers can append a file name directly.
-                PaletteFolderPath = AppPath & "\Media\Palettes\"
-                MapFolderPath = AppPath & "\Media\Maps\"
 
             Catch ex As Exception
                 ddsErrContext = messageDDSErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
