@@ -133,7 +133,6 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                 messageDDSErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & Me.ToString & "_"
                 objIni = New DotNetTools.Ini
                 JoinMailboxes()
-                SpreadInit = True
             Catch ex As Exception
                 MessageBox.Show("Spread connection failure!  - " & ex.Message)
             End Try
@@ -161,6 +160,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
                     r = SP_connect(CType(DEFAULT_SPREAD_PORT, String) & "@" & LOCAL_HOST, MY_ID, 0, 0, mbox, private_group(0))
                 End If
                 If ValidateSpreadReturnValue(r, "SP_connect") = False Then Exit Sub
+                SpreadInit = True
 
                 ' SP_join returns 0 on success and a negative code on failure.
                 r = SP_join(mbox, MY_JOIN_GROUP)
