@@ -25,7 +25,7 @@ Friend Class WELDAVIKBitmapTool
                                     "_" & Me.ToString & "_"
             objComOper = frmMain.objComOper
 
-            Me.Name = "WELDAVIKBitmapTool"
+            Me.Name = "DDSBitmapTool"
         Catch ex As Exception
             weldavikErrContext = (messageWELDAVIKErrContext) + Reflection.MethodBase.GetCurrentMethod.Name
             ' objComOper comes from frmMain and can be Nothing this early.

@@ -45,7 +45,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 
                 Me.Tools.Add("SplineTool", biSpline)
 
-                Me.Tools.Add("BitmapTool", biImage)
+                Me.Tools.Add("DDSBitmapTool", biImage)
 
                 Me.Tools.Add("ClosedCurveTool", biClosedCurve)
 
