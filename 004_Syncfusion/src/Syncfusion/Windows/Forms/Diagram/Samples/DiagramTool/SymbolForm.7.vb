@@ -98,6 +98,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Private Sub cboBarDashStyle_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cboBarDashStyle.Click
             Try
                 'Change Linestyle properties
+                If selectedNode Is Nothing Then Exit Sub
                 Dim mDashStyle As Drawing2D.DashStyle = selectedNode.LineStyle.DashStyle
                 Dim mDashStyleTranslate As String = objTranslation.TranslateNodeDashStyle(CType(sender, ComboBoxBarItem).TextBoxValue)
                 ' The position in DashStyleChoiceList picks the style: 0 Solid, 1 Dash, 2 Dot, 3
@@ -168,6 +169,7 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
         Private Sub TextBoxBarItemLineWidth_Click(ByVal sender As Object, ByVal e As EventArgs) Handles txtBarLineWidth.Click
             Try
                 'Change Linestyle properties
+                If Me.selectedNode Is Nothing Then Exit Sub
                 Dim mLineWidth As Single = selectedNode.LineStyle.LineWidth
                 If Not (Me.selectedNode Is Nothing) Then
                     ' Val reads only the leading number and always uses a period as the decimal
