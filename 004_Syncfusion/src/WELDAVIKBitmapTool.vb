@@ -41,10 +41,10 @@ Friend Class WELDAVIKBitmapTool
 #End Region
 
     Protected Overrides Function CreateNode(ByVal rectBounding As RectangleF) As Node
+        Dim open As New OpenFileDialog()
         Try
             Dim selectedImage As Image
             Dim newNode As Node = Nothing
-            Dim open As New OpenFileDialog()
             Dim objIni As New DotNetTools.Ini
             ' For example, a DbsFolder of "D:\Dbs" opens the dialog at "D:\Dbs\media\Icons".
             open.InitialDirectory = objIni.DbsFolder & "\media\Icons"
@@ -71,7 +71,7 @@ Friend Class WELDAVIKBitmapTool
             objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
             Return Nothing
         Finally
-
+            open.Dispose()
         End Try
     End Function 'CreateNode
 
