@@ -309,6 +309,7 @@ Public Class WELDAVIKSymbol
                 Exit Sub
             End If
             prvSelectedNode = newSelectedNode
+            prvHasMyPaletteOpenCloseNodes = objPalette.HasOpenCloseNodes
             Name = prvSelectedNode.Name
             ' Only IdleNodeNotSelected is promoted. NewOrEdit and Preview are left as they are.
             If State = SymbolStates.IdleNodeNotSelected Then
@@ -317,8 +318,8 @@ Public Class WELDAVIKSymbol
 
             Tag = CType(newSelectedNode.Tag, Long)
             IndexOf = inIndexof
-            ' Refreshed before the variant is applied, but after Name was set above with the
-            ' previous flag.
+            ' Refreshed again before the variant is applied; Name above was already set with the
+            ' current flag.
             prvHasMyPaletteOpenCloseNodes = objPalette.HasOpenCloseNodes
 
             ' NotYetAssigned (the default) and ErrorType leave the current variant untouched.
@@ -482,7 +483,7 @@ Public Class WELDAVIKSymbol
 
     ''' <summary>
     ''' On open/close palettes one symbol is stored as two rows sharing the same Name. The first row
-    ''' carries the current variant and must read back as Open; the second is a Close row. Their
+    ''' is always stored as Open, whatever the current variant; the second is a Close row. Their
     ''' keys come back in the two ByRef arguments.
     ''' </summary>
     Public Function InsertNewSymbolInDB(ByRef FirstInsertedSymbolID As Long, ByRef SecondInsertedSymbolID As Long) As Boolean
@@ -509,6 +510,7 @@ Public Class WELDAVIKSymbol
             ' empty string.
             NewDateTime = DateString()
 
+            If prvHasMyPaletteOpenCloseNodes Then OpenCloseType = OpenCloseSymbolTypes.Open
             If weldavikDB.InsertNewSymbol(Name, NULL_STRING, AnimationGroupID, GetShortOpenCloseType(OpenCloseType), NewDateTime, prvPaletteName, 1L, TypeID, 1, FirstInsertedSymbolID) Then
                 ' Tag changes only when the insert reports success; otherwise it keeps its
                 ' previous value.
