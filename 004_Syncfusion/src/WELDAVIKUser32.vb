@@ -3,10 +3,10 @@ Imports System.Runtime.InteropServices
 
 
 Public Class WELDAVIKUser32
-    <DllImport("user32", SetLastError:=True)> Public Shared Function OpenIcon(ByVal hwnd As Long) As Long
+    <DllImport("user32", SetLastError:=True)> Public Shared Function OpenIcon(ByVal hwnd As IntPtr) As Integer
     End Function
 
-    <DllImport("user32", SetLastError:=True)> Public Shared Function SetForegroundWindow(ByVal hwnd As Long) As Long
+    <DllImport("user32", SetLastError:=True)> Public Shared Function SetForegroundWindow(ByVal hwnd As IntPtr) As Integer
     End Function
 
     ''' <summary>
@@ -17,18 +17,18 @@ Public Class WELDAVIKUser32
         Try
             Dim CurrentProcess() As Process = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
             Dim i As Integer
-            Dim hwnd As Long
+            Dim hwnd As IntPtr
             Dim rc As Long
 
             ' An upper bound above 0 means at least two matching processes.
             If CurrentProcess.GetUpperBound(0) > 0 Then
                 For i = 0 To CurrentProcess.GetUpperBound(0)
-                    hwnd = CurrentProcess(i).MainWindowHandle.ToInt32
+                    hwnd = CurrentProcess(i).MainWindowHandle
                     ' Zero means no main window yet, as for this copy before its startup form
                     ' exists.
-                    If hwnd <> 0 Then
-                        rc = OpenIcon(CLng(hwnd))
-                        rc = SetForegroundWindow(CLng(hwnd))
+                    If hwnd <> IntPtr.Zero Then
+                        rc = OpenIcon(hwnd)
+                        rc = SetForegroundWindow(hwnd)
                     End If
                 Next
 

@@ -1,14 +1,14 @@
-/* Stand-in for the Windows user32.dll functions the programs declare: OpenIcon and SetForegroundWindow (window handles typed Long). */
+/* Stand-in for the Windows user32.dll functions the programs declare: OpenIcon and SetForegroundWindow (a pointer-sized window handle in, a BOOL out). */
 #include <stdint.h>
 
 /* There is no other window to restore or raise here: each call reports success. */
-int64_t OpenIcon(int64_t hwnd)
+int OpenIcon(intptr_t hwnd)
 {
     (void)hwnd;
     return 1;
 }
 
-int64_t SetForegroundWindow(int64_t hwnd)
+int SetForegroundWindow(intptr_t hwnd)
 {
     (void)hwnd;
     return 1;
