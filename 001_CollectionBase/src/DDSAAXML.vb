@@ -290,10 +290,11 @@ Public Class DDSAAXML
     Public Function SetAAXML(ByVal sXML As String, ByVal appUserSoc As Integer, _
                                       ByRef outNbRed As Integer, ByRef outNbGreen As Integer) As Boolean
         Try
-            ' Same steps as Refresh_aaXML, except the new document is assigned before LoadXml.
-            WS_aaXMLDotNet = New XmlDocument
-            WS_aaXMLDotNet.XmlResolver = Nothing
-            WS_aaXMLDotNet.LoadXml(sXML)
+            ' Same steps as Refresh_aaXML.
+            Dim newAADoc As New XmlDocument
+            newAADoc.XmlResolver = Nothing
+            newAADoc.LoadXml(sXML)
+            WS_aaXMLDotNet = newAADoc
             If Not GetAlarmCounters(appUserSoc, outNbRed, outNbGreen) Then
                 Return False
             End If
