@@ -106,7 +106,7 @@ Public Class DDSCommandLineAndAuthorization
 
 
         Catch ex As Exception
-
+            UserAuthorization = UserAuthorizationTypes.ReadOnlyAuthorization
             If Not objComOper Is Nothing Then objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
             Return False
 
