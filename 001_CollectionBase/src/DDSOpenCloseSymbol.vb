@@ -125,10 +125,6 @@ Public Class DDSOpenCloseSymbol
                 ElseIf value IsNot Nothing Then
                     MyBase.prvSelectedNode = value
 
-                    ' Name is stripped using the type held before this call. The type is read from
-                    ' the node name only afterwards.
-                    Name = value.Name
-
                     ' In NewOrEdit the type is not taken from the node name, so the type already
                     ' assigned is kept.
                     If prvState <> SymbolStates.NewOrEdit Then
@@ -141,6 +137,8 @@ Public Class DDSOpenCloseSymbol
                             objComOper.SendErrorToAm5("0", "Symbol name does not contain open/close indication!", ddsErrContext)
                         End If
                     End If
+                    ' Name is stripped using the type read from this node above.
+                    Name = value.Name
                 End If
             Catch ex As Exception
                 ddsErrContext = messageDDSErrContext & Reflection.MethodInfo.GetCurrentMethod.Name
