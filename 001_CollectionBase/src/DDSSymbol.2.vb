@@ -417,8 +417,8 @@ Public Class DDSSymbol
 
             End If
 
-            ' OldName is cleared whether or not the update succeeded.
-            OldName = Nothing
+            ' OldName is kept when the update fails, so a retry still finds the stored record.
+            If blnResult Then OldName = Nothing
             Return blnResult
 
 

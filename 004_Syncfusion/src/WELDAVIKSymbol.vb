@@ -581,9 +581,8 @@ Public Class WELDAVIKSymbol
             Else
                 Updated = weldavikDb.UpdateByKey("SYMBOL_PROPERTY", "Symbol_Tag_ID", "Long", Tag.ToString(), ColumnNames, ColumnTypes, Values, "Name", "String", Name, 1, outUpdatedSymbolID)
             End If
-            ' OldName is cleared whatever the result, so the next update matches by the current
-            ' Name.
-            OldName = Nothing
+            ' OldName is kept when the update fails, so a retry still finds the stored record.
+            If Updated Then OldName = Nothing
             Return Updated
 
         Catch ex As Exception
