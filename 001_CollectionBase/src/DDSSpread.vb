@@ -264,11 +264,10 @@ Public Class DDSSpread
             al = New ArrayList
             If IsMultiSite Then
                 For i = 0 To SocsManagedByArrList.Count - 1
-                    ' Entries look like "<id>_<site>", with the site at the same index in
-                    ' SitesArrList, so both lists must line up. Example: "12_North" with site
-                    ' "North" gives 12 and the group "io_12". A non-numeric id throws, and the
-                    ' remaining groups are not joined.
-                    mySocID = CInt(SocsManagedByArrList.Item(i).ToString.Replace("_" & SitesArrList.Item(i).ToString, ""))
+                    ' Entries look like "<id>_<site>", so the text before the first "_" is the id.
+                    ' Example: "12_North" gives 12 and the group "io_12". A non-numeric id throws,
+                    ' and the remaining groups are not joined.
+                    mySocID = CInt(SocsManagedByArrList.Item(i).ToString.Split("_"c)(0))
                     ' al holds the ids already joined, so each io_ group is joined once even when
                     ' several sites share an id.
                     If Not al.Contains(mySocID) Then
