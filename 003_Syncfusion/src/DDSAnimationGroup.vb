@@ -110,7 +110,8 @@ Public Class DDSAnimationGroup
             outAnimationGroupName = DBTable.Rows(0).Item("Name").ToString
             Return True
         Catch ex As Exception
-            objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, ddsErrContext)
+            If objComOper Is Nothing Then objComOper = frmMain.objComOper
+            If Not objComOper Is Nothing Then objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, ddsErrContext)
         End Try
     End Function
 
