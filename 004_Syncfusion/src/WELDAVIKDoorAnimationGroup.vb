@@ -472,7 +472,8 @@ Public Class WELDAVIKDoorAnimationGroup
 
     ''' <summary>
     ''' Each cycle grows the symbol by 1 to 20 units, then sets it 1 to 20 units below its starting
-    ''' size, and the cycle runs twice. For example, 100 x 60 peaks at 120 x 80 and ends at 80 x 40.
+    ''' size, and the cycle runs twice. The symbol then gets its starting size back. For example,
+    ''' 100 x 60 peaks at 120 x 80, dips to 80 x 40 and ends at 100 x 60.
     ''' </summary>
     Public Sub AnimateSymbol(ByVal SelectedSymbolDiagram As Node, ByVal AnimationGroupID As Long, ByVal StateAnimationID As Long)
         Try
@@ -494,6 +495,8 @@ Public Class WELDAVIKDoorAnimationGroup
                     SelectedSymbolDiagram.Size = CType(changedSize, Size)
                 Next intCounter
             Next intCounter2
+            changedSize = New System.Drawing.Size(CType(SymbolWidth, Int32), CType(SymbolHeight, Int32))
+            SelectedSymbolDiagram.Size = changedSize
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod.Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(ex).ToString, "Fatal Error:" + ex.Message, weldavikErrContext)
