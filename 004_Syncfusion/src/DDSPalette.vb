@@ -355,11 +355,12 @@ Public Class DDSPalette
                 Return False
             End If
 
-            Dim savedPaletteDlg As New DialogUtility2.SavePaletteDialog(SelectedPalette)
-            If (savedPaletteDlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
-                Return False
-            End If
-            If Not IsASystemPaletteSelected() Then prvSelectedPalette.Name = savedPaletteDlg.txtPaletteName.Text
+            Using savedPaletteDlg As New DialogUtility2.SavePaletteDialog(SelectedPalette)
+                If (savedPaletteDlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
+                    Return False
+                End If
+                If Not IsASystemPaletteSelected() Then prvSelectedPalette.Name = savedPaletteDlg.txtPaletteName.Text
+            End Using
 
             Return WriteSelectedPaletteToDisk()
         Catch ex As Exception
