@@ -291,8 +291,11 @@ Public Class DDSModel
             Else
                 ' The flag is raised only around the base removal and cleared right after it.
                 ShouldRemoveWithoutChecking = True
-                MyBase.RemoveChild(SelectedNode)
-                ShouldRemoveWithoutChecking = False
+                Try
+                    MyBase.RemoveChild(SelectedNode)
+                Finally
+                    ShouldRemoveWithoutChecking = False
+                End Try
 
                 Return True
             End If

@@ -616,11 +616,13 @@ Namespace Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool
 		Private Sub barItemGroup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles barItemGroup.Click, biGroup.Click
 			Try
 				' The flag is raised only around the Group call and lowered as soon as it returns,
-				' so any removal check it relaxes applies to this grouping alone. If Group throws,
-				' the lowering line is skipped and the catch does not reset the flag.
+				' so any removal check it relaxes applies to this grouping alone.
 				objModel.ShouldRemoveWithoutChecking = True
-				CType(diagram2.Controller, Controller).Group()
-				objModel.ShouldRemoveWithoutChecking = False
+				Try
+					CType(diagram2.Controller, Controller).Group()
+				Finally
+					objModel.ShouldRemoveWithoutChecking = False
+				End Try
 			Catch ex As Exception
 				ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
 				objComOper.SendErrorToAm5(System.Runtime.InteropServices.Marshal.GetHRForException(ex).ToString(), "Fatal Error:" & ex.Message, ddsErrContext)
