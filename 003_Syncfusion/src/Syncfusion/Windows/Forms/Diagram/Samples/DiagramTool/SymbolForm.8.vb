@@ -589,6 +589,7 @@ Partial Public Class SymbolForm
 
     Private Sub cboBarDashStyle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboBarDashStyle.Click
         Try
+            If selectedNode Is Nothing Then Exit Sub
             Dim ActualDashStyle As DashStyle = selectedNode.LineStyle.DashStyle
             Dim pickedDashStyle As String = objTranslation.TranslateNodeDashStyle(CType(sender, ComboBoxBarItem).TextBoxValue)
 
