@@ -462,6 +462,7 @@ Public Class DDSPalette
     ''' </summary>
     Public Function WriteSelectedPaletteToDisk() As Boolean
         Try
+            If PaletteFolderPath Is Nothing Then SetPaletteFolderPath()
             ddsErrContext = messageDDSErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             Dim fs As System.IO.FileStream = Nothing
             If prvSelectedPalette Is Nothing Then
