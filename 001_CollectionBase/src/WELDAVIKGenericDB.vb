@@ -423,6 +423,7 @@ Public Class WELDAVIKGenericDB
 
                 'Add the ' symbols for the necessary variables
                 lngCount = arrListFieldsNameToBeUpdated.Count
+                arrListNewValues = New ArrayList(arrListNewValues)
                 For lngIndex = 0 To lngCount - 1
                     If arrListFieldsType(lngIndex).ToString = "String" Then
                         If (arrListNewValues(lngIndex).ToString).Contains("'") Then arrListNewValues(lngIndex) = (arrListNewValues(lngIndex).ToString).Replace("'", "''")

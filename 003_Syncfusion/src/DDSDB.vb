@@ -878,6 +878,7 @@ Public Class DDSDB
             strSet = ""
             If SQLCommandType = "Update" Then
                 NumberOfFields = arrListFieldsNameToBeUpdated.Count
+                arrListNewValues = New ArrayList(arrListNewValues)
                 For i = 0 To NumberOfFields - 1
                     If arrListFieldsType(i).ToString() = "String" Then
                         If arrListNewValues(i).ToString().Contains("'") Then
