@@ -62,7 +62,9 @@ Public Class WELDAVIKControllersComm
             End If
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodInfo.GetCurrentMethod.Name
-            objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            If Not objComOper Is Nothing Then
+                objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, weldavikErrContext)
+            End If
         End Try
         Return Nothing
     End Function
