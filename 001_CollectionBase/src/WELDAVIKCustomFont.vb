@@ -30,7 +30,7 @@ Public Class WELDAVIKCustomFont
         ' method below assigns this same instance. If any step throws, customFont stays Nothing.
         Try
             'set messageWELDAVIKErrContext
-            WELDAVIKPalette.messageDDSErrContext = My.Application.Info.AssemblyName + "_Version_" + My.Application.Info.Version.ToString + "_" + Me.ToString() + "_"
+            messageWELDAVIKErrContext = My.Application.Info.AssemblyName + "_Version_" + My.Application.Info.Version.ToString + "_" + Me.ToString() + "_"
             'Add reference to DDSCOMOper
             Me.objComOper = objComOper
             'Create an instance of INI
