@@ -581,9 +581,9 @@ Public Class WELDAVIKNode
         Try
             ' Trailing characters with codes 48 to 57, the ASCII digits, are stripped. The
             ' function returns True if at least one was removed: "Door12" becomes "Door" and
-            ' returns True, while "Door" is unchanged and returns False. An empty string makes
-            ' Chars(-1) throw; the error is reported and the function returns False.
-            Do Until Asc(inName.Chars(inName.Length - 1)) < 48 OrElse Asc(inName.Chars(inName.Length - 1)) > 57
+            ' returns True, while "Door" is unchanged and returns False. An all-digit name becomes
+            ' empty, and an empty name is left as it is.
+            Do Until inName.Length = 0 OrElse Asc(inName.Chars(inName.Length - 1)) < 48 OrElse Asc(inName.Chars(inName.Length - 1)) > 57
                 returnValue = True
                 inName = inName.Remove((inName.Length - 1), 1)
             Loop
