@@ -440,11 +440,11 @@ Partial Public Class frmMain
                             ' Only Galaxy installations act on this message; elsewhere it is
                             ' ignored.
                             If IsGalaxy Then
+                                diagram1.BeginUpdate()
                                 Try
                                     objLogFile.WriteDashLineToTextFile()
                                     objLogFile.WriteLineToTextFile(Now() & allowAction & " : Msg to be handled ... in TimerSpread_Tick()")
                                     objLogFile.WriteDashLineToTextFile()
-                                    diagram1.BeginUpdate()
                                     CheckExternalTableAndUpdateGalaxyActionSymbols()
                                 Catch ex As Exception
                                     objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString(), "Fatal Error RefreshAA:" & ex.Message, ddsErrContext)

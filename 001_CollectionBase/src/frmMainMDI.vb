@@ -474,9 +474,9 @@ Partial Public Class frmMain
     Private Sub miOpenMap_Click(sender As System.Object, e As System.EventArgs) Handles miMapOpen.Click
         Try
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
+            diagram1.BeginUpdate()
             If Not selectedWELDAVIKNode Is Nothing Then
                 ' QC 30827 N°3
-                diagram1.BeginUpdate()
                 ' The map name comes from the symbol's ExecuteObjID with its extension removed.
                 LoadAnotherMap(objMapDiagram.GetMapWithoutExtension(selectedWELDAVIKNode.ExecuteObjID), True)
             End If
