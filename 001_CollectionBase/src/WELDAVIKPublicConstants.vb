@@ -19,15 +19,15 @@ Public Class WELDAVIKPublicConstants
             'set constant map folder path
             Dim objIni As New DotNetTools.Ini
             AppPath = objIni.DbsFolder
+            ' Both paths end with a backslash so a file name can be appended directly, e.g.
+            ' DbsFolder "C:\Data" gives "C:\Data\Media\Palettes\".
+            PaletteFolderPath = AppPath & "\Media\Palettes\"
+            MapFolderPath = AppPath & "\Media\Maps\"
             ' Only the palette folder is created when absent; CreateDirectory also creates any
             ' missing parent folders.
             If My.Computer.FileSystem.DirectoryExists(AppPath & "\Media\Palettes") = False Then
                 My.Computer.FileSystem.CreateDirectory(AppPath & "\Media\Palettes")
             End If
-            ' Both paths end with a backslash so a file name can be appended directly, e.g.
-            ' DbsFolder "C:\Data" gives "C:\Data\Media\Palettes\".
-            PaletteFolderPath = AppPath & "\Media\Palettes\"
-            MapFolderPath = AppPath & "\Media\Maps\"
 
         Catch ex As Exception
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
