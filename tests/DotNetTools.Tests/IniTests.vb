@@ -38,6 +38,7 @@ Public Class IniTests
         Assert.Equal(ini.ConnectionString, ini.JournalConnectionString)
         Assert.Equal(appFolder, ini.DbsFolder)
         Assert.Equal("srv1", ini.SpreadServerName)
+        Assert.Equal("2026-12-17 15:04:05", Format(#12/17/2026 3:04:05 PM#, ini.SQLServerDateFormatNet))
     End Sub
 
     <Fact>

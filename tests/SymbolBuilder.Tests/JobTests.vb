@@ -114,6 +114,9 @@ Partial Public Class StartTests
         Assert.Equal(2, diagram.Model.Nodes.Count)
         Dim rectangle As Node = diagram.Model.Nodes(1)
         Assert.IsType(Of RectangleShape)(rectangle)
+        symbolForm.biImage.PerformClick()
+        Assert.Equal("DDSBitmapTool", diagram.Controller.ActiveTool.Name)
+        symbolForm.biSelect.PerformClick()
         diagram.Controller.SelectionList.Clear()
         diagram.Controller.SelectionList.Add(rectangle)
         symbolForm.biRotate90Clockwise.PerformClick()
@@ -274,6 +277,8 @@ Partial Public Class StartTests
             Next
         Next
         Assert.Equal({"Physical/Closed", "Armed/Not armed", "Alarm/Confirmed"}, optioned.ToArray())
+        Choose(main, "Armed")
+        Assert.True(FormOf(main).Diagram.Model.Nodes("Armed").Visible)
     End Sub
 
     <Fact>
