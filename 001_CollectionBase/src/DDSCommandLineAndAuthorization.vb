@@ -64,7 +64,7 @@ Public Class DDSCommandLineAndAuthorization
             Dim sCmndLTextWrk As String = CommandLineText
             iFirstCommaPos = sCmndLTextWrk.IndexOf(",")
             sFirstArg = sCmndLTextWrk.Substring(0, iFirstCommaPos).Trim
-            iSecondCommaPos = sCmndLTextWrk.IndexOf(",", sFirstArg.Length + 1)
+            iSecondCommaPos = sCmndLTextWrk.IndexOf(",", iFirstCommaPos + 1)
             sSecondArg = sCmndLTextWrk.Substring(iFirstCommaPos + 1, iSecondCommaPos - iFirstCommaPos - 1).Trim 'This is the Language
             iThirdCommaPos = sCmndLTextWrk.IndexOf(",", iSecondCommaPos + 1)
             sThirdArg = sCmndLTextWrk.Substring(iSecondCommaPos + 1, iThirdCommaPos - iSecondCommaPos - 1).Trim 'This is the AFSUserID
@@ -106,7 +106,7 @@ Public Class DDSCommandLineAndAuthorization
 
 
         Catch ex As Exception
-
+            UserAuthorization = UserAuthorizationTypes.ReadOnlyAuthorization
             If Not objComOper Is Nothing Then objComOper.SendErrorToAm5(Marshal.GetHRForException(ex).ToString, "Fatal Error:" & ex.Message, ddsErrContext)
             Return False
 

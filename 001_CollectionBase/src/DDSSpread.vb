@@ -165,7 +165,7 @@ Public Class DDSSpread
         Dim num_groups As Long ' number of groups the message was sent to
 
         ' Group buffers for incoming messages
-        Dim groups(MAX_GROUP_NAME) As Byte, sender(MAX_GROUP_NAME) As Byte ' always of size MAX_GROUP_NAME
+        Dim groups(2 * MAX_GROUP_NAME) As Byte, sender(MAX_GROUP_NAME) As Byte ' groups holds the 2 names passed as max_groups
         Dim retStr As String = ""
 
         Dim msgStrToReturn As String
@@ -264,11 +264,10 @@ Public Class DDSSpread
             al = New ArrayList
             If IsMultiSite Then
                 For i = 0 To SocsManagedByArrList.Count - 1
-                    ' Entries look like "<id>_<site>", with the site at the same index in
-                    ' SitesArrList, so both lists must line up. Example: "12_North" with site
-                    ' "North" gives 12 and the group "io_12". A non-numeric id throws, and the
-                    ' remaining groups are not joined.
-                    mySocID = CInt(SocsManagedByArrList.Item(i).ToString.Replace("_" & SitesArrList.Item(i).ToString, ""))
+                    ' Entries look like "<id>_<site>", so the text before the first "_" is the id.
+                    ' Example: "12_North" gives 12 and the group "io_12". A non-numeric id throws,
+                    ' and the remaining groups are not joined.
+                    mySocID = CInt(SocsManagedByArrList.Item(i).ToString.Split("_"c)(0))
                     ' al holds the ids already joined, so each io_ group is joined once even when
                     ' several sites share an id.
                     If Not al.Contains(mySocID) Then
@@ -428,6 +427,9 @@ Public Class DDSSpread
             ' replaces mbox.
             If Not ret2 Then
                 'In case of failure it seems as required to rejoin and send again.
+                If myRet <> CONNECTION_CLOSED Then
+                    SP_disconnect(mbox)
+                End If
                 JoinMailboxes(m_socsManagedByArrList, m_sitesArrList, m_isMultiSite)
                 myRet = SP_multicast(mbox, CInt(MAX_GROUP_NAME), SpreadServerName, 0, CInt(uMsgLen), ss)
                 ret2 = ValidateSpreadReturnValue(CInt(myRet), "SP_multicast")
