@@ -194,7 +194,6 @@ Public Class DDSDB
             dt = GetDataTableResult(strCommand, Nothing, True)
             ' 0 tells the caller that the input has no active week program.
             If IsDataTableEmpty(dt) Then
-                'bug 23807
                 Return 0
             End If
             Return dt.Rows(0)("WP")

@@ -67,7 +67,6 @@ Public Class WELDAVIKGenericDB
         End Try
     End Function
 
-    'Start Task #20060821 Implement GetByKey
     Public Function GetByKey(strTable As String, WhereFieldName As String, WhereFieldType As String, WhereFieldValue As String, _
                              ExpectedNumberOfResultRows As Integer, Optional ShouldTestTheResult As Boolean = True, _
                              Optional ByRef Connection As OleDbConnection = Nothing, _
@@ -91,9 +90,7 @@ Public Class WELDAVIKGenericDB
             Return Nothing
         End Try
     End Function
-    'End Task #20060821 Implement GetByKey
 
-    'Start Task #20060919 Implement an error tolerant open connection command
     Public Function OpenConnection(ConnectionString As String) As OleDbConnection
         Dim OpenConnectionStatus As Boolean
         Dim Connection As OleDbConnection = Nothing
@@ -104,10 +101,8 @@ Public Class WELDAVIKGenericDB
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             OpenConnectionStatus = False
 
-            'Start Task #20060817 Enable normal opening of the RWLB.mdb even if RWConfiguration.mdb has been opened
             strConnection = ConnectionString
             Connection = New OleDbConnection(strConnection)
-            'End Task #20060817 Enable normal opening of the RWLB.mdb even if RWConfiguration.mdb has been opened
 
             Connection.Open()
             Return Connection
@@ -137,9 +132,7 @@ Public Class WELDAVIKGenericDB
             End Try
         End Try
     End Function
-    'End Task #20060919 Implement an error tolerant open connection command
 
-    'Start Task #20060821 Implement UpdateByKey
     Public Function UpdateByKey(strTable As String, WhereFieldName As String, WhereFieldType As String, WhereFieldValue As String, _
                                 arrListFieldsNameToBeUpdated As ArrayList, arrListFieldsType As ArrayList, arrListNewValues As ArrayList, _
                                 TestFieldname As String, TestFieldType As String, TestFieldValue As String, ExpectedNumberOfResultRows As Integer, _
@@ -150,27 +143,21 @@ Public Class WELDAVIKGenericDB
         Try
             strTestSelect = Nothing
 
-            'Start Task #20070509 Resolve a bug in TWCD
             strCommand = BuildSQLCommand("Update", strTable, WhereFieldName, WhereFieldType, WhereFieldValue, arrListFieldsNameToBeUpdated, arrListFieldsType, arrListNewValues)
-            'End Task #20070509 Resolve a bug in TWCD
 
             If Not UpdateTable(strCommand, ExpectedNumberOfResultRows) Then
                 Return False
             End If
 
             If ShouldValidateRecordUpdated Then
-                'Start Task #20070509 Resolve a bug in TWCD
                 strTestSelect = BuildSQLCommand("Select", strTable, TestFieldname, TestFieldType, TestFieldValue, Nothing, Nothing, Nothing)
-                'End Task #20070509 Resolve a bug in TWCD
                 dtb = ValidateRecordUpdated(strTestSelect)
 
                 If dtb Is Nothing Then Return False
 
-                'Start Task #20060929 Add the ability to run custom queries
                 Return IsRecordUpdated(dtb, TestFieldname, TestFieldType, TestFieldValue, ExpectedNumberOfResultRows, outID, OutIDFieldName)
             Else
-                Return True 'Task #20070509 Resolve a bug in TWCD
-                'End Task #20060929 Add the ability to run custom queries
+                Return True
             End If
 
         Catch f As Exception
@@ -178,7 +165,6 @@ Public Class WELDAVIKGenericDB
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(f).ToString, "Fatal Error:" + f.Message, weldavikErrContext)
         End Try
     End Function
-    'End Task #20060821 Implement UpdateByKey
 
     Public Function DeleteByKey(strTable As String, WhereFieldName As String, WhereFieldType As String, WhereFieldValue As String, _
                                 ExpectedNumberOfResultRows As Integer) As Boolean
@@ -202,7 +188,6 @@ Public Class WELDAVIKGenericDB
         End Try
     End Function
 
-    'Start Task #20060921 Add an error tolerant close and dispose an Oledb database connection command
     Public Sub CloseAndDisposeConnection(ByRef Connection As OleDbConnection)
         Try
             If Connection.State = ConnectionState.Open Then
@@ -220,7 +205,6 @@ Public Class WELDAVIKGenericDB
             End Try
         End Try
     End Sub
-    'End Task #20060921 Add an error tolerant close and dispose an Oledb database connection command
 
 #End Region ' End Public Methods
 
@@ -305,7 +289,6 @@ Public Class WELDAVIKGenericDB
         End Try
     End Function
 
-    'Start Task #20060823 Create an update table command
     Friend Function UpdateTable(strUpdateCommand As String, ExpectedNumberOfResultRows As Integer) As Boolean
         Dim Connection As OleDbConnection
         Dim OledbExc As OleDbException
@@ -322,7 +305,6 @@ Public Class WELDAVIKGenericDB
             Command = Connection.CreateCommand
             Command.CommandText = strUpdateCommand
 
-            'Start Task #20060830 Adjust the Update table to validate the number of result rows
             If Command.ExecuteNonQuery() <> ExpectedNumberOfResultRows Then
                 weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
                 objComOper.SendErrorToAm5("0", "Update Command Failure! SQL Command = '" & strUpdateCommand & "'", weldavikErrContext)
@@ -330,15 +312,12 @@ Public Class WELDAVIKGenericDB
             End If
 
             Return True
-            'End Task #20060830 Adjust the Update table to validate the number of result rows
         Catch OledbExc
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
             objComOper.SendErrorToAm5(Runtime.InteropServices.Marshal.GetHRForException(OledbExc).ToString, "Fatal Error:" & ERR_EXECUTE & "-" & OledbExc.Message, weldavikErrContext)
         End Try
     End Function
-    'End Task #20060823 Create an update table command
 
-    'Start Task #20060823 Create an update table command
     Friend Function ValidateRecordUpdated(strSelectCommand As String) As DataTable
         Dim dtb As DataTable
         Dim adp As OleDbDataAdapter
@@ -372,9 +351,7 @@ Public Class WELDAVIKGenericDB
 
         Return Nothing
     End Function
-    'End Task #20060823 Create an update table command
 
-    'Start Task #20060823 Create an update table command
     Friend Function IsRecordUpdated(dtb As DataTable, FieldNameToTest As String, FieldTypeToTest As String, FieldValueToTest As String, ExpectedNumberOfResultRows As Integer, ByRef outID As Long, OutIDFieldName As String) As Boolean
         Try
             weldavikErrContext = messageWELDAVIKErrContext + System.Reflection.MethodBase.GetCurrentMethod().Name
@@ -404,7 +381,6 @@ Public Class WELDAVIKGenericDB
 
         Return False
     End Function
-    'End Task #20060823 Create an update table command
 
 #End Region '#Region "internal stuff"
 

@@ -579,7 +579,6 @@ Public Class WELDAVIKLineFillColorAnimation
 
     Friend Function SetFillColor(ByRef aNode As Syncfusion.Windows.Forms.Diagram.Node, ByVal FillColor As System.Drawing.Color) As Boolean
         Try
-            'Bug 21596 - 8/31/2006
             ' Syncfusion.Windows.Forms.Diagram has had many updates since we last upgraded and
             ' as far as we can tell, the old method of retrieving the FillStyle no longer works.
             ' so we will try something else
@@ -612,7 +611,6 @@ Public Class WELDAVIKLineFillColorAnimation
     ByRef originalColorAlphaFactor As Integer, _
     ByRef originalForeColor As System.Drawing.Color, ByRef originalForeColorAlphaFactor As Integer) As Boolean
 
-        'Bug 21596 - 8/31/2006
         ' Syncfusion.Windows.Forms.Diagram has had many updates since we last upgraded and
         ' as far as we can tell, the old method of retrieving the FillStyle no longer works.
         ' so we will try something else

@@ -476,7 +476,6 @@ Partial Public Class frmMain
             weldavikErrContext = messageWELDAVIKErrContext & System.Reflection.MethodBase.GetCurrentMethod().Name
             diagram1.BeginUpdate()
             If Not selectedWELDAVIKNode Is Nothing Then
-                ' QC 30827 N°3
                 ' The map name comes from the symbol's ExecuteObjID with its extension removed.
                 LoadAnotherMap(objMapDiagram.GetMapWithoutExtension(selectedWELDAVIKNode.ExecuteObjID), True)
             End If
