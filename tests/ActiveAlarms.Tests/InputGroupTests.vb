@@ -3,7 +3,7 @@ Imports Syncfusion.Windows.Forms.Diagram
 
 ''' <summary>
 ''' The inputs-group symbol of the sample ground floor (position tag 32, group "Hall sensors" of the
-''' inputs PIR hall 3 and Window office 4) after each Refresh_aaXML the host pushes (issue 7, job 2).
+''' inputs PIR hall 3 and Window office 4) after each Refresh_aaXML the host pushes.
 ''' </summary>
 <Collection("Display")>
 Public Class InputGroupTests

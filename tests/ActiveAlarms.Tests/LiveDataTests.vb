@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Syncfusion.Windows.Forms.Diagram
 
 ''' <summary>
-''' Live data from the host (issue 7): one start of the program on the sample site serves the jobs
+''' Live data from the host: one start of the program on the sample site serves the jobs
 ''' (each pushed through the host stand-in) and the rules; each Fact reads its part of the reports.
 ''' </summary>
 <Collection("Display")>
@@ -213,7 +213,7 @@ Public Class LiveDataTests
     ' ---- one test per job ----
 
     <Fact>
-    Public Sub J1_RefreshFillsTheTableNewestFirstWithCountersAndConfirmAll()
+    Public Sub RefreshFillsTheTableNewestFirstWithCountersAndConfirmAll()
         ' Site 2 is not the operator's: its alarm is neither listed nor counted.
         Assert.Equal(" 1 | 1 ", R("j1.counters"))
         Assert.Equal("Window office,1," & New Date(2024, 12, 15, 10, 10, 0).ToString & ",3,Delayed;PIR hall,0," & New Date(2024, 12, 15, 10, 0, 0).ToString & ",1,Start of alarm", R("j1.grid"))
@@ -221,7 +221,7 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J2_AlarmedSymbolsGetTheirBadgesBlinkingAndTheMapLinkTheWorstState()
+    Public Sub AlarmedSymbolsGetTheirBadgesBlinkingAndTheMapLinkTheWorstState()
         ' AlarmAnimationStates: 1 Forced, 3 Acknowledged, 4 Confirmed.
         Assert.Contains("aa=1", R("j2.Input(#103)"))
         Assert.Contains("aa=3", R("j2.Input(#104)"))
@@ -232,7 +232,7 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J3_IoRefreshSwitchesContactsAndRelaysAndTheRefreshTime()
+    Public Sub IoRefreshSwitchesContactsAndRelaysAndTheRefreshTime()
         ' OpenCloseStates 1 Open, 2 Close; RelayAnimationStates 1 On, 2 Off.
         Assert.Equal("True", R("j3.loadTime"))
         Assert.Equal("True", R("j3.time"))
@@ -244,7 +244,7 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J4_ConstantModesShowOnOutputsAndOnDoorsThroughTheirFirstRelay()
+    Public Sub ConstantModesShowOnOutputsAndOnDoorsThroughTheirFirstRelay()
         ' RelayAnimationStates 3 RelayAlwaysOpen, 4 RelayAlwaysClosed.
         Assert.Contains("relay=3", R("j4.Door(#101)"))
         Assert.Contains("relay=4", R("j4.Door(#102)"))
@@ -252,19 +252,19 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J5_ControllerCommunicationStateAtMapLoad()
+    Public Sub ControllerCommunicationStateAtMapLoad()
         Assert.Contains("comm=-1", R("j5.Controller(#106)"))
     End Sub
 
     <Fact>
-    Public Sub J6_IntrusionPanelGroupStateOnTheActionSymbolFollowsDoSyncFromExternal()
+    Public Sub IntrusionPanelGroupStateOnTheActionSymbolFollowsDoSyncFromExternal()
         ' GalaxyGroupArmAnimationStates 1 Animate (group set, action "set"), 0 NotAnimate once unset.
         Assert.StartsWith("galaxy=True arm=1 ", R("j6.load"))
         Assert.StartsWith("galaxy=True arm=0 ", R("j6.sync"))
     End Sub
 
     <Fact>
-    Public Sub J7_TooltipsNameTheSymbolAndItsState()
+    Public Sub TooltipsNameTheSymbolAndItsState()
         Assert.Equal("PIR hall (Armed)", R("j7.Input(#103)"))
         Assert.Equal("Window office (Not armed)", R("j7.Input(#104)"))
         Assert.Equal("Front door (Armed)", R("j7.Door(#101)"))
@@ -274,7 +274,7 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J8_WithoutAnAnswerTheWindowIsDisabledBehindTheBoxAndComesBack()
+    Public Sub WithoutAnAnswerTheWindowIsDisabledBehindTheBoxAndComesBack()
         Assert.Equal("False box=True", R("j8.lost"))
         Assert.Contains("<cmd>Hi</cmd>", Run.Value(1))
         Assert.Equal("True", R("j8.back").Split(" "c)(0))
@@ -282,7 +282,7 @@ Public Class LiveDataTests
     End Sub
 
     <Fact>
-    Public Sub J9_ErrorsReachTheHostAndTheMarkerFilesSwitchOnTheLogAndTheMachineName()
+    Public Sub ErrorsReachTheHostAndTheMarkerFilesSwitchOnTheLogAndTheMachineName()
         Assert.EndsWith("MACHINE TYPE: Server and MACHINE NAME: " & Environment.MachineName, R("j9.title"))
         Assert.Equal("True True", R("j9.log"))
         Assert.Contains("<cmd>AddError</cmd>", Run.Value(1))

@@ -3,7 +3,7 @@ Imports Syncfusion.Windows.Forms.Tools.XPMenus
 Imports DiagramControl = Syncfusion.Windows.Forms.Diagram.Controls.Diagram
 Imports GroupingGrid = Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
 
-''' <summary>Maps, view, layers, search, refresh and the operator's profile (issue 9), run inside the program.</summary>
+''' <summary>Maps, view, layers, search, refresh and the operator's profile, run inside the program.</summary>
 <Collection("Display")>
 Public Class MapViewTests
 

@@ -1,7 +1,7 @@
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 
 ''' <summary>
-''' Confirm all in multi-site mode (issue 8, job 3). The program's copy is switched to MultiSite=1 and
+''' Confirm all in multi-site mode. The program's copy is switched to MultiSite=1 and
 ''' the program started in it again as operator 7, whose sites 1 and 3 are managed by PC 1 (this
 ''' machine) and PC 2 (server2); a host stand-in joined to each server's group serves its alarms.
 ''' </summary>
