@@ -323,8 +323,7 @@ Public Class DDSAAXML
                 ' The server key is the entry with "_" plus its site removed, e.g. "SRV1_Paris"
                 ' with site "Paris" gives "SRV1". UserServersArrList and SitesArrList are
                 ' parallel, so SitesArrList needs at least as many items.
-                ServerName = CStr(UserServersArrList.Item(i))
-                If ServerName.EndsWith("_" & SitesArrList.Item(i).ToString, StringComparison.Ordinal) Then ServerName = ServerName.Substring(0, ServerName.Length - ("_" & SitesArrList.Item(i).ToString).Length)
+                ServerName = DDSUtils.RemoveSiteSuffix(CStr(UserServersArrList.Item(i)), SitesArrList.Item(i).ToString)
                 ' A server listed under several sites is merged only once.
                 If Not CheckedServernames.Contains(ServerName) Then
                     If (MultiSiteAALastCollection.Contains(ServerName) AndAlso _
@@ -356,8 +355,7 @@ Public Class DDSAAXML
             outNbRed = 0
             CheckedServernames = New ArrayList
             For i = 0 To UserServersArrList.Count - 1
-                ServerName = CStr(UserServersArrList.Item(i))
-                If ServerName.EndsWith("_" & SitesArrList.Item(i).ToString, StringComparison.Ordinal) Then ServerName = ServerName.Substring(0, ServerName.Length - ("_" & SitesArrList.Item(i).ToString).Length)
+                ServerName = DDSUtils.RemoveSiteSuffix(CStr(UserServersArrList.Item(i)), SitesArrList.Item(i).ToString)
                 frmMain.objLogFile.WriteLineToTextFile(Now.ToString & ":Server with suffix = '" & UserServersArrList.Item(i).ToString & "'")
                 frmMain.objLogFile.WriteLineToTextFile(Now.ToString & ":Server without suffix = '" & ServerName & "'")
                 If Not CheckedServernames.Contains(ServerName) Then
@@ -394,8 +392,7 @@ Public Class DDSAAXML
             MultiSiteAAXMLList = New ArrayList
             CheckedServernames = New ArrayList
             For i = 0 To UserServersArrList.Count - 1
-                ServerName = CStr(UserServersArrList.Item(i))
-                If ServerName.EndsWith("_" & SitesArrList.Item(i).ToString, StringComparison.Ordinal) Then ServerName = ServerName.Substring(0, ServerName.Length - ("_" & SitesArrList.Item(i).ToString).Length)
+                ServerName = DDSUtils.RemoveSiteSuffix(CStr(UserServersArrList.Item(i)), SitesArrList.Item(i).ToString)
                 If Not CheckedServernames.Contains(ServerName) Then
                     If (AALastServerNamesCollection.Contains(ServerName)) Then
                         MultiSiteAAXMLList.AddRange(CType(AALastServerNamesCollection.Item(ServerName), ArrayList))

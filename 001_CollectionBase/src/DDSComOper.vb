@@ -261,8 +261,7 @@ Public Class DDSComOper
                     ' must belong to entry i of the other. For example, "SRV1_SiteA" with site
                     ' "SiteA" gives "SRV1". Replace strips every occurrence of the suffix. A
                     ' shorter sites list throws, and the remaining servers are not sent to.
-                    pureServerName = CStr(userServersArrList.Item(index))
-                    If pureServerName.EndsWith("_" & SitesArrList.Item(index).ToString, StringComparison.Ordinal) Then pureServerName = pureServerName.Substring(0, pureServerName.Length - ("_" & SitesArrList.Item(index).ToString).Length)
+                    pureServerName = DDSUtils.RemoveSiteSuffix(CStr(userServersArrList.Item(index)), SitesArrList.Item(index).ToString)
                     If Not signleEntrenceArrList.Contains(pureServerName) Then
                         ' A failed send is only logged, and the loop goes on to the next server.
                         If Not objSpread.Spread_Send("ConfirmAllAlarm", objXMLModule.XMLdoc.xml, False, pureServerName) Then

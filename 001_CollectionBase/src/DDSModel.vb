@@ -192,8 +192,7 @@ Public Class DDSModel : Inherits Syncfusion.Windows.Forms.Diagram.Model
                                     ' site suffix is stripped from the server name, so "SRV_3"
                                     ' with site "3" gives "SRV". An unknown SOC leaves
                                     ' SpreadServerName unset.
-                                    .SpreadServerName = CStr(UserServersArrList(indexInUserSocs))
-                                    If .SpreadServerName.EndsWith("_" & SitesArrList(indexInUserSocs).ToString, StringComparison.Ordinal) Then .SpreadServerName = .SpreadServerName.Substring(0, .SpreadServerName.Length - ("_" & SitesArrList(indexInUserSocs).ToString).Length)
+                                    .SpreadServerName = DDSUtils.RemoveSiteSuffix(CStr(UserServersArrList(indexInUserSocs)), SitesArrList(indexInUserSocs).ToString)
                                 End If
                             End If
                             Select Case .SymbolType

@@ -120,6 +120,15 @@ Public Class WELDAVIKUtils
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Server entries have the form "<server>_<site>". Only the trailing "_<site>" is removed, so
+    ''' "SRV_3_B_3" with site 3 gives "SRV_3_B"; an entry without that suffix is returned as it is.
+    ''' </summary>
+    Public Shared Function RemoveSiteSuffix(ByVal ServerEntry As String, ByVal SiteName As String) As String
+        If ServerEntry.EndsWith("_" & SiteName, StringComparison.Ordinal) Then Return ServerEntry.Substring(0, ServerEntry.Length - SiteName.Length - 1)
+        Return ServerEntry
+    End Function
+
     'Purpose: Safely add a [Key][Value] item to a hash table. It both protects against a NULL
     'object as well as trapping for entries that already exist in the table.  If a duplicate
     'entry is encountered, the original will be REPLACED.

@@ -750,10 +750,7 @@ Partial Public Class frmMain
                 ' "SRV1_3" with site 3 gives the server name "SRV1".
                 For ObjectIndex = 0 To UserServersArrList.Count - 1
                     'an object contains (server name, site id) and the method replace the site_id string with a void one to get the spread name (or server name)
-                    SpreadServerName_string = CType(UserServersArrList(ObjectIndex), String)
-                    If SpreadServerName_string.EndsWith("_" & SitesArrList(ObjectIndex).ToString, StringComparison.Ordinal) Then
-                        SpreadServerName_string = SpreadServerName_string.Substring(0, SpreadServerName_string.Length - ("_" & SitesArrList(ObjectIndex).ToString).Length)
-                    End If
+                    SpreadServerName_string = DDSUtils.RemoveSiteSuffix(CType(UserServersArrList(ObjectIndex), String), SitesArrList(ObjectIndex).ToString)
                     'If not polled yet, poll it
                     If Not ListOfUniq_array.Contains(SpreadServerName_string) Then
                         RequestXMLs(SpreadServerName_string)
