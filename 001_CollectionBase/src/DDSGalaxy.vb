@@ -66,6 +66,8 @@ Public Class DDSGalaxy
 
             ddsErrContext = messageDDSErrContext + System.Reflection.MethodInfo.GetCurrentMethod.Name
 
+            objComOper = frmMain.objComOper
+
             ' Set the DB object
             objDB = inObjDB
 

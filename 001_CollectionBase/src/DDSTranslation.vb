@@ -66,7 +66,7 @@ Public Class DDSTranslation
         Try
 
             messageDDSErrContext = My.Application.Info.AssemblyName & "_Version_" & My.Application.Info.Version.ToString & "_" & ToString() & "_"
-            objComOper = objComOper
+            objComOper = frmMain.objComOper
             ' Must run last in the constructor, after the error context is set, so that a failure
             ' inside TranslateMe can be reported.
             TranslateMe() '

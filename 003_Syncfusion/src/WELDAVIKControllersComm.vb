@@ -26,6 +26,7 @@ Public Class WELDAVIKControllersComm
     Public Sub New(ByVal MapSoc As Integer, ByVal IsMultiSite As Boolean)
 
         Try
+            objComOper = Syncfusion.Windows.Forms.Diagram.Samples.DiagramTool.frmMain.objComOper
             CTRLCommDtb = LoadCTRLCommDtb(MapSoc, IsMultiSite)
             prvNetworksNameDtb = LoadNetworksNames()
 

@@ -146,6 +146,9 @@ Public Class LiveDataTests
         s.Host("sync gui")
         Scenario.WaitUntil(Function() galaxy() <> loaded, 20)
         s.Report("j6.sync=" & galaxy())
+        ' An action code the intrusion panel does not know is reported to the host.
+        Sql("UPDATE Action SET Des4 = '9' WHERE ID = 1;")
+        s.Call("RefreshMap")
 
         ' Rules of the alarm XML: an alarm without prio, then a date as a day number.
         Push(s, "aa", "<aa server=""op1""><al soc=""1"" id=""3"" name=""PIR hall"" aa=""0"" date=""15/12/2024 10:00:00"" atype=""10""/></aa>")
@@ -261,6 +264,7 @@ Public Class LiveDataTests
         ' GalaxyGroupArmAnimationStates 1 Animate (group set, action "set"), 0 NotAnimate once unset.
         Assert.StartsWith("galaxy=True arm=1 ", R("j6.load"))
         Assert.StartsWith("galaxy=True arm=0 ", R("j6.sync"))
+        Assert.Contains("not known Galaxy Action Type - Des4 = '9'", Run.Value(1))
     End Sub
 
     <Fact>
