@@ -145,8 +145,8 @@ Public Class DDSInputAppendSymbol
                 DiagramModelRemoveChild(FORCED)
                 DiagramModelRemoveChild(LEFT_OPEN_TOO_LONG)
 
-            ' Confirmed removes all three alarm indicators and appends nothing.
-            Case AlarmAnimationStates.Confirmed
+            ' Confirmed and NoAlarm remove all three alarm indicators and append nothing.
+            Case AlarmAnimationStates.Confirmed, AlarmAnimationStates.NoAlarm
                 DiagramModelRemoveChild(FORCED)
                 DiagramModelRemoveChild(LEFT_OPEN_TOO_LONG)
                 DiagramModelRemoveChild(ACKNOWLEDGED)
@@ -155,7 +155,7 @@ Public Class DDSInputAppendSymbol
 
         ' Set object properties same as symbol to which appends and append the new symbol
 
-        If AlarmAnimationState <> AlarmAnimationStates.Confirmed Then prvOutDiagram.Model.AppendChild(prvAlarmAttachSymbol)
+        If AlarmAnimationState <> AlarmAnimationStates.Confirmed AndAlso AlarmAnimationState <> AlarmAnimationStates.NoAlarm Then prvOutDiagram.Model.AppendChild(prvAlarmAttachSymbol)
 
         ' The diagram is redrawn after the changes, and the selection is emptied so no node is
         ' left selected.

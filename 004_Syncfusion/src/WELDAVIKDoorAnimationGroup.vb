@@ -514,16 +514,7 @@ Public Class WELDAVIKDoorAnimationGroup
             If Not ObjPalette.IsSystemPalette Then
                 Exit Sub
             End If
-            Dim tnPhysicalNode As New TreeNodeAdv
-            Dim tnArmedNode As New TreeNodeAdv
-            Dim tnRelayNode As New TreeNodeAdv
-            Dim tnAlarmNode As New TreeNodeAdv
-            tnPhysicalNode.ShowOptionButton = False
             Dim objDDSDB As DDSDB = New DDSDB
-            tnRelayNode.ShowOptionButton = False
-            tnArmedNode.ShowOptionButton = False
-            tnAlarmNode.ShowOptionButton = False
-            Dim PreStateVariable As AnimationStates = AnimationStates.NoState
             Dim PreAnimationStatus As String = Nothing
             Dim PaletteID As Long = ObjPalette.GetPaletteIDByName()
             Dim dbaConnection As OleDbConnection = frmMain.DBConnection
@@ -536,6 +527,16 @@ Public Class WELDAVIKDoorAnimationGroup
             trvaAnimations.Nodes.Clear()
             For Each drgroup As DataRow In dtRows.Rows
                 Dim trvaNode As New TreeNodeAdv
+                ' Each group gets its own category headers, and its first state opens one.
+                Dim tnPhysicalNode As New TreeNodeAdv
+                Dim tnArmedNode As New TreeNodeAdv
+                Dim tnRelayNode As New TreeNodeAdv
+                Dim tnAlarmNode As New TreeNodeAdv
+                tnPhysicalNode.ShowOptionButton = False
+                tnRelayNode.ShowOptionButton = False
+                tnArmedNode.ShowOptionButton = False
+                tnAlarmNode.ShowOptionButton = False
+                Dim PreStateVariable As AnimationStates = AnimationStates.NoState
                 ' Every group node receives the same translated doors caption; only the Tag tells
                 ' the groups apart.
                 trvaNode.Text = AnimationPaletteName()

@@ -426,12 +426,12 @@ Public Class WELDAVIKDoorAppendSymbol
                 Case AlarmAnimationStates.Acknowledged
                     DiagramModelRemoveChild(FORCED)
                     DiagramModelRemoveChild(LEFT_OPEN_TOO_LONG)
-                Case AlarmAnimationStates.Confirmed
+                Case AlarmAnimationStates.Confirmed, AlarmAnimationStates.NoAlarm
                     DiagramModelRemoveChild(FORCED)
                     DiagramModelRemoveChild(LEFT_OPEN_TOO_LONG)
                     DiagramModelRemoveChild(ACKNOWLEDGED)
             End Select
-            If Not (AlarmAnimationState = AlarmAnimationStates.Confirmed) Then
+            If Not (AlarmAnimationState = AlarmAnimationStates.Confirmed OrElse AlarmAnimationState = AlarmAnimationStates.NoAlarm) Then
                 Me.prvOutDiagram.Model.AppendChild(prvAlarmAttachSymbol)
             End If
 

@@ -282,6 +282,14 @@ Partial Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub EachAnimationGroupOfTheSymbolsTypeGetsItsOwnHeaders()
+        Rows("insert into ANIMATION_GROUPS values (4, 'Doors night', 3, 0, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)")
+        Dim tree As TreeView = Member(Of TreeViewAdv)(Open("Doors", 0), "trvaAnimations")
+        Dim shown As IEnumerable(Of String) = tree.Nodes.Cast(Of TreeNode)().Select(Function(group) group.Text & ": " & String.Join(", ", group.Nodes.Cast(Of TreeNode)().Select(Function(header) header.Text & " " & header.Nodes.Count)))
+        Assert.Equal({"Door animation: Physical 2, Armed 2, Relay 4, Alarm 4", "Door animation: Physical 2, Armed 2, Relay 4, Alarm 4"}, shown)
+    End Sub
+
+    <Fact>
     Public Sub ASystemPaletteIsNotSavedAsAUserPalette()
         Dim main As frmMain = Open("Doors", 0)
         Answer(Of DialogUtility2.SavePaletteDialog)("MyDoors")
